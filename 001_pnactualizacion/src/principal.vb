@@ -1,0 +1,136 @@
+#Region "Imports"
+Imports System.Net.Mail
+Imports System.Threading
+Imports System.IO
+Imports System.Drawing
+Imports System.Windows.Forms
+Imports System.Net
+Imports System.Xml.Serialization
+Imports System.Security.Cryptography
+Imports System.Security.Cryptography.X509Certificates
+#End Region
+Public Class principal
+    Public id_terminal As Long
+    Public ip_ws As String = "203.0.113.10:8080"
+    Public Shared ping_google_exitoso As Boolean = False
+    Public Shared sitio_DV_linea As Boolean = False
+    Public Shared enviePush As Boolean = False
+    Private Sub principal_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
+        ConfigReader.escribir_log("El programa de actualizaciones [se ejecutó Correctamente]", "Log_Actualizaciones")
+        NotifyIconControl.Visible = True
+        ServerGateway.inicializar()
+
+        Dim minimizarDespues As String
+
+        If ConfigReader.leer_valor("minimizar_despuesDe_txt") <> String.Empty Then
+            minimizarDespues = ConfigReader.leer_valor("minimizar_despuesDe_txt")
+        Else
+            minimizarDespues = "minimizar_necesario"
+        End If
+
+        If minimizarDespues = "minimizar" Then
+            Visible = False
+        Else
+            Visible = True
+        End If
+
+        'Localización de la ventana
+        Me.Location = New Point(Screen.PrimaryScreen.WorkingArea.Width - Me.Width - 5, Screen.PrimaryScreen.WorkingArea.Height - Me.Height - 5)
+        'Animación entrada ventana
+        For i As Integer = 1 To 100 Step 15
+            Me.Opacity = i / 100
+            Me.Refresh()
+            Threading.Thread.Sleep(50)
+        Next
+
+        If ConfigReader.leer_valor("id_terminal_txt") <> String.Empty Then
+            id_terminal = Convert.ToInt64(ConfigReader.leer_valor("id_terminal_txt"))
+        Else
+            id_terminal = 0
+        End If
+
+        Label1Control.Text = "Comprobando Versiones"
+
+
+        ServerGateway.pause(0.001)
+        Dim xm2 = ServerGateway.Descargar("http://203.0.113.10:8080/cajero_spay_2111/archivos/version_dv.spay?random=" + CStr(id_terminal), 5, "Error al buscar actualizaciones, se cerrará el programa.")
+        Dim xm3 As String = ServerGateway.Descompress(xm2) 'Esta línea descomprime el documento XML.
+        If xm3.StartsWith("ERR") Then
+            MsgBox(Mid(xm3, 4) + " Se cerrará el programa.")
+            NotifyIconControl.Visible = False
+            NotifyIconControl.Dispose()
+            End
+        End If
+        ServerGateway.pause(0.001)
+        Dim desXML As New XmlSerializer(GetType(estructuras.version_sistemas))
+        'Codigo para leer la estructura XML
+        Dim sr As New StringReader(xm3)
+        Dim archivo_xml As estructuras.version_sistemas = DirectCast(desXML.Deserialize(sr), estructuras.version_sistemas)
+        '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
+        '''''''''''''''''''''''''''''''''''''''''Drarodex
+        '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
+        Try
+            ServerGateway.registrar("Comparando Versiones")
+            Dim version_actual_drarodex As Double
+
+            If ConfigReader.leer_valor("version_drarodex_txt") <> String.Empty Then
+                version_actual_drarodex = Convert.ToDouble(ConfigReader.leer_valor("version_drarodex_txt"))
+            Else
+                version_actual_drarodex = 0
+            End If
+
+            'Si la versión actual es MENOR a la nueva se ejecuta la actualización.
+            If archivo_xml.Drarodex > version_actual_drarodex Or Not System.IO.File.Exists(Application.StartupPath + "\Drarodex.exe") = True Then
+                Label1Control.Text = "Descargando nueva versión de Drarodex"
+                Label3Control.Text = "Del 0% al Finalizar"
+                '''''''''''''''''''''''''''''Descargo el archivo de la versión
+                ServerGateway.pause(0.01)
+                Dim WebClient As New System.Net.WebClient
+                AddHandler WebClient.DownloadProgressChanged, AddressOf Me.WebClient_DownloadProgressChanged
+                WebClient.DownloadFileAsync(New Uri(archivo_xml.Drarodex_url), Application.StartupPath + "\Drarodex.exe")
+                While WebClient.IsBusy
+                    ServerGateway.pause(0.1)
+                End While
+                RemoveHandler WebClient.DownloadProgressChanged, AddressOf WebClient_DownloadProgressChanged
+                ServerGateway.pause(5)
+            End If
+
+        Catch ex As Exception
+            MsgBox("Ocurrió un problema al descargar la actualización de Drarodex.")
+            ServerGateway.pause(0.25)
+        End Try
+
+        CloseButton.Enabled = False
+        MinimizeButton.Enabled = False
+
+
+        Label1Control.Text = "Ejecutando DVLinea..."
+        ServerGateway.pause(0.01)
+        If System.IO.File.Exists(Application.StartupPath + "\Drarodex.exe") Then
+            Shell(Application.StartupPath + "\Drarodex.exe", AppWinStyle.MinimizedFocus)
+        Else
+            MsgBox("El progama DVLinea no se encuentra instalado. A es necesario el programa para hacer ventas y activaciones.")
+        End If
+        NotifyIconControl.Visible = False
+        NotifyIconControl.Dispose()
+        End
+
+    End Sub
+    Private Sub WebClient_DownloadProgressChanged(ByVal sender As Object, ByVal e As System.Net.DownloadProgressChangedEventArgs)
+        Dim percentage As Integer = e.ProgressPercentage
+        ProgressBarControl.Value = percentage
+    End Sub
+    Private Sub Bcerrar_Click(sender As System.Object, e As System.EventArgs) Handles CloseButton.Click
+        NotifyIconControl.Visible = False
+        NotifyIconControl.Dispose()
+        End
+    End Sub
+
+    Private Sub Bminimizar_Click(sender As System.Object, e As System.EventArgs) Handles MinimizeButton.Click
+        MyBase.Visible = False
+    End Sub
+
+    Private Sub Nicon_MouseDoubleClick(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles NotifyIconControl.MouseDoubleClick
+        Me.Visible = True
+    End Sub
+End Class

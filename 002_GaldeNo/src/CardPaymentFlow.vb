@@ -1,0 +1,1029 @@
+Public NotInheritable Class CardPaymentFlow
+    ''' <summary>
+    ''' These shared fields keep the values from the last BuildSaleMessage. ReverseTransaction
+    ''' reuses them, so they must not be changed between a sale and its reversal.
+    ''' </summary>
+    Public Shared ProcessingCode As String
+    Public Shared PosEntryMode As String
+
+    ''' <summary>
+    ''' Runs the sale in a fixed order: check the amount, read the card, parse it, build the
+    ''' message, send it, then read the reply. Each failure sets status 1 (declined) and stops the
+    ''' remaining steps.
+    ''' </summary>
+    Public Shared Function ProcessSale() As Boolean
+        AppContext.apv().aqy().afz().Text = StringTable.ResolveString(18817805)
+
+        If Not ValidateAmount() Then
+            principal.acv.status = 1
+            Return False
+        End If
+
+        If Not PinpadSerialLink.ProcessCardPayment() Then
+            principal.acv.status = 1
+            ' Even when the card read fails, the PIN pad still receives a closing message and a
+            ' ticket is printed.
+            PinpadSerialLink.SendTransactionData(StringTable.ResolveString(18812393))
+            principal.acv.imprimirTicket = True
+            Return False
+        End If
+
+        AppContext.apv().aqy().__n43c15e00495fdc7dff35f315().Visible = False
+
+        If Not ParseCardResponse() Then
+            principal.acv.status = 1
+            Return False
+        End If
+
+        If principal.acv.numAfiliacion = StringTable.ResolveString(18846028) Then m.ee()
+
+        If Not BuildSaleMessage() Then
+            principal.acv.status = 1
+            Return False
+        End If
+
+        If Not SendSale() Then
+            principal.acv.status = 1
+            ' This sets the same register reply that SetEcrResult produces for that code.
+            principal.acv.C54FinalECR = StringTable.ResolveString(18811026)
+            Return False
+        End If
+
+        If Not ProcessSaleResponse() Then
+            principal.acv.status = 1
+            principal.acv.causaDenegada = StringTable.ResolveString(18846046)
+            ' Reversal reason 68 is sent when the reply could not be processed. ProcessSale
+            ' returns False whether or not the reversal succeeds.
+            ReverseTransaction(68)
+            Return False
+        End If
+
+        principal.acv.imprimirTicket = True
+
+        Return True
+    End Function
+
+
+    Public Shared Function ValidateAmount() As Boolean
+        Dim minimo_msi, maximo_msi As Decimal
+        Try
+            ' This is cleared first so that an amount rejected here prints no ticket. Later steps
+            ' set it again only where a ticket is wanted.
+            principal.acv.imprimirTicket = False
+
+            If principal.acv.tipoPlan = StringTable.ResolveString(18814233) Then
+                maximo_msi = principal.acv.maximoPromocionesVM
+                ' All installment terms share maximoPromocionesVM as the maximum. Each term has
+                ' its own minimum and description, and any other parcializacion value declines the
+                ' sale.
+                Select Case principal.acv.parcializacion
+                    Case StringTable.ResolveString(18814233)
+                        minimo_msi = principal.acv.minimo3MSIVM
+                        principal.acv.descripcion = StringTable.ResolveString(18811557)
+                    Case StringTable.ResolveString(18830114)
+                        minimo_msi = principal.acv.minimo6MSIVM
+                        principal.acv.descripcion = StringTable.ResolveString(18812028)
+                    Case StringTable.ResolveString(18830123)
+                        minimo_msi = principal.acv.minimo9MSIVM
+                        principal.acv.descripcion = StringTable.ResolveString(18817684)
+                    Case StringTable.ResolveString(18814362)
+                        minimo_msi = principal.acv.minimo12MSIVM
+                        principal.acv.descripcion = StringTable.ResolveString(18830128)
+                    Case StringTable.ResolveString(18830136)
+                        minimo_msi = principal.acv.minimo15MSIVM
+                        principal.acv.descripcion = StringTable.ResolveString(18821890)
+                    Case StringTable.ResolveString(18830273)
+                        minimo_msi = principal.acv.minimo18MSIVM
+                        principal.acv.descripcion = StringTable.ResolveString(18817692)
+                    Case StringTable.ResolveString(18823168)
+                        minimo_msi = principal.acv.minimo24MSIVM
+                        principal.acv.descripcion = StringTable.ResolveString(18811549)
+                    Case Else
+                        principal.acv.causaDenegada = StringTable.ResolveString(18846072)
+                        Return False
+                End Select
+                AppContext.apv().aqy().aga().Text = StringTable.ResolveString(18845983) & principal.acv.parcializacion & StringTable.ResolveString(18845998)
+            Else
+                minimo_msi = principal.acv.minimoVM
+                maximo_msi = principal.acv.maximoVM
+                AppContext.apv().aqy().aga().Text = StringTable.ResolveString(18846005)
+                principal.acv.descripcion = StringTable.ResolveString(18811711)
+            End If
+
+            m.dm(0.01)
+
+            If principal.acv.importe < minimo_msi Then
+                m.aot(StringTable.ResolveString(18846145) & String.Format(StringTable.ResolveString(18836008), minimo_msi), String.Empty)
+                principal.acv.causaDenegada = StringTable.ResolveString(18846194) & String.Format(StringTable.ResolveString(18836008), minimo_msi)
+                Return False
+            End If
+
+            ' Because this comes after the minimum check, a zero minimum is rejected outright.
+            ' Every plan therefore needs a positive minimum configured.
+            If minimo_msi = 0 Then
+                m.aot(StringTable.ResolveString(18846103), String.Empty)
+                principal.acv.causaDenegada = StringTable.ResolveString(18845770)
+                Return False
+            End If
+
+            If principal.acv.importe > maximo_msi Then
+                m.aot(StringTable.ResolveString(18845802) & String.Format(StringTable.ResolveString(18836008), maximo_msi), String.Empty)
+                principal.acv.causaDenegada = StringTable.ResolveString(18845719)
+                Return False
+            End If
+
+            If principal.acv.importe = 0 Then
+                m.aot(StringTable.ResolveString(18845753), String.Empty)
+                principal.acv.causaDenegada = StringTable.ResolveString(18845917)
+                Return False
+            End If
+
+            If principal.acv.terminalAutoAtendida = StringTable.ResolveString(18812020) Then
+                principal.acv.nivelCAT = StringTable.ResolveString(18812020)
+            Else
+                ' The limit is inclusive: 250.00 takes the first level and 250.01 the second.
+                If principal.acv.importe <= 250 Then
+                    principal.acv.nivelCAT = StringTable.ResolveString(18812028)
+                Else
+                    principal.acv.nivelCAT = StringTable.ResolveString(18811908)
+                End If
+            End If
+
+            principal.acv.C54FinalECR = StringTable.ResolveString(18812160)
+
+            Return True
+        Catch ex As Exception
+            principal.acv.causaDenegada = StringTable.ResolveString(18845941)
+            principal.acv.exMSG = m.dp(ex.ToString)
+            m.aot(String.Empty, ex.ToString)
+            Return False
+        End Try
+    End Function
+
+    Public Shared Function ParseCardResponse() As Boolean
+        Try
+            AppContext.apv().aqy().afz().Text = StringTable.ResolveString(18811916)
+            AppContext.apv().aqy().__nbadf3f80600e60880f8d2f0e().Text = String.Empty
+            m.dm(0.01)
+            If principal.acv.respuestaC51.StartsWith(StringTable.ResolveString(18811955)) Then
+                principal.acv.causaDenegada = StringTable.ResolveString(18845846)
+                Return False
+            End If
+
+            Dim respuestaSplit() As String = Split(principal.acv.respuestaC51, StringTable.ResolveString(18812152))
+            ' The second element, minus its first two characters, is the card number. A reply with
+            ' no separator leaves respuestaSplit(1) out of range, and the Catch block turns that
+            ' into a failure.
+            principal.acv.numTarjeta = Mid(respuestaSplit(1), 3)
+
+            For i As Integer = 0 To variablesGlobales.PendingResponses.Count - 1
+                ' The empty-entry guard is required because every string starts with String.Empty,
+                ' so one blank entry would otherwise block every card.
+                If principal.acv.numTarjeta.StartsWith(variablesGlobales.PendingResponses.Item(i)) And variablesGlobales.PendingResponses.Item(i) <> String.Empty Then
+                    principal.acv.causaDenegada = StringTable.ResolveString(18845883)
+                    principal.acv.imprimirTicket = True
+                    Return False
+                End If
+            Next
+
+            ' For sales of 0.01 with this reference prefix, the affiliation fields are taken from
+            ' the session globals. The card must also end in LastResponse.
+            If principal.acv.referencia.StartsWith(StringTable.ResolveString(18849618)) And (principal.acv.importe = 0.01) Then
+                principal.acv.numAfiliacion = variablesGlobales.AuthCode
+                principal.acv.nombreAfiliacion = variablesGlobales.LastRequest
+
+                If Not principal.acv.numTarjeta.EndsWith(variablesGlobales.LastResponse) Then
+                    principal.acv.causaDenegada = StringTable.ResolveString(18849625)
+                    principal.acv.imprimirTicket = True
+                    Return False
+                End If
+            End If
+
+            ' This removal comes after the prefix and suffix checks, so those checks see the
+            ' number as the PIN pad sent it.
+            principal.acv.numTarjeta = Replace(principal.acv.numTarjeta, StringTable.ResolveString(18837219), String.Empty)
+
+            ' In VB, comparing Nothing with = treats it as equal to String.Empty, so a Nothing
+            ' holder name is also refilled from the third element.
+            If principal.acv.titularTarjeta = String.Empty Or IsNothing(principal.acv.titularTarjeta) Then
+                principal.acv.titularTarjeta = m.dn(Mid(respuestaSplit(2), 3))
+                principal.acv.titularTarjeta = m.dn(StringTable.ResolveString(18812076), principal.acv.titularTarjeta)
+            End If
+
+            ' Cards with this prefix are always declined here. The PIN pad reply to the message
+            ' sent just before is not used.
+            If principal.acv.numTarjeta.StartsWith(StringTable.ResolveString(18814362)) Then
+                Dim cadDAtosC51 As String = StringTable.ResolveString(18810929)
+                Dim consultaSaldos As String = PinpadSerialLink.ExchangeMessage(cadDAtosC51)
+                principal.acv.causaDenegada = StringTable.ResolveString(18849547)
+                principal.acv.status = 1 'Declinada
+                Return False
+            End If
+
+            Dim respuestaC51 As String = m.dn(principal.acv.respuestaC51)
+
+            ' The token is the 70 characters starting at the marker. If the marker is missing,
+            ' InStr returns 0 and Mid throws, so the sale ends in the Catch block with
+            ' causaDenegada set.
+            principal.acv.tokenES = Mid(respuestaC51, InStr(respuestaC51, StringTable.ResolveString(18812094)), 70)
+
+            If respuestaC51.Contains(StringTable.ResolveString(18811727)) Then
+                principal.acv.tokenEY = StringTable.ResolveString(18811727)
+            ElseIf respuestaC51.Contains(StringTable.ResolveString(18811740)) Then
+                ' The five characters after the 4-character tag hold the length. For "00020", the
+                ' token is 4 + 20 + 6 = 30 characters taken from the tag. A non-numeric length
+                ' throws and is handled by the Catch block.
+                Dim longitud As Integer = Mid(respuestaC51, InStr(respuestaC51, StringTable.ResolveString(18811740)) + 4, 5)
+                principal.acv.tokenEY = Mid(respuestaC51, InStr(respuestaC51, StringTable.ResolveString(18811740)), 4 + longitud + 6)
+            End If
+
+            If respuestaC51.Contains(StringTable.ResolveString(18811755)) Then
+                principal.acv.tokenEZ = StringTable.ResolveString(18811755)
+            ElseIf respuestaC51.Contains(StringTable.ResolveString(18811768)) Then
+                Dim longitud As Integer = Mid(respuestaC51, InStr(respuestaC51, StringTable.ResolveString(18811768)) + 4, 5)
+                principal.acv.tokenEZ = Mid(respuestaC51, InStr(respuestaC51, StringTable.ResolveString(18811768)), 4 + longitud + 6)
+            End If
+
+            m.dr()
+
+            If principal.acv.respuestaC51.Contains(StringTable.ResolveString(18811655)) And principal.acv.terminalAutoAtendida = StringTable.ResolveString(18811711) Then
+                ' Reads the two characters just before the marker.
+                Dim auxNivelCAT As String = Mid(principal.acv.respuestaC51, InStr(principal.acv.respuestaC51, StringTable.ResolveString(18811655)) - 2, 2)
+                If auxNivelCAT = StringTable.ResolveString(18814330) Then principal.acv.nivelCAT = 1
+            End If
+
+            If principal.acv.ModoLectura = StringTable.ResolveString(18834009) Or principal.acv.ModoLectura = StringTable.ResolveString(18811408) Then
+                ' A zero limit means swiped or fallback entry is not allowed at any amount. It is
+                ' not read as "no limit".
+                If principal.acv.importeMaxDeslizadas = 0 Then
+                    principal.acv.causaDenegada = StringTable.ResolveString(18849576)
+                    Return False
+                End If
+                If principal.acv.importe > principal.acv.importeMaxDeslizadas Then
+                    principal.acv.causaDenegada = StringTable.ResolveString(18849743)
+                    Return False
+                End If
+            End If
+
+            If principal.acv.ModoLectura = StringTable.ResolveString(18811433) Then
+                ' Keyed entry follows the same rule: a zero limit refuses it, and otherwise the
+                ' amount must not exceed the limit.
+                If principal.acv.importeMaxDigitadas = 0 Then
+                    principal.acv.causaDenegada = StringTable.ResolveString(18849576)
+                    Return False
+                End If
+                If principal.acv.importe > principal.acv.importeMaxDigitadas Then
+                    principal.acv.causaDenegada = StringTable.ResolveString(18849743)
+                    Return False
+                End If
+            End If
+
+            Return True
+        Catch ex As Exception
+            principal.acv.causaDenegada = StringTable.ResolveString(18817551)
+            principal.acv.exMSG = m.dp(ex.ToString)
+            m.aot(String.Empty, ex.ToString)
+            Return False
+        End Try
+    End Function
+
+    Public Shared Function BuildSaleMessage() As Boolean
+        Try
+            Dim empaquetador As New FieldPacker
+            Dim campos(129) As String
+
+            If m.dp() Then
+                ' descripcion was set in ValidateAmount, so whether the points prompt appears
+                ' depends on the plan chosen there. The session must also allow selling with
+                ' points.
+                If principal.acv.descripcion <= 2 And variablesGlobales.CurrentSession.vender_con_puntos Then
+                    If m.aos(StringTable.ResolveString(18819453), StringTable.ResolveString(18849673)) = DialogResult.Yes Then
+                        principal.acv.utilizaPuntos = True
+                    End If
+                End If
+
+                ProcessingCode = StringTable.ResolveString(18849719)
+            Else
+                ProcessingCode = StringTable.ResolveString(18811677)
+            End If
+
+            ' This must run before field 22 is filled. ReverseTransaction later reuses the same
+            ' PosEntryMode.
+            SetPosEntryMode()
+
+            ' Takes the two characters six positions past the marker, padded to three. For
+            ' example, "01" is sent as "001".
+            If principal.acv.respuestaC51.Contains(StringTable.ResolveString(18811664)) Then campos(23) = Mid(principal.acv.respuestaC51, InStr(principal.acv.respuestaC51, StringTable.ResolveString(18811664)) + 6, 2).PadLeft(3, "0"c)
+
+            If principal.acv.ModoLectura = StringTable.ResolveString(18811466) Then
+                If PinpadSerialLink.ExtractTokenE2(principal.acv.respuestaC51) Then campos(55) = m.dn(principal.acv.tokenE2)
+            End If
+
+            If m.dp() And principal.acv.utilizaPuntos = False Then
+                campos(58) = StringTable.ResolveString(18849344)
+            ElseIf principal.acv.utilizaPuntos Then
+                ' The redemption request repeats the amount in cents, as 12 digits, exactly like
+                ' field 4.
+                campos(58) = StringTable.ResolveString(18849395) & Convert.ToInt64(principal.acv.importe * 100).ToString.PadLeft(12, "0"c) & StringTable.ResolveString(18832425)
+            End If
+
+            campos(3) = ProcessingCode
+            ' The amount is sent in cents as 12 digits, with Convert.ToInt64 rounding to the
+            ' nearest whole cent. For example, 123.45 becomes "000000012345".
+            campos(4) = Convert.ToInt64(principal.acv.importe * 100).ToString.PadLeft(12, "0"c)
+            ' The sale time is moved back by diferenciaHoraria hours. With a value of 6, 14:00 is
+            ' sent as 08:00.
+            campos(7) = principal.acv.fecha.AddHours(-variablesGlobales.CurrentSession.diferenciaHoraria).ToString(StringTable.ResolveString(18811694))
+            ' This keeps only the last five digits of the trace number: 1234567 gives "34567" and
+            ' 42 gives "00042".
+            campos(11) = Right(principal.acv.id_systemTraceNumber.ToString.PadLeft(5, "0"c), 5) & StringTable.ResolveString(18811711)
+            campos(12) = principal.acv.fecha.ToString(StringTable.ResolveString(18811847))
+            campos(13) = principal.acv.fecha.ToString(StringTable.ResolveString(18811856)) 'fecha acreditable
+            campos(17) = principal.acv.fecha.ToString(StringTable.ResolveString(18811856))
+            campos(22) = PosEntryMode
+            campos(32) = StringTable.ResolveString(18814362)
+
+            campos(37) = principal.acv.id_transaccion.ToString.PadLeft(12, "0"c)
+            ' The terminal is padded to 8 digits, so 1234 becomes "00001234".
+            campos(41) = principal.acv.terminal.ToString.PadLeft(8, "0"c) & StringTable.ResolveString(18811876)
+            ' The affiliation is padded with spaces on the right to 19 characters before the fixed
+            ' suffix is added.
+            campos(48) = principal.acv.numAfiliacion.ToString.PadRight(19, " "c) & StringTable.ResolveString(18811895)
+
+            campos(49) = StringTable.ResolveString(18811782)
+            ' BuildRequestFrame reads nivelCAT and the tokens. It must therefore run after
+            ' ValidateAmount and ParseCardResponse have set them.
+            campos(63) = BuildRequestFrame()
+
+            principal.acv.ISOventa = m.dp(StringTable.ResolveString(18811816) & empaquetador.Pack(campos, StringTable.ResolveString(18811788)))
+
+            Return True
+        Catch ex As Exception
+            principal.acv.causaDenegada = StringTable.ResolveString(18849290)
+            principal.acv.exMSG = m.dp(ex.ToString)
+            m.aot(String.Empty, ex.ToString)
+            Return False
+        End Try
+    End Function
+
+    Public Shared Function SetPosEntryMode() As Boolean
+        If principal.acv.ModoLectura = StringTable.ResolveString(18811466) Then
+            If principal.acv.respuestaC51.Contains(StringTable.ResolveString(18811473)) Then
+                PosEntryMode = StringTable.ResolveString(18811488)
+            ElseIf (principal.acv.respuestaC51.Contains(StringTable.ResolveString(18811502))) Then
+                PosEntryMode = StringTable.ResolveString(18811513)
+            Else
+                ' If the marker is absent, InStr returns 0 and the two characters at positions 6
+                ' and 7 are used instead.
+                PosEntryMode = Mid(principal.acv.respuestaC51, InStr(principal.acv.respuestaC51, StringTable.ResolveString(18811399)) + 6, 2) & StringTable.ResolveString(18812020)
+            End If
+        ElseIf principal.acv.ModoLectura = StringTable.ResolveString(18811408) Then
+            PosEntryMode = StringTable.ResolveString(18811427)
+        ElseIf principal.acv.ModoLectura = StringTable.ResolveString(18811433) Then
+            PosEntryMode = StringTable.ResolveString(18811584)
+        Else
+            PosEntryMode = StringTable.ResolveString(18811598)
+        End If
+
+        Return True
+    End Function
+
+    Public Shared Function BuildRequestFrame() As String
+        Dim Cadenaseguridad As String
+        Dim segCount As String
+
+        ' Plan parameters are always concatenated in this order: diferimiento, parcializacion,
+        ' tipoPlan.
+        Dim CatParamentro As String = StringTable.ResolveString(18849314) & principal.acv.diferimiento & principal.acv.parcializacion & principal.acv.tipoPlan
+        Dim TipoEntrada As String = StringTable.ResolveString(18814404)
+
+        If principal.acv.terminalAutoAtendida = StringTable.ResolveString(18811711) Then TipoEntrada = StringTable.ResolveString(18811604)
+
+        Dim paramCargo As String = StringTable.ResolveString(18811613) & TipoEntrada
+        Dim lenCargo As String
+
+        If principal.acv.ModoLectura = StringTable.ResolveString(18811466) Then
+            If principal.acv.descripcion <= 2 Then
+                Cadenaseguridad = StringTable.ResolveString(18811634) & paramCargo & BuildTerminalTags() & principal.acv.tokenES & principal.acv.tokenEZ
+                lenCargo = StringTable.ResolveString(18817684)
+            Else
+                Cadenaseguridad = StringTable.ResolveString(18811634) & paramCargo & CatParamentro & BuildTerminalTags() & principal.acv.tokenES & principal.acv.tokenEZ
+                lenCargo = StringTable.ResolveString(18817692)
+            End If
+        Else
+            If principal.acv.descripcion <= 2 Then
+                Cadenaseguridad = StringTable.ResolveString(18811634) & paramCargo & BuildTerminalTags() & principal.acv.tokenES & principal.acv.tokenEY & principal.acv.tokenEZ
+                lenCargo = StringTable.ResolveString(18817692)
+            Else
+                Cadenaseguridad = StringTable.ResolveString(18811634) & paramCargo & CatParamentro & BuildTerminalTags() & principal.acv.tokenES & principal.acv.tokenEY & principal.acv.tokenEZ
+                lenCargo = StringTable.ResolveString(18811549)
+            End If
+        End If
+
+        ' The count is taken after the whole frame is assembled and before segCount is put in
+        ' front. A 300-character frame gives "00312".
+        segCount = StringTable.ResolveString(18817700) & lenCargo & (12 + Cadenaseguridad.Length).ToString.PadLeft(5, "0"c)
+        Cadenaseguridad = segCount & Cadenaseguridad
+
+        Return Cadenaseguridad
+    End Function
+
+    Public Shared Function BuildTerminalTags() As String
+        Dim ipm_power_pos_info As String
+        Dim ModoLectura As String = String.Empty
+
+        ' This local ModoLectura holds the single-character tag value. It is separate from
+        ' principal.acv.ModoLectura.
+        If principal.acv.ModoLectura = StringTable.ResolveString(18811466) Then
+            ModoLectura = StringTable.ResolveString(18811711)
+        Else
+            ModoLectura = StringTable.ResolveString(18812028)
+        End If
+
+        ' For that self-service value, longitudCargo and Afiliacion always change together.
+        Dim longitudCargo As String = StringTable.ResolveString(18811549)
+        Dim Afiliacion As String = StringTable.ResolveString(18812020)
+        If principal.acv.terminalAutoAtendida = StringTable.ResolveString(18811711) Then
+            Afiliacion = StringTable.ResolveString(18812028)
+            longitudCargo = StringTable.ResolveString(18811557)
+        End If
+
+        ipm_power_pos_info = StringTable.ResolveString(18811565) & principal.acv.terminalAutoAtendida & StringTable.ResolveString(18811202) & ModoLectura & principal.acv.nivelCAT & longitudCargo & Afiliacion
+
+        Return ipm_power_pos_info
+    End Function
+
+    Public Shared Function SendSale() As Boolean
+        Try
+            AppContext.apv().aqy().afz().Text = StringTable.ResolveString(18811212)
+            AppContext.apv().aqy().__nbadf3f80600e60880f8d2f0e().Text = StringTable.ResolveString(18812584)
+            m.dm(0.01)
+
+            principal.acv.respuestaISOventa = m.dm(StringTable.ResolveString(18811254) & principal.acv.ISOventa, StringTable.ResolveString(18817713))
+
+            If principal.acv.respuestaISOventa = StringTable.ResolveString(18811145) Then
+                AppContext.apv().aqy().afz().Text = StringTable.ResolveString(18849331)
+                AppContext.apv().aqy().__nbadf3f80600e60880f8d2f0e().Text = StringTable.ResolveString(18849512)
+                ' When the reversal succeeds, SendSale goes on to return True. ProcessSale then
+                ' handles the reversal reply, not a sale reply.
+                If Not ReverseTransaction(68) Then
+                    principal.acv.causaDenegada = StringTable.ResolveString(18849423)
+                    Return False
+                End If
+            End If
+
+            If principal.acv.respuestaISOventa = StringTable.ResolveString(18811184) Then
+                principal.acv.causaDenegada = StringTable.ResolveString(18811184)
+                Return False
+            End If
+
+            If principal.acv.respuestaISOventa = StringTable.ResolveString(18811163) Then
+                principal.acv.causaDenegada = StringTable.ResolveString(18811163)
+                Return False
+            End If
+
+            Return True
+
+        Catch ex As Exception
+            principal.acv.causaDenegada = StringTable.ResolveString(18817724)
+            principal.acv.exMSG = m.dp(ex.ToString)
+            m.aot(String.Empty, ex.ToString)
+            Return False
+        End Try
+    End Function
+
+    Public Shared Function ReverseTransaction(motivo As Integer) As Boolean 'Envia ISO - Reverso
+        Try
+            ' Setting the count before sending makes ProcessSaleResponse read respuestaISOreverso
+            ' instead of respuestaISOventa. It also stops ShowFinalStatus from starting another
+            ' reversal.
+            principal.acv.intentosReverso = 1
+            principal.acv.motivoReverso = CStr(motivo)
+
+            Dim empaquetador As New FieldPacker
+            Dim campos(129) As String
+            Dim fechaReverso As Date = principal.acv.fecha.AddSeconds(variablesGlobales.CurrentSession.timeoutMensajes)
+            If principal.acv.respuestaC51.Contains(StringTable.ResolveString(18811664)) Then campos(23) = Mid(principal.acv.respuestaC51, InStr(principal.acv.respuestaC51, StringTable.ResolveString(18811664)) + 6, 2).PadLeft(3, "0"c)
+
+            Dim codigo_autorizacion_venta As String
+
+            ' When the sale has no approval number, a fixed placeholder is sent in field 38.
+            If principal.acv.numAprobacion = String.Empty Then codigo_autorizacion_venta = StringTable.ResolveString(18849458) Else codigo_autorizacion_venta = principal.acv.numAprobacion
+
+            ' Field 55 is only added when called with the same reason ShowFinalStatus passes.
+            If motivo = StringTable.ResolveString(18813979) Then campos(55) = m.dn(m.aol())
+
+            Dim ModoLectura As String = StringTable.ResolveString(18814404)
+
+            If principal.acv.terminalAutoAtendida = StringTable.ResolveString(18811711) Then ModoLectura = StringTable.ResolveString(18811604)
+
+            Dim paramCargo As String = StringTable.ResolveString(18811613) & ModoLectura
+            Dim Cadenaseguridad As String
+            Dim bit_map_power As String
+
+            If (principal.acv.parcializacion = StringTable.ResolveString(18814644)) Or (Not motivo = StringTable.ResolveString(18849471)) Then 'Pago de contado y sin meses sin intereses
+                If principal.acv.ModoLectura = StringTable.ResolveString(18811466) Then
+                    Cadenaseguridad = StringTable.ResolveString(18811634) & paramCargo & BuildTerminalTags() & principal.acv.tokenES & principal.acv.tokenEZ
+                    bit_map_power = 6
+                Else
+                    Cadenaseguridad = StringTable.ResolveString(18811634) & paramCargo & BuildTerminalTags() & principal.acv.tokenES & principal.acv.tokenEY & principal.acv.tokenEZ
+                    bit_map_power = 7
+                End If
+            Else  'Pago con meses sin intereses
+                Dim CatParamentro As String = StringTable.ResolveString(18849314) & principal.acv.diferimiento & principal.acv.parcializacion & principal.acv.tipoPlan
+                If principal.acv.ModoLectura = StringTable.ResolveString(18811466) Then
+                    Cadenaseguridad = StringTable.ResolveString(18811634) & paramCargo & CatParamentro & BuildTerminalTags() & principal.acv.tokenES & principal.acv.tokenEZ
+                    bit_map_power = 7
+                Else
+                    Cadenaseguridad = StringTable.ResolveString(18811634) & paramCargo & CatParamentro & BuildTerminalTags() & principal.acv.tokenES & principal.acv.tokenEY & principal.acv.tokenEZ
+                    bit_map_power = 8
+                End If
+            End If
+
+            ' bit_map_power is 6 in the base case. It goes up by one for each optional part added
+            ' to the frame, CatParamentro or tokenEY. For example, 7 with a frame of 300
+            ' characters gives "00007" followed by "00312".
+            Dim segCount As String = StringTable.ResolveString(18849092) & bit_map_power.ToString.PadLeft(5, "0"c) & (12 + Cadenaseguridad.Length).ToString.PadLeft(5, "0"c)
+            Cadenaseguridad = segCount & Cadenaseguridad
+
+            campos(3) = ProcessingCode
+            campos(4) = Convert.ToInt64(principal.acv.importe * 100).ToString.PadLeft(12, "0"c)
+            campos(7) = fechaReverso.AddHours(-variablesGlobales.CurrentSession.diferenciaHoraria).ToString(StringTable.ResolveString(18811694))
+            campos(11) = Right(principal.acv.id_systemTraceNumber.ToString.PadLeft(5, "0"c), 5) & (principal.acv.intentosReverso + 1).ToString
+            campos(12) = fechaReverso.ToString(StringTable.ResolveString(18811847))
+            campos(13) = fechaReverso.ToString(StringTable.ResolveString(18811856)) 'fecha acreditable
+            campos(15) = fechaReverso.ToString(StringTable.ResolveString(18811856))
+            campos(17) = fechaReverso.ToString(StringTable.ResolveString(18811856))
+            campos(22) = PosEntryMode
+            campos(32) = StringTable.ResolveString(18814362)
+            campos(37) = principal.acv.id_transaccion.ToString.PadLeft(12, "0"c)
+            campos(38) = codigo_autorizacion_venta
+            campos(39) = CStr(motivo)
+            campos(41) = variablesGlobales.CurrentSession.id_terminal.ToString.PadLeft(8, "0"c) & StringTable.ResolveString(18811876)
+            campos(48) = principal.acv.numAfiliacion.ToString.PadRight(19, " "c) & StringTable.ResolveString(18811895)
+            campos(49) = StringTable.ResolveString(18811782)
+            campos(63) = Cadenaseguridad
+
+            ' Field 90 is built from the sale's fecha, not fechaReverso, so every retry refers
+            ' back to the same original sale.
+            campos(90) = StringTable.ResolveString(18811788) & principal.acv.id_transaccion.ToString.PadLeft(12, "0"c) & principal.acv.fecha.ToString(StringTable.ResolveString(18811856)) & principal.acv.fecha.ToString(StringTable.ResolveString(18811847)) & StringTable.ResolveString(18814644) & principal.acv.fecha.ToString(StringTable.ResolveString(18811856)) & StringTable.ResolveString(18811803)
+
+            principal.acv.ISOreverso = m.dp(StringTable.ResolveString(18811816) & empaquetador.Pack(campos, StringTable.ResolveString(18811839)))
+            principal.acv.respuestaISOreverso = m.dm(StringTable.ResolveString(18811254) & principal.acv.ISOreverso, StringTable.ResolveString(18811138))
+
+            If principal.acv.respuestaISOreverso = StringTable.ResolveString(18811145) Then
+                AppContext.apv().aqy().afz().Text = StringTable.ResolveString(18849331)
+                ' The loop stops once a reply differs from the first one that triggered the
+                ' retries, or once intentosReverso reaches 7. It starts at 1 and SendReversal adds
+                ' 1 before each send, so there are at most six retries and seven reversal messages
+                ' in all.
+                While (principal.acv.respuestaISOreverso = StringTable.ResolveString(18811145) And principal.acv.intentosReverso < 7)
+                    AppContext.apv().aqy().__nbadf3f80600e60880f8d2f0e().Text = StringTable.ResolveString(18849101) & (principal.acv.intentosReverso + 1)
+                    SendReversal(campos)
+                End While
+
+                If principal.acv.respuestaISOreverso = StringTable.ResolveString(18811145) Then Return False
+            End If
+
+            Return True
+        Catch ex As Exception
+            m.aot(String.Empty, ex.ToString)
+            Return False
+        End Try
+    End Function
+
+
+    Public Shared Function SendReversal(ByVal fileLines() As String) As Boolean
+
+        Try
+            principal.acv.intentosReverso = principal.acv.intentosReverso + 1
+
+            Dim empaquetador As New FieldPacker
+            Dim campos(129) As String
+
+            ' Each retry moves the message time further from the sale. For example, with
+            ' timeoutMensajes 30, timeoutReversos 10 and intentosReverso 3, the time is fecha plus
+            ' 60 seconds.
+            Dim fechaReverso As Date = principal.acv.fecha.AddSeconds(variablesGlobales.CurrentSession.timeoutMensajes + variablesGlobales.CurrentSession.timeoutReversos * principal.acv.intentosReverso)
+
+            ' Every field except the time and trace fields is copied from the first reversal's
+            ' array, so both messages describe the same sale and reason.
+            campos(3) = fileLines(3)
+            campos(4) = fileLines(4)
+            campos(7) = fechaReverso.AddHours(-variablesGlobales.CurrentSession.diferenciaHoraria).ToString(StringTable.ResolveString(18811694))
+            ' SendReversal has already incremented intentosReverso, so the first retry ends its
+            ' trace field in 3 and the sixth in 8. The suffix therefore always stays one digit.
+            campos(11) = Right(principal.acv.id_systemTraceNumber.ToString.PadLeft(5, "0"c), 5) & (principal.acv.intentosReverso + 1).ToString
+            campos(12) = fechaReverso.ToString(StringTable.ResolveString(18811847))
+            campos(13) = fechaReverso.ToString(StringTable.ResolveString(18811856))
+            campos(15) = fechaReverso.ToString(StringTable.ResolveString(18811856))
+            campos(17) = fechaReverso.ToString(StringTable.ResolveString(18811856))
+            campos(22) = fileLines(22)
+            campos(23) = fileLines(23)
+            campos(32) = fileLines(32)
+            campos(37) = fileLines(37)
+            campos(38) = fileLines(38)
+            campos(39) = fileLines(39)
+            campos(41) = fileLines(41)
+            campos(48) = fileLines(48)
+            campos(49) = fileLines(49)
+            campos(55) = fileLines(55)
+            campos(63) = fileLines(63)
+            campos(90) = fileLines(90)
+
+            principal.acv.ISOreverso = m.dp(StringTable.ResolveString(18811816) & empaquetador.Pack(campos, StringTable.ResolveString(18849138)))
+            principal.acv.respuestaISOreverso = m.dm(StringTable.ResolveString(18811254) & principal.acv.ISOreverso, StringTable.ResolveString(18811138))
+
+            Return True
+        Catch ex As Exception
+            m.aot(String.Empty, ex.ToString)
+            Return False
+        End Try
+    End Function
+
+    '--------------------------------------------------------------------------------------------------------------
+    'Descripcion: Extrae el token de la cadena de datos
+    'Parametros: cadena de datos, tipo de token a extraer
+    '--------------------------------------------------------------------------------------------------------------
+    Public Shared Function ExtractField(ByVal token As String, ByVal tipoToken As String) As String
+        Dim longitudToken As Integer
+        Select Case tipoToken
+            Case StringTable.ResolveString(18849145)
+                longitudToken = 5
+            Case StringTable.ResolveString(18849030)
+                longitudToken = 32
+            Case StringTable.ResolveString(18849037)
+                longitudToken = 8
+            Case StringTable.ResolveString(18849048)
+                longitudToken = 8
+            Case StringTable.ResolveString(18849063)
+                longitudToken = 2
+            Case StringTable.ResolveString(18849074)
+                longitudToken = 4
+        End Select
+        Dim tokenFinal As String = Mid(token, InStr(token, tipoToken & longitudToken.ToString.PadLeft(2, "0"c)), tipoToken.Length + 2 + longitudToken * 2)
+        Return tokenFinal
+    End Function
+
+    Public Shared Function ProcessSaleResponse() As Boolean ' Termina la Transaccion
+        Try
+            AppContext.apv().aqy().afz().Text = StringTable.ResolveString(18811335)
+            AppContext.apv().aqy().__nbadf3f80600e60880f8d2f0e().Text = StringTable.ResolveString(18812584)
+
+            Dim respuestaISO As String
+            ' After any reversal attempt, the result comes from the reversal reply, even when
+            ' SendSale itself returned True.
+            If principal.acv.intentosReverso >= 1 Then
+                respuestaISO = principal.acv.respuestaISOreverso
+            Else
+                respuestaISO = principal.acv.respuestaISOventa
+            End If
+
+            respuestaISO = m.dn(respuestaISO)
+
+            ' Parsing starts 12 characters after the marker. If the marker is missing, the first
+            ' 11 characters are simply dropped.
+            respuestaISO = Mid(respuestaISO, InStr(respuestaISO, StringTable.ResolveString(18811371)) + 12)
+
+            Dim unpacker As New FieldPacker
+            Dim unpackedFields() As String = unpacker.Unpack(respuestaISO)
+
+            Dim rh_response_code As String = unpackedFields(129)
+
+            If Not IsNothing(unpackedFields(38)) Then
+                principal.acv.numAprobacion = unpackedFields(38)
+            End If
+
+            ' The three key-flag codes only set banderaLLaves. They leave status and causaDenegada
+            ' as they were.
+            Select Case unpackedFields(39)
+                Case StringTable.ResolveString(18813264)
+                    principal.acv.banderaLLaves = 3
+                Case StringTable.ResolveString(18813229)
+                    principal.acv.banderaLLaves = 4
+                Case StringTable.ResolveString(18813613)
+                    principal.acv.banderaLLaves = 5
+                Case Else
+                    If unpackedFields(39) = StringTable.ResolveString(18814644) Then 'Aprobado
+                        If rh_response_code = StringTable.ResolveString(18817713) Then
+                            principal.acv.status = 2
+                        ElseIf rh_response_code = StringTable.ResolveString(18811138) Then
+                            principal.acv.status = 1
+                            principal.acv.causaDenegada = StringTable.ResolveString(18849081)
+                        End If
+
+                        If principal.acv.ModoLectura = StringTable.ResolveString(18811466) Then
+                            If Not IsNothing(unpackedFields(55)) AndAlso (unpackedFields(55).StartsWith(StringTable.ResolveString(18817365)) Or unpackedFields(55).ToString.StartsWith(StringTable.ResolveString(18817380))) Then
+                                principal.acv.conSciptEMV = True
+                                Dim codigoAutorizacion As String = ComputeAuthCode(unpackedFields(55).ToString)
+                            End If
+                        End If
+                    Else
+                        principal.acv.status = 1 'Declinada
+                        principal.acv.causaDenegada = Sentinel.bg(unpackedFields(39))
+                    End If
+
+                    ' The 12 characters from the marker carry the key flag at position 11 and the
+                    ' BIN flag at position 12. A non-digit there makes CInt throw, which is caught
+                    ' below.
+                    If unpackedFields(63).Contains(StringTable.ResolveString(18811294)) Then
+                        Dim codigosDeError As String = Mid(unpackedFields(63).ToString, InStr(unpackedFields(63).ToString, StringTable.ResolveString(18811294)), 12)
+
+                        principal.acv.banderaLLaves = CInt(Mid(codigosDeError, 11, 1))
+                        principal.acv.banderaBines = CInt(Mid(codigosDeError, 12, 1))
+
+                        If principal.acv.banderaBines = 1 And unpackedFields(63).Contains(StringTable.ResolveString(18811301)) Then
+                            ' When the BIN flag is 1, tokenET is the 376 characters that start at
+                            ' its marker.
+                            principal.acv.tokenET = Mid(unpackedFields(63).ToString, InStr(unpackedFields(63).ToString, StringTable.ResolveString(18811301)), 376)
+                        End If
+                    End If
+            End Select
+
+            Dim masktarjeta As String = StringTable.ResolveString(18811312)
+            If (Not m.dp(unpackedFields(55)) = String.Empty) Then
+                masktarjeta = m.dp(unpackedFields(55))
+                ' The tag's length byte is two hex characters after the marker. The tag is kept as
+                ' 4 characters plus two per byte, so "0A" (10 bytes) keeps 24 characters.
+                Dim longitud As Integer = PinpadSerialLink.HexToDecimalString(Mid(masktarjeta, InStr(masktarjeta, StringTable.ResolveString(18811327)) + 2, 2))
+                masktarjeta = Mid(masktarjeta, InStr(masktarjeta, StringTable.ResolveString(18811327)), 4 + longitud * 2)
+            End If
+
+            ' After a reversal, the register receives one of two fixed codes chosen by
+            ' motivoReverso. The processor's code is not used.
+            If principal.acv.intentosReverso >= 1 Then
+                Select Case principal.acv.motivoReverso
+                    Case StringTable.ResolveString(18849471)
+                        SetEcrResult(StringTable.ResolveString(18814330), unpackedFields(39), masktarjeta)
+                    Case Else
+                        SetEcrResult(StringTable.ResolveString(18814289), unpackedFields(39), masktarjeta)
+                End Select
+            Else
+                SetEcrResult(unpackedFields(39), unpackedFields(39), masktarjeta)
+            End If
+
+            If Not IsNothing(unpackedFields(58)) And m.dp() Then
+                Dim CadenaPinPadIAVE As Object = unpackedFields(58).ToString
+
+                ' The offsets reach character 135, so shorter strings are skipped and keep their
+                ' earlier values. Amounts are cents: "000000012345" becomes 123.45.
+                If CadenaPinPadIAVE.Length >= 139 Then
+                    principal.acv.PuntosAnterior = CadenaPinPadIAVE.Substring(36, 10)
+                    principal.acv.PesosAnterior = Convert.ToInt64(CadenaPinPadIAVE.Substring(46, 12)) / 100
+                    principal.acv.PuntosRedimidos = CadenaPinPadIAVE.Substring(12, 10)
+                    principal.acv.PuntosDisponibles = CadenaPinPadIAVE.Substring(125, 10)
+                    principal.acv.PesosRedimidos = Convert.ToInt64(CadenaPinPadIAVE.Substring(0, 12)) / 100
+                    principal.acv.PesosDisponibles = Convert.ToInt64(CadenaPinPadIAVE.Substring(24, 12)) / 100
+                End If
+            Else
+                ' With no points data, all six balances are zeroed so no values from an earlier
+                ' sale are shown.
+                principal.acv.PuntosAnterior = 0
+                principal.acv.PesosAnterior = 0
+                principal.acv.PuntosDisponibles = 0
+                principal.acv.PesosDisponibles = 0
+                principal.acv.PuntosRedimidos = 0
+                principal.acv.PesosRedimidos = 0
+            End If
+
+            Return True
+
+        Catch ex As Exception
+            principal.acv.causaDenegada = StringTable.ResolveString(18849248)
+            principal.acv.exMSG = m.dp(ex.ToString)
+            m.aot(String.Empty, ex.ToString)
+            Return False
+        End Try
+    End Function
+
+    Public Shared Function ComputeAuthCode(ByVal datos As String) As Object
+        Dim mensajeConsulta As String
+        Dim respuestaConsulta As String
+        Dim secuencia As String = "0"
+        Dim tipoTarjeta As String = StringTable.ResolveString(18817307)
+        Dim aprobacion As String, codigoPromoc As String
+        Dim montoTotalCompras As String
+
+        ' The data is split into characters 1 to 8, characters 9 to 16, and the remainder.
+        Dim autorizacion As String = Mid(datos.ToString, 1, 8)
+        secuencia = Mid(datos.ToString, 9, 8)
+        montoTotalCompras = Mid(datos.ToString, 17)
+
+        autorizacion = m.dm(autorizacion)
+        autorizacion = m.dp(autorizacion)
+
+        secuencia = m.dm(secuencia).ToString.PadLeft(3, "0"c)
+        montoTotalCompras = m.dn(montoTotalCompras)
+
+        If secuencia <> 0 Then
+            Dim consultaAprobada As Boolean
+            ' Only sequence values up to 249 are queried, and anything higher counts as not
+            ' approved. For example, a sequence of 7 is padded to "007".
+            If Convert.ToInt64(secuencia) <= 249 Then
+                Dim paramConsulta As String = StringTable.ResolveString(18817318) & autorizacion & StringTable.ResolveString(18817331) & tipoTarjeta & m.dp(secuencia) & m.dp(montoTotalCompras) & StringTable.ResolveString(18814233)
+                consultaAprobada = BuildEcrReply(paramConsulta)
+            Else
+                consultaAprobada = False
+            End If
+            If consultaAprobada Then
+                mensajeConsulta = StringTable.ResolveString(18817336) & autorizacion & StringTable.ResolveString(18814233)
+                ' The checksum covers the message before the leading value is added. In
+                ' SetEcrResult, by contrast, it covers the whole string including its prefix.
+                mensajeConsulta = StringTable.ResolveString(18814330) & mensajeConsulta & PinpadSerialLink.ComputeXorChecksum(mensajeConsulta)
+
+                respuestaConsulta = PinpadSerialLink.ExchangeMessage(mensajeConsulta)
+                If Not IsNothing(respuestaConsulta) Then
+                    If respuestaConsulta.ToString.StartsWith(StringTable.ResolveString(18817477)) Or respuestaConsulta.ToString.StartsWith(StringTable.ResolveString(18817498)) Then
+                        If respuestaConsulta.ToString.StartsWith(StringTable.ResolveString(18817477)) Then
+                            ' Removing two characters here lets both reply forms use the same
+                            ' offsets of 9, 13 and 17.
+                            respuestaConsulta = Mid(respuestaConsulta, 3).ToString
+                        End If
+                        aprobacion = Mid(respuestaConsulta, 9, 4)
+                        tipoTarjeta = Mid(respuestaConsulta, 13, 4)
+                        codigoPromoc = Mid(respuestaConsulta, 17, 20)
+                    End If
+                End If
+            End If
+        End If
+
+        If aprobacion = StringTable.ResolveString(18812098) Then
+            Return codigoPromoc
+        End If
+
+        Return False
+    End Function
+
+    Public Shared Function BuildEcrReply(ByVal mensaje As Object) As String
+        mensaje = StringTable.ResolveString(18814330) & mensaje & PinpadSerialLink.ComputeXorChecksum(mensaje)
+
+        Dim Approvedmsg As String = PinpadSerialLink.ExchangeMessage(mensaje)
+
+        ' There is no Try block here, so a Nothing reply throws on ToString and is handled by the
+        ' caller's Catch.
+        If Approvedmsg.ToString.StartsWith(StringTable.ResolveString(18817509)) Or Approvedmsg.ToString.StartsWith(StringTable.ResolveString(18817534)) Then
+            Return True
+        End If
+        Return False
+
+    End Function
+
+    ''' <summary>
+    ''' The first argument picks the reply. In ProcessSale's flow, the second argument is field 39
+    ''' and the third is the card mask from field 55.
+    ''' </summary>
+    Public Shared Function SetEcrResult(ByVal unpackedFields As Object, ByVal secuencia As Object, ByVal codigoPromoc As Object) As Boolean
+        Try
+            Dim codigo As Object = unpackedFields
+
+            If codigo = StringTable.ResolveString(18814644) Then 'Aprobada
+                Dim acv As String = StringTable.ResolveString(18810948) & m.dp(principal.acv.numAprobacion.ToString.PadLeft(6, "0"c))
+                Dim addv As String = StringTable.ResolveString(18810963) & m.dp(secuencia.ToString.PadLeft(2, "0"c))
+                Dim det As String = StringTable.ResolveString(18810974) & principal.acv.fecha.ToString(StringTable.ResolveString(18810981))
+                Dim bileu As String = StringTable.ResolveString(18810974) & principal.acv.fecha.ToString(StringTable.ResolveString(18811847))
+                Dim longitud As String = StringTable.ResolveString(18810998) & acv & addv & codigoPromoc & det & bileu & StringTable.ResolveString(18810883)
+                ' The length is counted in hex pairs and written as four hex digits. For example,
+                ' 60 characters gives 30, sent as "001E".
+                Dim bileE1 As String = Hex(longitud.Length / 2).ToString.PadLeft(4, "0"c)
+                principal.acv.C54FinalECR = StringTable.ResolveString(18810916) & bileE1 & longitud & StringTable.ResolveString(18814233)
+
+                principal.acv.C54FinalECR = principal.acv.C54FinalECR & PinpadSerialLink.ComputeXorChecksum(principal.acv.C54FinalECR)
+            ElseIf codigo = StringTable.ResolveString(18814289) Then
+                principal.acv.C54FinalECR = StringTable.ResolveString(18810929)
+            ElseIf codigo = StringTable.ResolveString(18814330) Then
+                principal.acv.C54FinalECR = StringTable.ResolveString(18811026)
+            ElseIf codigo = StringTable.ResolveString(18814233) Then
+                principal.acv.C54FinalECR = StringTable.ResolveString(18812160)
+            Else
+                Dim abcd As String = StringTable.ResolveString(18817421)
+                Dim addv As String = StringTable.ResolveString(18810963) & m.dp(secuencia.ToString.PadLeft(2, "0"c))
+                Dim det As String = StringTable.ResolveString(18810974) & principal.acv.fecha.ToString(StringTable.ResolveString(18810981))
+                Dim bileu As String = StringTable.ResolveString(18810974) & principal.acv.fecha.ToString(StringTable.ResolveString(18811847))
+                Dim longitud As String = StringTable.ResolveString(18817432) & abcd & addv & codigoPromoc & det & bileu & StringTable.ResolveString(18810883)
+                Dim bileE1 As String = Hex(longitud.Length / 2).ToString.PadLeft(4, "0"c)
+                principal.acv.C54FinalECR = StringTable.ResolveString(18810916) & bileE1 & longitud & StringTable.ResolveString(18814233)
+
+                principal.acv.C54FinalECR = principal.acv.C54FinalECR & PinpadSerialLink.ComputeXorChecksum(principal.acv.C54FinalECR)
+            End If
+            Return True
+        Catch ex As Exception
+            principal.acv.causaDenegada = StringTable.ResolveString(18817445)
+            principal.acv.exMSG = m.dp(ex.ToString)
+            m.aot(String.Empty, ex.ToString)
+            Return False
+        End Try
+    End Function
+
+    Public Shared Sub ShowFinalStatus()
+        Try
+            ' An empty final reply means nothing is sent to the PIN pad and no late reversal is
+            ' checked.
+            If principal.acv.C54FinalECR = String.Empty Then Exit Sub
+            AppContext.apv().aqy().afz().Text = StringTable.ResolveString(18822947)
+            AppContext.apv().aqy().__nbadf3f80600e60880f8d2f0e().Text = m.dm(CInt(principal.acv.status))
+            AppContext.apv().aqy().afz().Left = (AppContext.apv().aqy().ClientSize.Width / 2) - (AppContext.apv().aqy().afz().Width / 2)
+
+            If variablesGlobales.CurrentSession.cat = False Then
+                AppContext.apv().aqy().__n43c15e00495fdc7dff35f315().Image = ImageResources.ii()
+                AppContext.apv().aqy().__n43c15e00495fdc7dff35f315().TabStop = False
+                AppContext.apv().aqy().afy().TabStop = True
+                AppContext.apv().aqy().__n43c15e00495fdc7dff35f315().Size = New Drawing.Size(164, 119)
+                AppContext.apv().aqy().__n43c15e00495fdc7dff35f315().Location = New System.Drawing.Point(156, 152)
+                AppContext.apv().aqy().__n43c15e00495fdc7dff35f315().Visible = True
+            End If
+
+            m.dm(0.02)
+
+            principal.acv.C54FinalPinPad = PinpadSerialLink.ExchangeMessage(principal.acv.C54FinalECR)
+
+            ' A late reversal happens only for an approved sale that has not been reversed yet,
+            ' and only when the session allows it. The status is set to declined before the
+            ' reversal is sent. A Nothing PIN pad reply throws on Contains and is caught below.
+            If variablesGlobales.CurrentSession.genera_reverso40 And
+                principal.acv.C54FinalPinPad.Contains(StringTable.ResolveString(18849156)) And
+                principal.acv.intentosReverso = 0 And
+                principal.acv.status = 2 Then
+
+                principal.acv.status = 1
+                principal.acv.causaDenegada = StringTable.ResolveString(18849175)
+                ReverseTransaction(StringTable.ResolveString(18813979))
+            End If
+        Catch ex As Exception
+            m.aot(String.Empty, ex.ToString)
+        End Try
+    End Sub
+
+    Public Shared Sub RunTransactionLoop()
+        Dim contador As Integer = 0
+        ' An approved sale must not carry a decline cause left over from an earlier step.
+        If principal.acv.status = 2 Then
+            principal.acv.causaDenegada = String.Empty
+        End If
+
+        Dim respuestaISO As String = String.Empty
+
+        If Not (principal.acv.titularTarjeta = String.Empty) Or Not IsNothing(principal.acv.titularTarjeta) Then
+            principal.acv.titularTarjeta = m.dn(StringTable.ResolveString(18812076), principal.acv.titularTarjeta)
+        End If
+        principal.acv.transaccion_cerrada = False
+
+
+        While Not principal.acv.transaccion_cerrada
+            Try
+                principal.acv.cadenaEncriptada = (m.dq(principal.acv.terminal & variablesGlobales.TerminalId).ToString.ToLower)
+
+                respuestaISO = m.dm(principal.acv)
+                Dim respuestaISOEncriptada As String = m.dp(respuestaISO)
+                Dim respuestaEncriptada As String = m.dm(StringTable.ResolveString(18823110) & respuestaISOEncriptada, 10, StringTable.ResolveString(18823130))
+                respuestaISO = m.dn(respuestaEncriptada)
+                If respuestaISO.StartsWith(StringTable.ResolveString(18823152)) Then
+                    principal.acv.transaccion_cerrada = True
+                    m.dm()
+
+                    Exit While
+                Else
+                    principal.acv.transaccion_cerrada = False
+                    ' contador counts every reply that did not close the transaction, whatever its
+                    ' value. The two exit branches below therefore depend on the position of the
+                    ' reply as well as its value.
+                    contador = contador + 1
+                    If respuestaISO = StringTable.ResolveString(18823161) Then
+                        m.aot(StringTable.ResolveString(18823095), respuestaISO)
+                        AppContext.apv().aqy().afz().Text = StringTable.ResolveString(18822669)
+                        AppContext.apv().aqy().__nbadf3f80600e60880f8d2f0e().Text = StringTable.ResolveString(18812584)
+
+                        ' This reply ends the loop only if it is the fifth reply that did not
+                        ' close the transaction.
+                        If contador = 5 Then
+                            m.dm(StringTable.ResolveString(18849193) & principal.acv.id_transaccion, StringTable.ResolveString(18822864), StringTable.ResolveString(18822884), StringTable.ResolveString(18822786), StringTable.ResolveString(18811711))
+                            m.aot(StringTable.ResolveString(18848848), String.Empty)
+                            principal.acv.status = 1
+                            principal.acv.causaDenegada = StringTable.ResolveString(18848848)
+                            principal.acv.AID = String.Empty
+                            principal.acv.ARQC = String.Empty
+                            Exit While
+                        End If
+                    ElseIf respuestaISO = StringTable.ResolveString(18821772) And contador = 2 Then
+                        m.dm(StringTable.ResolveString(18849193) & principal.acv.id_transaccion, StringTable.ResolveString(18822864), StringTable.ResolveString(18822884), StringTable.ResolveString(18822786), StringTable.ResolveString(18811711))
+                        m.aot(StringTable.ResolveString(18848875), String.Empty)
+                        principal.acv.status = 1
+                        principal.acv.causaDenegada = StringTable.ResolveString(18848961)
+                        principal.acv.AID = String.Empty
+                        principal.acv.ARQC = String.Empty
+                        Exit While
+                    Else
+                        m.aot(Mid(respuestaISO, 4) & StringTable.ResolveString(18822402), respuestaISO)
+                        AppContext.apv().aqy().afz().Text = Mid(respuestaISO, 4)
+                        AppContext.apv().aqy().__nbadf3f80600e60880f8d2f0e().Text = StringTable.ResolveString(18812584)
+
+                    End If
+                End If
+                m.dm(3.0)
+            Catch ex As Exception
+                ' An exception is logged and the loop tries again without increasing contador.
+                m.aot(String.Empty, respuestaISO & StringTable.ResolveString(18848990) & ex.ToString)
+            End Try
+        End While
+    End Sub
+
+End Class

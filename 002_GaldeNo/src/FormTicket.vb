@@ -1,0 +1,333 @@
+Imports System.IO
+Imports System.Xml.Serialization
+Public Class FormTicket
+    ''' <summary>
+    ''' Evento de tecla que cierra
+    ''' la pantalla con Escape
+    ''' </summary>
+    Private Sub FormTicket_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+        If e.KeyCode = Keys.Escape Then
+            variablesGlobales.LastDialogResult = DialogResult.No
+            Me.Close()
+        End If
+    End Sub
+    ''' <summary>
+    ''' Evento de carga
+    ''' que instancia los objetos y 
+    ''' configuraciones de los mismos 
+    ''' </summary>
+    Private Sub FormTicket_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Try
+
+            Me.TypeComboBox.Text = String.Empty
+            Me.FileTextBox.Text = String.Empty
+            Me.UploadButton.Visible = False
+            Me.FolioLabel.Text = "Xing: " & principal.Session.id_transaccion
+
+            'Deseleccionar Items
+            If Me.TypeComboBox.SelectedIndex > -1 Then Me.TypeComboBox.SelectedIndex = -1
+        Catch ex As Exception
+            Delay.mostrar_error(String.Empty, ex.ToString)
+            Exit Sub
+        End Try
+
+    End Sub
+    ''' <summary>
+    ''' método enviar
+    ''' </summary>
+    Private Sub B_verificar_imprimir_NO_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NoButton.Click
+        Try
+            'Construir cadena para enviar
+
+            Dim xmlSerialized = Delay.serializar(principal.Session)
+            Dim cadenaEncriptada = Delay.cadenaEnBase64ToUrl(xmlSerialized)
+
+            Dim xmlRecibido = Delay.enviar("edc=" + cadenaEncriptada, 10, "http://Application.CrearOrden.acep")
+
+            Dim xmlIso = Delay.xmlADecodificar(xmlRecibido)
+
+            If xmlIso.StartsWith(StringCatalog.ResolveString(18821766)) Then
+                If xmlIso = StringCatalog.ResolveString(18821772) Then
+                    Delay.mostrar_error(Mid(xmlIso, 4) + StringCatalog.ResolveString(18821791), xmlIso)
+                Else
+                    Delay.mostrar_error(Mid(xmlIso, 4), xmlIso)
+                End If
+
+                variablesGlobales.LastDialogResult = DialogResult.No
+                My.Forms.FormMenuPrincipal.Show()
+                Me.Close()
+                Exit Sub
+            End If
+
+            Delay.mostrar_error(Mid(xmlIso, 4), String.Empty)
+            variablesGlobales.LastDialogResult = DialogResult.No
+            Me.Close()
+
+        Catch ex As Exception
+            Delay.mostrar_error(String.Empty, ex.ToString)
+            Exit Sub
+        End Try
+    End Sub
+    ''' <summary>
+    ''' método imprimir
+    ''' </summary>
+    Private Sub B_verificar_imprimir_si_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintYesButton.Click
+
+        Try
+
+            'limpiamos variables globales
+            variablesGlobales.LastResponse = String.Empty
+            variablesGlobales.LastRequest = String.Empty
+            variablesGlobales.AuthCode = String.Empty
+
+            'desactivamos los objetos usados en
+            'esta pantalla
+            Me.Visible = False
+
+            Dim concepto = principal.Session.concepto
+            Dim referencia = "IPHD EMV ORDEN FOLIO " + principal.Session.id_transaccion.ToString() + " MANUAL " + principal.Session.referencia
+
+            variablesGlobales.LastResponse = principal.Session.numTarjeta
+            Dim nombre = principal.Session.nombre
+            Dim correo = principal.Session.correo
+            Dim idTrans = principal.Session.id_transaccion
+
+            variablesGlobales.AuthCode = principal.Session.numAfiliacion
+            variablesGlobales.LastRequest = principal.Session.nombreAfiliacion
+
+            'actualizamos la transaccion
+            Delay.resetear_transaccion()
+
+            'cargar datos
+            'Precio a operar
+            principal.Session.importe = 0.01D
+            principal.Session.tipoPlan = "3"
+
+            'actualizamos todos los datos
+            principal.Session.referencia = referencia
+            principal.Session.concepto = concepto
+            principal.Session.nombre = nombre
+            principal.Session.correo = correo
+
+            ' invocamos a las operaciones
+            My.Forms.FormOperaciones.iniciarOperaciones()
+
+            'verificamos los estatus de la trasaccioN
+            If (principal.Session.status = 1) Then
+                Delay.mostrar_error(principal.Session.causaDenegada + StringCatalog.ResolveString(18820418), String.Empty)
+                variablesGlobales.LastDialogResult = DialogResult.No
+                Me.Close()
+                Exit Sub
+            End If
+
+            Me.Visible = True
+
+            'AL TERMINAR las operaciones si se proceso 
+
+            'actualizamos la transaccion inicial
+            Delay.resetear_transaccion()
+            principal.Session.id_transaccion = idTrans
+            principal.Session.cadenaEncriptada = Delay.calcularMD5(principal.Session.terminal & principal.Session.id_transaccion & variablesGlobales.TerminalId).ToString.ToLower()
+
+            'Construir cadena para enviar
+            Dim xmlSerialized = Delay.serializar(principal.Session)
+            Dim cadenaEncriptada = Delay.cadenaEnBase64ToUrl(xmlSerialized)
+
+            Dim xmlRecibido = Delay.enviar("edc=" + cadenaEncriptada, 10, "http://Application.CrearOrden.acep")
+
+            'Procesamos el resultado de la transaccion
+            Dim xmlIso = Delay.xmlADecodificar(xmlRecibido)
+
+            If xmlIso.StartsWith(StringCatalog.ResolveString(18821766)) Then
+                If xmlIso = StringCatalog.ResolveString(18821772) Then
+                    Delay.mostrar_error(Mid(xmlIso, 4) + StringCatalog.ResolveString(18821791), xmlIso)
+                Else
+                    Delay.mostrar_error(Mid(xmlIso, 4), xmlIso)
+                End If
+
+                Exit Sub
+            End If
+
+            'deserializamos el resultado y lo pasamos a un objeto en memoria de la clase TransaccionEstructura
+            Dim serializador As New XmlSerializer(GetType(estructuras.TransaccionEstructura))
+            Dim leer_texto_pantalla As New StringReader(xmlIso)
+            principal.Session = DirectCast(serializador.Deserialize(leer_texto_pantalla), estructuras.TransaccionEstructura)
+
+            'calcular md5
+            principal.Session.cadenaEncriptada = Delay.calcularMD5(principal.Session.id_transaccion & variablesGlobales.TerminalId).ToString.ToLower()
+
+            Dim enviarResultado = StringCatalog.ResolveString(18820362) & Delay.cadenaEnBase64ToUrl(CStr(principal.Session.id_transaccion)) & "&idc=" & Delay.cadenaEnBase64ToUrl(CStr(variablesGlobales.CurrentSession.id_terminal)) & "&em=" & principal.Session.cadenaEncriptada
+            Delay.enviar(enviarResultado, 10, "http://Application.EnviarResultado.acep")
+
+            'le asignamos el valor OK a la variable de cancelo
+
+            variablesGlobales.LastDialogResult = DialogResult.Yes
+            Me.Close()
+
+        Catch ex As Exception
+            Delay.mostrar_error(String.Empty, ex.ToString)
+            variablesGlobales.LastDialogResult = DialogResult.No
+            Me.Close()
+            Exit Sub
+        End Try
+
+    End Sub
+    ''' <summary>
+    ''' método que se manda a llamar 
+    ''' cuando el usuario da clic en 
+    ''' el botón subir, copia el archivo
+    ''' seleccionado y lo envía al
+    ''' servicio de documentos
+    ''' </summary>
+    Private Sub UploadButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UploadButton.Click
+        Try
+            'tipo de documento
+            Dim tipo As String = Me.TypeComboBox.Text
+            If tipo = String.Empty Or IsNothing(tipo) Then
+                Delay.mostrar_error(StringCatalog.ResolveString(18820586), String.Empty)
+                Exit Sub
+            End If
+
+            'ruta del archivo
+            Dim archivo As String = Me.FileTextBox.Text
+            If archivo = String.Empty Or IsNothing(archivo) Then
+                Delay.mostrar_error(StringCatalog.ResolveString(18820495), String.Empty)
+                Exit Sub
+            End If
+
+            'validamos la extension
+            If Not archivo.EndsWith(StringCatalog.ResolveString(18820520)) And Not archivo.EndsWith(StringCatalog.ResolveString(18820535)) And Not archivo.EndsWith(StringCatalog.ResolveString(18820162)) And Not archivo.EndsWith(StringCatalog.ResolveString(18820174)) Then
+                Me.FileTextBox.Text = String.Empty
+                Me.UploadButton.Visible = False
+                Delay.mostrar_error(StringCatalog.ResolveString(18820181), String.Empty)
+                Exit Sub
+            End If
+
+            If Not Directory.Exists(StringCatalog.ResolveString(18820097)) Then
+                Directory.CreateDirectory(StringCatalog.ResolveString(18820097))
+            End If
+
+            'armamos el nombre del archivo
+            Dim extension As String = Path.GetExtension(archivo)
+            Dim nombreBase As String = tipo & StringCatalog.ResolveString(18820794) & principal.Session.id_transaccion & StringCatalog.ResolveString(18820794) & DateTime.Now.ToString(StringCatalog.ResolveString(18820127)) & StringCatalog.ResolveString(18820794) & DateTime.Now.ToString(StringCatalog.ResolveString(18811847))
+            Dim nombreArchivo As String = nombreBase & extension
+
+            If File.Exists(archivo) Then
+                File.Copy(archivo, StringCatalog.ResolveString(18820136) & nombreArchivo, True)
+            End If
+
+            Dim contenido As Byte() = File.ReadAllBytes(StringCatalog.ResolveString(18820295) & nombreArchivo)
+            Dim carpeta As String = StringCatalog.ResolveString(18820322) & variablesGlobales.CurrentSession.id_terminal
+            Dim firma As String = Delay.calcularMD5(variablesGlobales.CurrentSession.id_terminal & nombreArchivo & variablesGlobales.CurrentSession.clave).ToString.ToLower()
+
+            'enviamos el documento al servicio
+            Dim servicio As New mx_velraren.ws_documentos()
+            Dim guardado As Boolean = servicio.guardar(nombreArchivo, contenido.ToArray(), StringCatalog.ResolveString(18812028), tipo, principal.Session.id_transaccion, carpeta, variablesGlobales.CurrentSession.id_terminal, firma)
+
+            If File.Exists(StringCatalog.ResolveString(18820136) & nombreArchivo) Then
+                File.Delete(StringCatalog.ResolveString(18820136) & nombreArchivo)
+            End If
+
+            If Not guardado Then
+                Delay.mostrar_error(StringCatalog.ResolveString(18820350), String.Empty)
+                variablesGlobales.IsTestMode = False
+                My.Forms.FormMenuPrincipal.Show()
+                Exit Sub
+            End If
+
+            Delay.mostrar_error(StringCatalog.ResolveString(18819922) & tipo.ToUpper() & StringCatalog.ResolveString(18819958) & principal.Session.id_transaccion, String.Empty)
+
+            Delay.enviar(StringCatalog.ResolveString(18819845) & principal.Session.id_transaccion & StringCatalog.ResolveString(18820381) & principal.Session.terminal & StringCatalog.ResolveString(18819876) & tipo, 20, StringCatalog.ResolveString(18819889))
+
+            variablesGlobales.LastDialogResult = DialogResult.No
+            Me.Close()
+
+        Catch ex As Exception
+            variablesGlobales.LastDialogResult = DialogResult.No
+            Delay.mostrar_error(String.Empty, ex.ToString)
+            Me.Close()
+        End Try
+    End Sub
+    ''' <summary>
+    ''' método que se manda a llamar 
+    ''' cuando el usuario da clic en 
+    ''' el botón que abre el exporador 
+    ''' de archivos
+    ''' </summary>
+    Private Sub ExamineButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExamineButton.Click
+        Dim file As New OpenFileDialog()
+        file.InitialDirectory = My.Computer.FileSystem.SpecialDirectories.MyDocuments
+        'Archivos de imagen y documentos
+        file.Filter = "Archivos *.jpg;*.pdf |*.jpg;*.pdf"
+        file.Multiselect = True
+
+        If file.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
+            Me.FileTextBox.Text = file.FileName.ToString
+
+        End If
+
+    End Sub
+    ''' <summary>
+    ''' método que se llama cuando 
+    ''' cambia el estado de texto
+    ''' de la caja de texto que 
+    ''' obtiene la ruta del archivo
+    ''' y cuando existe el path del
+    ''' mismo hace visible el botón 
+    ''' subir
+    ''' </summary>
+    Private Sub tbArchivo_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FileTextBox.TextChanged
+        If Me.FileTextBox.Text <> String.Empty And Me.TypeComboBox.Text <> String.Empty Then Me.UploadButton.Visible = True
+    End Sub
+    ''' <summary>
+    ''' método que cambia el control 
+    ''' a visible cuando ha cambiado 
+    ''' el indice seleccionado en el
+    ''' combobox de tipos de archivos
+    ''' </summary>
+    Private Sub cbTipo_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TypeComboBox.SelectedIndexChanged
+        If Me.FileTextBox.Text <> String.Empty And Me.TypeComboBox.Text <> String.Empty Then Me.UploadButton.Visible = True
+    End Sub
+    ''' <summary>
+    ''' método que envía el resultado
+    ''' sin imprimir
+    ''' </summary>
+    Private Sub b_imprimir_si_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintNoButton.Click
+        Try
+            'desactivamos los objetos usados en
+            'esta pantalla
+            Me.Visible = False
+
+            'si hay ticket para la transaccion
+
+            Dim hay_ticket = True
+
+            'Si la clave no existe no hay
+            If Delay.es_nulo(variablesGlobales.CurrentSession.clave_ticket_web) Then
+                hay_ticket = False
+            End If
+
+            If variablesGlobales.StatusCode = 0 Or variablesGlobales.StatusCode = 2 Then
+                variablesGlobales.LastDialogResult = DialogResult.No
+                Me.Close()
+                Exit Sub
+            End If
+
+            Me.Visible = True
+            'ACTUALIZAR LA ENCRIPTACION DE LA TRANSACCION
+            principal.Session.cadenaEncriptada = Delay.calcularMD5(principal.Session.id_transaccion & variablesGlobales.TerminalId).ToString.ToLower()
+
+            Dim enviarResultado = StringCatalog.ResolveString(18820362) & Delay.cadenaEnBase64ToUrl(CStr(principal.Session.id_transaccion)) & "&idc=" & Delay.cadenaEnBase64ToUrl(CStr(variablesGlobales.CurrentSession.id_terminal)) & "&em=" & principal.Session.cadenaEncriptada
+            Delay.enviar(enviarResultado, 10, "http://Application.EnviarResultado.acep")
+
+            variablesGlobales.LastDialogResult = DialogResult.Yes
+            Me.Close()
+
+        Catch ex As Exception
+            Delay.mostrar_error(String.Empty, ex.ToString)
+            variablesGlobales.LastDialogResult = DialogResult.No
+            Me.Close()
+            Exit Sub
+        End Try
+    End Sub
+End Class

@@ -1,0 +1,124 @@
+Imports System.IO
+Imports System.Xml.Serialization
+Public Class reimprimir_ticket
+
+    Private Sub reimprimir_ticket_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
+        If e.KeyCode = Keys.Escape Then
+            Me.Close()
+        End If
+    End Sub
+
+    Private Sub reimprimir_ticket_Load(sender As Object, e As EventArgs) Handles Me.Load
+        TBfolio.Text = String.Empty
+        TBfolio.Focus()
+        Delay.eb()
+    End Sub
+
+    Private Sub TBfolio_KeyDown(sender As Object, e As KeyEventArgs) Handles TBfolio.KeyDown
+        If e.KeyCode = Keys.Enter Then
+            If IsNumeric(TBfolio.Text) = False Or TBfolio.Text = String.Empty Then
+                Delay.aot("DEBE CAPTURAR UN FOLIO VALIDO", String.Empty)
+                TBfolio.Text = String.Empty
+                TBfolio.Focus()
+                Me.Lsalir.Visible = True
+            Else
+                LastResponse = String.Empty
+                principal.Session.id_transaccion = TBfolio.Text
+                If solicitarT() Then
+                    Me.Close()
+                End If
+            End If
+        ElseIf e.KeyCode = Keys.Escape Then
+            Me.Close()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Returns True only after a receipt was fetched and printed. Returns False on a server error,
+    ''' and Nothing, which callers read as False, while a request is in progress.
+    ''' </summary>
+    Public Function solicitarT()
+        ' IsTestMode acts as a busy flag here. It is set before the request and cleared on both
+        ' return paths, so a repeated Enter or click does not send a second request.
+        If IsTestMode Then
+            Exit Function
+        End If
+        IsTestMode = True
+        Dim A As Xml.Serialization.XmlSerializer
+        Dim R As StringReader
+        principal.Session.tipoPlan = "SOLICITAR_TICKET"
+        Dim Str As String
+        equipo.Close()
+        Delay.dm(0.01)
+        Dim cadenaLeida As String = String.Empty
+        ' The signature covers plan, terminal, transaction id and terminal id in this order,
+        ' lowercased, so id_transaccion must be set before this call.
+        principal.Session.cadenaEncriptada = Delay.dq(principal.Session.tipoPlan & principal.Session.terminal & principal.Session.id_transaccion & TerminalId).ToString.ToLower()
+        cadenaLeida = Delay.dm(principal.Session)
+        Dim mensajeEncriptado As String = Delay.dp(cadenaLeida)
+        Str = ConfigTerminal + mensajeEncriptado
+        cadenaLeida = Delay.dm(Str, 10, mensajeEncriptado)
+        Dim mensaje As String = Delay.dn(cadenaLeida)
+        If mensaje.StartsWith("ERROR") Then
+            If mensaje = "ERROR: BONO NO EXISTE EN LA BASE DE DATOS" Then
+                Delay.aot(Mid(mensaje, 4) + " NO SE PUEDE CAPTURAR CUENTA", mensaje)
+            Else
+                Delay.aot(Mid(mensaje, 4), mensaje)
+            End If
+            TBfolio.Text = String.Empty
+            IsTestMode = False
+            Return False
+        Else
+            A = New XmlSerializer(GetType(estructuras.TransaccionEstructura))
+            R = New StringReader(mensaje)
+            ' The server reply replaces the whole session, so importe and the later fields come
+            ' from it.
+            principal.Session = A.Deserialize(R)
+            Ticket_exitoso.Show()
+            Ticket_exitoso.obtMonto.Text = String.Format("TOTAL: ${0:n2}", principal.Session.importe) + " "
+            Ticket_exitoso.LcantidadsG.Text = "DISPUESTOS"
+            Ticket_exitoso.obtMonto.Text = String.Empty
+            Ticket_exitoso.Monto_subgiro.Text = "  ESPERANDO IMPRIMIR "
+            Delay.dm(0.01)
+            ReceiptPrinter.es()
+            Ticket_exitoso.Hide()
+            IsTestMode = False
+            Return True
+        End If
+    End Function
+
+    Private Sub TBfolio_KeyPress(sender As Object, e As KeyPressEventArgs) Handles TBfolio.KeyPress
+        ' Control characters pass so Backspace works. Pasted text skips this filter, hence the
+        ' IsNumeric checks.
+        If Not (Char.IsNumber(e.KeyChar) Or Char.IsControl(e.KeyChar)) Then
+            e.Handled = True
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Handles the print button click despite its name. An empty box fails IsNumeric.
+    ''' </summary>
+    Private Sub TBfolio_KeyDown(sender As Object, e As EventArgs) Handles Bimprimir.Click
+        If IsNumeric(TBfolio.Text) = False Then
+            Delay.aot("DEBE CAPTURAR UN FOLIO VALIDO", String.Empty)
+            TBfolio.Text = String.Empty
+            TBfolio.Focus()
+            Me.Lsalir.Visible = True
+        Else
+            LastResponse = String.Empty
+            principal.Session.id_transaccion = TBfolio.Text
+            If solicitarT() Then
+                Me.Close()
+            End If
+        End If
+    End Sub
+
+    Private Sub B_imp_Click(sender As Object, e As EventArgs) Handles B_imp.Click
+        ' Id zero asks for the last transaction instead of a typed folio.
+        principal.Session.id_transaccion = 0
+        If solicitarT() Then
+            Me.Close()
+        End If
+    End Sub
+
+End Class

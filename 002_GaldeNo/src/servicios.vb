@@ -1,0 +1,62 @@
+Public Class servicios
+    Private importeDisponible As Decimal = 0
+
+    Private Sub servicios_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
+        ServiceComboBox2.SelectedItem = "CFE"
+        importeDisponible = 0
+        importeDisponible = Delay.obtenerImporteDisponible("SELECT (saldo+credito) FROM clientes WHERE id_cliente=" & variablesGlobales.CurrentSession.id_cliente, 10, "pay")
+        Me.AvailableBalanceLabel2.Text = importeDisponible
+    End Sub
+
+    Private Sub ChargeButton_Click(sender As System.Object, e As System.EventArgs) Handles ChargeButton.Click
+        ' Only a completely empty reference is rejected; whitespace passes.
+        If ReferenceTextBox2.Text = String.Empty Then
+            MsgBox("Debe de ingresar un valor en el campo de referencia para continuar")
+            ReferenceTextBox2.Focus()
+            Exit Sub
+        End If
+
+        If AmountTextBox.Text = String.Empty Then
+            MsgBox("Debe ingresar un valor en el campo de importe antes de continuar")
+            AmountTextBox.Focus()
+            Exit Sub
+        End If
+
+        Dim importeValido As Decimal
+        If Not Decimal.TryParse(AmountTextBox.Text, importeValido) Then
+            MsgBox("Debe ingresar un importe valido antes de continuar")
+            AmountTextBox.Focus()
+            Exit Sub
+        End If
+
+        ' Only an amount exactly equal to zero is stopped here.
+        If Convert.ToDecimal(AmountTextBox.Text) = 0 Then
+            Delay.NoVaciar("0", "importe")
+            AmountTextBox.Focus()
+            Exit Sub
+        End If
+
+        Dim imp As Decimal = Convert.ToDecimal(AmountTextBox.Text)
+        Delay.PrepararOperacion()
+
+        Dim c As String
+        ' The designer lists only "CFE", so "otro" is reached only if other items are added.
+        Select Case ServiceComboBox2.SelectedItem
+            Case "CFE"
+                principal.Session.proveedor_de_servicio = "CFE"
+            Case Else
+                principal.Session.proveedor_de_servicio = "otro"
+        End Select
+        principal.Session.tipoPlan = "ElectroBanco"
+        principal.Session.importe = imp
+        ' The stored reference gets " --> " plus today's short date in the current culture's
+        ' format, while referencia2 keeps the operator's text unchanged.
+        c = ReferenceTextBox2.Text + " --> " + System.DateTime.Now.ToString("d")
+        principal.Session.referencia = c
+        principal.Session.referencia2 = ReferenceTextBox2.Text
+        ' Every Session field is set before this form closes and processing starts.
+        AppHost.Forms().ServiciosForm().Close()
+        AppHost.Forms().PrincipalForm().iniciarOperaciones()
+
+    End Sub
+End Class

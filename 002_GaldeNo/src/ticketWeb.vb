@@ -1,0 +1,68 @@
+Public Class ticketWeb
+
+    Private Sub ticketWeb_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Me.TBfolio.Text = String.Empty
+        Me.Label2.Text = String.Empty
+        Me.TBfolio.Focus()
+        ReceiptText = "ticketWeb"
+        anularSolicitud()
+    End Sub
+
+    Function solicitarTW()
+        ' Acts as a one-shot guard: while a request is pending, a second Enter returns Nothing,
+        ' which If reads as False, so the form stays open.
+        If IsTestMode = True Then : Exit Function : Else : IsTestMode = True : End If
+        ' MaxLength is 10, so at most 9999999999, which CLng fits in a Long. The guard is cleared
+        ' here so the clerk can retry.
+        If Not IsNumeric(Me.TBfolio.Text) Then : msg("El folio de la solicitud es inválido.", String.Empty) : Me.TBfolio.Text = String.Empty : Me.Label2.Text = "Verificar folio." : IsTestMode = False : Return False : End If
+        Me.Label2.Text = String.Empty
+        LastResponse = String.Empty
+        principal.Session.tipoPlan = MovimientosVelraren.TicketWeb
+        principal.Session.id_transaccion = CLng(Me.TBfolio.Text)
+        AppHost.subPrincipal.SpTW.Close()
+        conectarWS(0.01)
+        AppHost.subPrincipal.WSConsultas.iniciarOperaciones()
+        Return True
+    End Function
+    Function TicketWeb() As Boolean
+        Try
+            Try : AppHost.subPrincipal.WSventas.Close() : AppHost.subPrincipal.WSrecargas.Close() : Catch ex As Exception : End Try
+            ' With no AID stored there is nothing to show, so the confirmation is skipped and
+            ' treated as Yes.
+            If principal.Session.AID <> String.Empty Then : msgFijo("Datos de la última transacción", principal.Session.AID & vbCrLf) : Else : LastDialogResult = DialogResult.Yes : End If
+            If LastDialogResult = DialogResult.Yes Then
+                LastDialogResult = rePrintVelraren()
+                If LastDialogResult = DialogResult.Yes Then
+                    ' Asks for the reprint password only from vecesImpreso 2 on, e.g. 1 gives 0
+                    ' and skips it. A wrong password returns False.
+                    If (principal.Session.vecesImpreso - 1) >= 1 Then If Not claveRP(CurrentSession.claveReimpresion) Then Exit Function
+                    If LastDialogResult = DialogResult.Yes Or LastDialogResult = DialogResult.OK Then
+                        AppHost.subPrincipal.Ssr.Show()
+                        AppHost.subPrincipal.Ssr.Ltitulo.Text = "Imprimiendo..."
+                        AppHost.subPrincipal.Ssr.TBnip.Text = String.Empty
+                        AppHost.subPrincipal.Ssr.Lmensaje.Text = "Detenga la impresión..."
+                        conectarWS(0.01)
+                        desconectar()
+                        salvarReimpresion()
+                    End If
+                    Return True
+                End If
+            End If
+            Try : AppHost.subPrincipal.SpPY.Close() : Me.Finalize() : Me.Close() : Catch ex As Exception : End Try
+        Catch ex As Exception : End Try
+    End Function
+
+    Private Sub TBfolio_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TBfolio.KeyDown
+        If e.KeyCode = Keys.Enter Then
+            If solicitarTW() Then : Me.Close() : End If
+        End If
+        If e.KeyCode = Keys.Escape Then : Me.Close() : End If
+    End Sub
+
+    Private Sub TBfolio_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TBfolio.KeyPress
+        ' Control characters pass so Backspace still works.
+        If Char.IsNumber(e.KeyChar) = False And Char.IsControl(e.KeyChar) = False Then
+            e.Handled = True
+        End If
+    End Sub
+End Class
