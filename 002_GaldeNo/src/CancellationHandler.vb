@@ -7,7 +7,7 @@ Public NotInheritable Class CancellationHandler
     Public Shared CardNumberMatches As Boolean = False
 
     Public Shared Function ProcessCancellation() As Boolean
-        AppContext.GetInstance().ProgressForm.lblStatus.Text = StringTable.ResolveString(18817805)
+        DraroDex.ProgressLabel.Text = StringTable.ResolveString(18817805)
         ' These defaults are set first so that every early return below leaves no ticket and a
         ' defined register response.
         principal.CurrentTransaction.imprimirTicket = False
@@ -66,9 +66,9 @@ Public NotInheritable Class CancellationHandler
 
     Public Shared Function ReadHostResponse() As Boolean
         Try
-            AppContext.GetInstance().ProgressForm.lblStatus.Text = StringTable.ResolveString(18811916)
+            DraroDex.ProgressLabel.Text = StringTable.ResolveString(18811916)
 
-            AppContext.GetInstance().ProgressForm.lblDetail.Text = String.Empty
+            DraroDex.InstructionLabel.Text = String.Empty
 
             ' A reply starting "9002" is a failed read. Only the code at characters 9 to 12 gets a
             ' specific denial cause.
@@ -148,7 +148,7 @@ Public NotInheritable Class CancellationHandler
                 Return False
             End If
 
-            AppContext.GetInstance().ProgressForm.lblTitle.Text = StringTable.ResolveString(18817740)
+            DraroDex.TitleLabel.Text = StringTable.ResolveString(18817740)
 
             AppHelpers.Wait(0.01)
 
@@ -296,8 +296,8 @@ Public NotInheritable Class CancellationHandler
 
     Public Shared Function VerifyReversalResponse() As Boolean
         Try
-            AppContext.GetInstance().ProgressForm.lblStatus.Text = StringTable.ResolveString(18811212)
-            AppContext.GetInstance().ProgressForm.lblDetail.Text = "so elnt"
+            DraroDex.ProgressLabel.Text = StringTable.ResolveString(18811212)
+            DraroDex.InstructionLabel.Text = "so elnt"
 
             AppHelpers.Wait(0.01)
 
@@ -325,8 +325,8 @@ Public NotInheritable Class CancellationHandler
     Public Shared Function ProcessReversalResponse() As Boolean
         Try
 
-            AppContext.GetInstance().ProgressForm.lblStatus.Text = StringTable.ResolveString(18811335)
-            AppContext.GetInstance().ProgressForm.lblDetail.Text = "so elnt"
+            DraroDex.ProgressLabel.Text = StringTable.ResolveString(18811335)
+            DraroDex.InstructionLabel.Text = "so elnt"
 
             Dim FinalizarE2 As String = principal.CurrentTransaction.respuestaISOdevolucion
             FinalizarE2 = AppHelpers.HexToAscii(FinalizarE2)
@@ -590,8 +590,8 @@ Public NotInheritable Class CancellationHandler
                     intentos += 1
                     If intentos <= 4 Then
                         AppHelpers.WriteLog(StringTable.ResolveString(18823095), datos)
-                        AppContext.GetInstance().ProgressForm.lblStatus.Text = StringTable.ResolveString(18822669)
-                        AppContext.GetInstance().ProgressForm.lblDetail.Text = "so elnt"
+                        DraroDex.ProgressLabel.Text = StringTable.ResolveString(18822669)
+                        DraroDex.InstructionLabel.Text = "so elnt"
                     Else
                         If intentos = 5 Then
                             AppHelpers.SendAlert(StringTable.ResolveString(18817125) & principal.CurrentTransaction.id_transaccion, StringTable.ResolveString(18822864), StringTable.ResolveString(18822884), StringTable.ResolveString(18822786), StringTable.ResolveString(18811711))
@@ -601,8 +601,8 @@ Public NotInheritable Class CancellationHandler
                 Else
                     ' Any other reply is shown from its fourth character on.
                     AppHelpers.WriteLog(Mid(datos, 4) & StringTable.ResolveString(18822402), datos)
-                    AppContext.GetInstance().ProgressForm.lblStatus.Text = Mid(datos, 4)
-                    AppContext.GetInstance().ProgressForm.lblDetail.Text = "so elnt"
+                    DraroDex.ProgressLabel.Text = Mid(datos, 4)
+                    DraroDex.InstructionLabel.Text = "so elnt"
                 End If
 
                 AppHelpers.Wait(8)

@@ -12,53 +12,53 @@ Public NotInheritable Class CardPaymentFlow
     ''' remaining steps.
     ''' </summary>
     Public Shared Function ProcessSale() As Boolean
-        AppContext.apv().aqy().afz().Text = StringTable.ResolveString(18817805)
+        DraroDex.ProgressLabel.Text = StringTable.ResolveString(18817805)
 
         If Not ValidateAmount() Then
-            principal.acv.status = 1
+            principal.CurrentTransaction.status = 1
             Return False
         End If
 
         If Not PinpadSerialLink.ProcessCardPayment() Then
-            principal.acv.status = 1
+            principal.CurrentTransaction.status = 1
             ' Even when the card read fails, the PIN pad still receives a closing message and a
             ' ticket is printed.
             PinpadSerialLink.SendTransactionData(StringTable.ResolveString(18812393))
-            principal.acv.imprimirTicket = True
+            principal.CurrentTransaction.imprimirTicket = True
             Return False
         End If
 
-        AppContext.apv().aqy().__n43c15e00495fdc7dff35f315().Visible = False
+        DraroDex.TerminalPicture.Visible = False
 
         If Not ParseCardResponse() Then
-            principal.acv.status = 1
+            principal.CurrentTransaction.status = 1
             Return False
         End If
 
-        If principal.acv.numAfiliacion = StringTable.ResolveString(18846028) Then m.ee()
+        If principal.CurrentTransaction.numAfiliacion = StringTable.ResolveString(18846028) Then m.ee()
 
         If Not BuildSaleMessage() Then
-            principal.acv.status = 1
+            principal.CurrentTransaction.status = 1
             Return False
         End If
 
         If Not SendSale() Then
-            principal.acv.status = 1
+            principal.CurrentTransaction.status = 1
             ' This sets the same register reply that SetEcrResult produces for that code.
-            principal.acv.C54FinalECR = StringTable.ResolveString(18811026)
+            principal.CurrentTransaction.C54FinalECR = StringTable.ResolveString(18811026)
             Return False
         End If
 
         If Not ProcessSaleResponse() Then
-            principal.acv.status = 1
-            principal.acv.causaDenegada = StringTable.ResolveString(18846046)
+            principal.CurrentTransaction.status = 1
+            principal.CurrentTransaction.causaDenegada = StringTable.ResolveString(18846046)
             ' Reversal reason 68 is sent when the reply could not be processed. ProcessSale
             ' returns False whether or not the reversal succeeds.
             ReverseTransaction(68)
             Return False
         End If
 
-        principal.acv.imprimirTicket = True
+        principal.CurrentTransaction.imprimirTicket = True
 
         Return True
     End Function
@@ -69,52 +69,52 @@ Public NotInheritable Class CardPaymentFlow
         Try
             ' This is cleared first so that an amount rejected here prints no ticket. Later steps
             ' set it again only where a ticket is wanted.
-            principal.acv.imprimirTicket = False
+            principal.CurrentTransaction.imprimirTicket = False
 
-            If principal.acv.tipoPlan = StringTable.ResolveString(18814233) Then
-                maximo_msi = principal.acv.maximoPromocionesVM
+            If principal.CurrentTransaction.tipoPlan = StringTable.ResolveString(18814233) Then
+                maximo_msi = principal.CurrentTransaction.maximoPromocionesVM
                 ' All installment terms share maximoPromocionesVM as the maximum. Each term has
                 ' its own minimum and description, and any other parcializacion value declines the
                 ' sale.
-                Select Case principal.acv.parcializacion
+                Select Case principal.CurrentTransaction.parcializacion
                     Case StringTable.ResolveString(18814233)
-                        minimo_msi = principal.acv.minimo3MSIVM
-                        principal.acv.descripcion = StringTable.ResolveString(18811557)
+                        minimo_msi = principal.CurrentTransaction.minimo3MSIVM
+                        principal.CurrentTransaction.descripcion = StringTable.ResolveString(18811557)
                     Case StringTable.ResolveString(18830114)
-                        minimo_msi = principal.acv.minimo6MSIVM
-                        principal.acv.descripcion = StringTable.ResolveString(18812028)
+                        minimo_msi = principal.CurrentTransaction.minimo6MSIVM
+                        principal.CurrentTransaction.descripcion = StringTable.ResolveString(18812028)
                     Case StringTable.ResolveString(18830123)
-                        minimo_msi = principal.acv.minimo9MSIVM
-                        principal.acv.descripcion = StringTable.ResolveString(18817684)
+                        minimo_msi = principal.CurrentTransaction.minimo9MSIVM
+                        principal.CurrentTransaction.descripcion = StringTable.ResolveString(18817684)
                     Case StringTable.ResolveString(18814362)
-                        minimo_msi = principal.acv.minimo12MSIVM
-                        principal.acv.descripcion = StringTable.ResolveString(18830128)
+                        minimo_msi = principal.CurrentTransaction.minimo12MSIVM
+                        principal.CurrentTransaction.descripcion = StringTable.ResolveString(18830128)
                     Case StringTable.ResolveString(18830136)
-                        minimo_msi = principal.acv.minimo15MSIVM
-                        principal.acv.descripcion = StringTable.ResolveString(18821890)
+                        minimo_msi = principal.CurrentTransaction.minimo15MSIVM
+                        principal.CurrentTransaction.descripcion = StringTable.ResolveString(18821890)
                     Case StringTable.ResolveString(18830273)
-                        minimo_msi = principal.acv.minimo18MSIVM
-                        principal.acv.descripcion = StringTable.ResolveString(18817692)
+                        minimo_msi = principal.CurrentTransaction.minimo18MSIVM
+                        principal.CurrentTransaction.descripcion = StringTable.ResolveString(18817692)
                     Case StringTable.ResolveString(18823168)
-                        minimo_msi = principal.acv.minimo24MSIVM
-                        principal.acv.descripcion = StringTable.ResolveString(18811549)
+                        minimo_msi = principal.CurrentTransaction.minimo24MSIVM
+                        principal.CurrentTransaction.descripcion = StringTable.ResolveString(18811549)
                     Case Else
-                        principal.acv.causaDenegada = StringTable.ResolveString(18846072)
+                        principal.CurrentTransaction.causaDenegada = StringTable.ResolveString(18846072)
                         Return False
                 End Select
-                AppContext.apv().aqy().aga().Text = StringTable.ResolveString(18845983) & principal.acv.parcializacion & StringTable.ResolveString(18845998)
+                DraroDex.TitleLabel.Text = StringTable.ResolveString(18845983) & principal.CurrentTransaction.parcializacion & StringTable.ResolveString(18845998)
             Else
-                minimo_msi = principal.acv.minimoVM
-                maximo_msi = principal.acv.maximoVM
-                AppContext.apv().aqy().aga().Text = StringTable.ResolveString(18846005)
-                principal.acv.descripcion = StringTable.ResolveString(18811711)
+                minimo_msi = principal.CurrentTransaction.minimoVM
+                maximo_msi = principal.CurrentTransaction.maximoVM
+                DraroDex.TitleLabel.Text = StringTable.ResolveString(18846005)
+                principal.CurrentTransaction.descripcion = StringTable.ResolveString(18811711)
             End If
 
             m.dm(0.01)
 
-            If principal.acv.importe < minimo_msi Then
+            If principal.CurrentTransaction.importe < minimo_msi Then
                 m.aot(StringTable.ResolveString(18846145) & String.Format(StringTable.ResolveString(18836008), minimo_msi), String.Empty)
-                principal.acv.causaDenegada = StringTable.ResolveString(18846194) & String.Format(StringTable.ResolveString(18836008), minimo_msi)
+                principal.CurrentTransaction.causaDenegada = StringTable.ResolveString(18846194) & String.Format(StringTable.ResolveString(18836008), minimo_msi)
                 Return False
             End If
 
@@ -122,39 +122,39 @@ Public NotInheritable Class CardPaymentFlow
             ' Every plan therefore needs a positive minimum configured.
             If minimo_msi = 0 Then
                 m.aot(StringTable.ResolveString(18846103), String.Empty)
-                principal.acv.causaDenegada = StringTable.ResolveString(18845770)
+                principal.CurrentTransaction.causaDenegada = StringTable.ResolveString(18845770)
                 Return False
             End If
 
-            If principal.acv.importe > maximo_msi Then
+            If principal.CurrentTransaction.importe > maximo_msi Then
                 m.aot(StringTable.ResolveString(18845802) & String.Format(StringTable.ResolveString(18836008), maximo_msi), String.Empty)
-                principal.acv.causaDenegada = StringTable.ResolveString(18845719)
+                principal.CurrentTransaction.causaDenegada = StringTable.ResolveString(18845719)
                 Return False
             End If
 
-            If principal.acv.importe = 0 Then
+            If principal.CurrentTransaction.importe = 0 Then
                 m.aot(StringTable.ResolveString(18845753), String.Empty)
-                principal.acv.causaDenegada = StringTable.ResolveString(18845917)
+                principal.CurrentTransaction.causaDenegada = StringTable.ResolveString(18845917)
                 Return False
             End If
 
-            If principal.acv.terminalAutoAtendida = StringTable.ResolveString(18812020) Then
-                principal.acv.nivelCAT = StringTable.ResolveString(18812020)
+            If principal.CurrentTransaction.terminalAutoAtendida = StringTable.ResolveString(18812020) Then
+                principal.CurrentTransaction.nivelCAT = StringTable.ResolveString(18812020)
             Else
                 ' The limit is inclusive: 250.00 takes the first level and 250.01 the second.
-                If principal.acv.importe <= 250 Then
-                    principal.acv.nivelCAT = StringTable.ResolveString(18812028)
+                If principal.CurrentTransaction.importe <= 250 Then
+                    principal.CurrentTransaction.nivelCAT = StringTable.ResolveString(18812028)
                 Else
-                    principal.acv.nivelCAT = StringTable.ResolveString(18811908)
+                    principal.CurrentTransaction.nivelCAT = StringTable.ResolveString(18811908)
                 End If
             End If
 
-            principal.acv.C54FinalECR = StringTable.ResolveString(18812160)
+            principal.CurrentTransaction.C54FinalECR = StringTable.ResolveString(18812160)
 
             Return True
         Catch ex As Exception
-            principal.acv.causaDenegada = StringTable.ResolveString(18845941)
-            principal.acv.exMSG = m.dp(ex.ToString)
+            principal.CurrentTransaction.causaDenegada = StringTable.ResolveString(18845941)
+            principal.CurrentTransaction.exMSG = m.dp(ex.ToString)
             m.aot(String.Empty, ex.ToString)
             Return False
         End Try
@@ -162,126 +162,126 @@ Public NotInheritable Class CardPaymentFlow
 
     Public Shared Function ParseCardResponse() As Boolean
         Try
-            AppContext.apv().aqy().afz().Text = StringTable.ResolveString(18811916)
-            AppContext.apv().aqy().__nbadf3f80600e60880f8d2f0e().Text = String.Empty
+            DraroDex.ProgressLabel.Text = StringTable.ResolveString(18811916)
+            DraroDex.InstructionLabel.Text = String.Empty
             m.dm(0.01)
-            If principal.acv.respuestaC51.StartsWith(StringTable.ResolveString(18811955)) Then
-                principal.acv.causaDenegada = StringTable.ResolveString(18845846)
+            If principal.CurrentTransaction.respuestaC51.StartsWith(StringTable.ResolveString(18811955)) Then
+                principal.CurrentTransaction.causaDenegada = StringTable.ResolveString(18845846)
                 Return False
             End If
 
-            Dim respuestaSplit() As String = Split(principal.acv.respuestaC51, StringTable.ResolveString(18812152))
+            Dim respuestaSplit() As String = Split(principal.CurrentTransaction.respuestaC51, StringTable.ResolveString(18812152))
             ' The second element, minus its first two characters, is the card number. A reply with
             ' no separator leaves respuestaSplit(1) out of range, and the Catch block turns that
             ' into a failure.
-            principal.acv.numTarjeta = Mid(respuestaSplit(1), 3)
+            principal.CurrentTransaction.numTarjeta = Mid(respuestaSplit(1), 3)
 
             For i As Integer = 0 To variablesGlobales.PendingResponses.Count - 1
                 ' The empty-entry guard is required because every string starts with String.Empty,
                 ' so one blank entry would otherwise block every card.
-                If principal.acv.numTarjeta.StartsWith(variablesGlobales.PendingResponses.Item(i)) And variablesGlobales.PendingResponses.Item(i) <> String.Empty Then
-                    principal.acv.causaDenegada = StringTable.ResolveString(18845883)
-                    principal.acv.imprimirTicket = True
+                If principal.CurrentTransaction.numTarjeta.StartsWith(variablesGlobales.PendingResponses.Item(i)) And variablesGlobales.PendingResponses.Item(i) <> String.Empty Then
+                    principal.CurrentTransaction.causaDenegada = StringTable.ResolveString(18845883)
+                    principal.CurrentTransaction.imprimirTicket = True
                     Return False
                 End If
             Next
 
             ' For sales of 0.01 with this reference prefix, the affiliation fields are taken from
             ' the session globals. The card must also end in LastResponse.
-            If principal.acv.referencia.StartsWith(StringTable.ResolveString(18849618)) And (principal.acv.importe = 0.01) Then
-                principal.acv.numAfiliacion = variablesGlobales.AuthCode
-                principal.acv.nombreAfiliacion = variablesGlobales.LastRequest
+            If principal.CurrentTransaction.referencia.StartsWith(StringTable.ResolveString(18849618)) And (principal.CurrentTransaction.importe = 0.01) Then
+                principal.CurrentTransaction.numAfiliacion = variablesGlobales.AuthCode
+                principal.CurrentTransaction.nombreAfiliacion = variablesGlobales.LastRequest
 
-                If Not principal.acv.numTarjeta.EndsWith(variablesGlobales.LastResponse) Then
-                    principal.acv.causaDenegada = StringTable.ResolveString(18849625)
-                    principal.acv.imprimirTicket = True
+                If Not principal.CurrentTransaction.numTarjeta.EndsWith(variablesGlobales.LastResponse) Then
+                    principal.CurrentTransaction.causaDenegada = StringTable.ResolveString(18849625)
+                    principal.CurrentTransaction.imprimirTicket = True
                     Return False
                 End If
             End If
 
             ' This removal comes after the prefix and suffix checks, so those checks see the
             ' number as the PIN pad sent it.
-            principal.acv.numTarjeta = Replace(principal.acv.numTarjeta, StringTable.ResolveString(18837219), String.Empty)
+            principal.CurrentTransaction.numTarjeta = Replace(principal.CurrentTransaction.numTarjeta, StringTable.ResolveString(18837219), String.Empty)
 
             ' In VB, comparing Nothing with = treats it as equal to String.Empty, so a Nothing
             ' holder name is also refilled from the third element.
-            If principal.acv.titularTarjeta = String.Empty Or IsNothing(principal.acv.titularTarjeta) Then
-                principal.acv.titularTarjeta = m.dn(Mid(respuestaSplit(2), 3))
-                principal.acv.titularTarjeta = m.dn(StringTable.ResolveString(18812076), principal.acv.titularTarjeta)
+            If principal.CurrentTransaction.titularTarjeta = String.Empty Or IsNothing(principal.CurrentTransaction.titularTarjeta) Then
+                principal.CurrentTransaction.titularTarjeta = m.dn(Mid(respuestaSplit(2), 3))
+                principal.CurrentTransaction.titularTarjeta = m.dn(StringTable.ResolveString(18812076), principal.CurrentTransaction.titularTarjeta)
             End If
 
             ' Cards with this prefix are always declined here. The PIN pad reply to the message
             ' sent just before is not used.
-            If principal.acv.numTarjeta.StartsWith(StringTable.ResolveString(18814362)) Then
+            If principal.CurrentTransaction.numTarjeta.StartsWith(StringTable.ResolveString(18814362)) Then
                 Dim cadDAtosC51 As String = StringTable.ResolveString(18810929)
                 Dim consultaSaldos As String = PinpadSerialLink.ExchangeMessage(cadDAtosC51)
-                principal.acv.causaDenegada = StringTable.ResolveString(18849547)
-                principal.acv.status = 1 'Declinada
+                principal.CurrentTransaction.causaDenegada = StringTable.ResolveString(18849547)
+                principal.CurrentTransaction.status = 1 'Declinada
                 Return False
             End If
 
-            Dim respuestaC51 As String = m.dn(principal.acv.respuestaC51)
+            Dim respuestaC51 As String = m.dn(principal.CurrentTransaction.respuestaC51)
 
             ' The token is the 70 characters starting at the marker. If the marker is missing,
             ' InStr returns 0 and Mid throws, so the sale ends in the Catch block with
             ' causaDenegada set.
-            principal.acv.tokenES = Mid(respuestaC51, InStr(respuestaC51, StringTable.ResolveString(18812094)), 70)
+            principal.CurrentTransaction.tokenES = Mid(respuestaC51, InStr(respuestaC51, StringTable.ResolveString(18812094)), 70)
 
             If respuestaC51.Contains(StringTable.ResolveString(18811727)) Then
-                principal.acv.tokenEY = StringTable.ResolveString(18811727)
+                principal.CurrentTransaction.tokenEY = StringTable.ResolveString(18811727)
             ElseIf respuestaC51.Contains(StringTable.ResolveString(18811740)) Then
                 ' The five characters after the 4-character tag hold the length. For "00020", the
                 ' token is 4 + 20 + 6 = 30 characters taken from the tag. A non-numeric length
                 ' throws and is handled by the Catch block.
                 Dim longitud As Integer = Mid(respuestaC51, InStr(respuestaC51, StringTable.ResolveString(18811740)) + 4, 5)
-                principal.acv.tokenEY = Mid(respuestaC51, InStr(respuestaC51, StringTable.ResolveString(18811740)), 4 + longitud + 6)
+                principal.CurrentTransaction.tokenEY = Mid(respuestaC51, InStr(respuestaC51, StringTable.ResolveString(18811740)), 4 + longitud + 6)
             End If
 
             If respuestaC51.Contains(StringTable.ResolveString(18811755)) Then
-                principal.acv.tokenEZ = StringTable.ResolveString(18811755)
+                principal.CurrentTransaction.tokenEZ = StringTable.ResolveString(18811755)
             ElseIf respuestaC51.Contains(StringTable.ResolveString(18811768)) Then
                 Dim longitud As Integer = Mid(respuestaC51, InStr(respuestaC51, StringTable.ResolveString(18811768)) + 4, 5)
-                principal.acv.tokenEZ = Mid(respuestaC51, InStr(respuestaC51, StringTable.ResolveString(18811768)), 4 + longitud + 6)
+                principal.CurrentTransaction.tokenEZ = Mid(respuestaC51, InStr(respuestaC51, StringTable.ResolveString(18811768)), 4 + longitud + 6)
             End If
 
             m.dr()
 
-            If principal.acv.respuestaC51.Contains(StringTable.ResolveString(18811655)) And principal.acv.terminalAutoAtendida = StringTable.ResolveString(18811711) Then
+            If principal.CurrentTransaction.respuestaC51.Contains(StringTable.ResolveString(18811655)) And principal.CurrentTransaction.terminalAutoAtendida = StringTable.ResolveString(18811711) Then
                 ' Reads the two characters just before the marker.
-                Dim auxNivelCAT As String = Mid(principal.acv.respuestaC51, InStr(principal.acv.respuestaC51, StringTable.ResolveString(18811655)) - 2, 2)
-                If auxNivelCAT = StringTable.ResolveString(18814330) Then principal.acv.nivelCAT = 1
+                Dim auxNivelCAT As String = Mid(principal.CurrentTransaction.respuestaC51, InStr(principal.CurrentTransaction.respuestaC51, StringTable.ResolveString(18811655)) - 2, 2)
+                If auxNivelCAT = StringTable.ResolveString(18814330) Then principal.CurrentTransaction.nivelCAT = 1
             End If
 
-            If principal.acv.ModoLectura = StringTable.ResolveString(18834009) Or principal.acv.ModoLectura = StringTable.ResolveString(18811408) Then
+            If principal.CurrentTransaction.ModoLectura = StringTable.ResolveString(18834009) Or principal.CurrentTransaction.ModoLectura = StringTable.ResolveString(18811408) Then
                 ' A zero limit means swiped or fallback entry is not allowed at any amount. It is
                 ' not read as "no limit".
-                If principal.acv.importeMaxDeslizadas = 0 Then
-                    principal.acv.causaDenegada = StringTable.ResolveString(18849576)
+                If principal.CurrentTransaction.importeMaxDeslizadas = 0 Then
+                    principal.CurrentTransaction.causaDenegada = StringTable.ResolveString(18849576)
                     Return False
                 End If
-                If principal.acv.importe > principal.acv.importeMaxDeslizadas Then
-                    principal.acv.causaDenegada = StringTable.ResolveString(18849743)
+                If principal.CurrentTransaction.importe > principal.CurrentTransaction.importeMaxDeslizadas Then
+                    principal.CurrentTransaction.causaDenegada = StringTable.ResolveString(18849743)
                     Return False
                 End If
             End If
 
-            If principal.acv.ModoLectura = StringTable.ResolveString(18811433) Then
+            If principal.CurrentTransaction.ModoLectura = StringTable.ResolveString(18811433) Then
                 ' Keyed entry follows the same rule: a zero limit refuses it, and otherwise the
                 ' amount must not exceed the limit.
-                If principal.acv.importeMaxDigitadas = 0 Then
-                    principal.acv.causaDenegada = StringTable.ResolveString(18849576)
+                If principal.CurrentTransaction.importeMaxDigitadas = 0 Then
+                    principal.CurrentTransaction.causaDenegada = StringTable.ResolveString(18849576)
                     Return False
                 End If
-                If principal.acv.importe > principal.acv.importeMaxDigitadas Then
-                    principal.acv.causaDenegada = StringTable.ResolveString(18849743)
+                If principal.CurrentTransaction.importe > principal.CurrentTransaction.importeMaxDigitadas Then
+                    principal.CurrentTransaction.causaDenegada = StringTable.ResolveString(18849743)
                     Return False
                 End If
             End If
 
             Return True
         Catch ex As Exception
-            principal.acv.causaDenegada = StringTable.ResolveString(18817551)
-            principal.acv.exMSG = m.dp(ex.ToString)
+            principal.CurrentTransaction.causaDenegada = StringTable.ResolveString(18817551)
+            principal.CurrentTransaction.exMSG = m.dp(ex.ToString)
             m.aot(String.Empty, ex.ToString)
             Return False
         End Try
@@ -296,9 +296,9 @@ Public NotInheritable Class CardPaymentFlow
                 ' descripcion was set in ValidateAmount, so whether the points prompt appears
                 ' depends on the plan chosen there. The session must also allow selling with
                 ' points.
-                If principal.acv.descripcion <= 2 And variablesGlobales.CurrentSession.vender_con_puntos Then
+                If principal.CurrentTransaction.descripcion <= 2 And variablesGlobales.CurrentSession.vender_con_puntos Then
                     If m.aos(StringTable.ResolveString(18819453), StringTable.ResolveString(18849673)) = DialogResult.Yes Then
-                        principal.acv.utilizaPuntos = True
+                        principal.CurrentTransaction.utilizaPuntos = True
                     End If
                 End If
 
@@ -313,73 +313,73 @@ Public NotInheritable Class CardPaymentFlow
 
             ' Takes the two characters six positions past the marker, padded to three. For
             ' example, "01" is sent as "001".
-            If principal.acv.respuestaC51.Contains(StringTable.ResolveString(18811664)) Then campos(23) = Mid(principal.acv.respuestaC51, InStr(principal.acv.respuestaC51, StringTable.ResolveString(18811664)) + 6, 2).PadLeft(3, "0"c)
+            If principal.CurrentTransaction.respuestaC51.Contains(StringTable.ResolveString(18811664)) Then campos(23) = Mid(principal.CurrentTransaction.respuestaC51, InStr(principal.CurrentTransaction.respuestaC51, StringTable.ResolveString(18811664)) + 6, 2).PadLeft(3, "0"c)
 
-            If principal.acv.ModoLectura = StringTable.ResolveString(18811466) Then
-                If PinpadSerialLink.ExtractTokenE2(principal.acv.respuestaC51) Then campos(55) = m.dn(principal.acv.tokenE2)
+            If principal.CurrentTransaction.ModoLectura = StringTable.ResolveString(18811466) Then
+                If PinpadSerialLink.ExtractTokenE2(principal.CurrentTransaction.respuestaC51) Then campos(55) = m.dn(principal.CurrentTransaction.tokenE2)
             End If
 
-            If m.dp() And principal.acv.utilizaPuntos = False Then
+            If m.dp() And principal.CurrentTransaction.utilizaPuntos = False Then
                 campos(58) = StringTable.ResolveString(18849344)
-            ElseIf principal.acv.utilizaPuntos Then
+            ElseIf principal.CurrentTransaction.utilizaPuntos Then
                 ' The redemption request repeats the amount in cents, as 12 digits, exactly like
                 ' field 4.
-                campos(58) = StringTable.ResolveString(18849395) & Convert.ToInt64(principal.acv.importe * 100).ToString.PadLeft(12, "0"c) & StringTable.ResolveString(18832425)
+                campos(58) = StringTable.ResolveString(18849395) & Convert.ToInt64(principal.CurrentTransaction.importe * 100).ToString.PadLeft(12, "0"c) & StringTable.ResolveString(18832425)
             End If
 
             campos(3) = ProcessingCode
             ' The amount is sent in cents as 12 digits, with Convert.ToInt64 rounding to the
             ' nearest whole cent. For example, 123.45 becomes "000000012345".
-            campos(4) = Convert.ToInt64(principal.acv.importe * 100).ToString.PadLeft(12, "0"c)
+            campos(4) = Convert.ToInt64(principal.CurrentTransaction.importe * 100).ToString.PadLeft(12, "0"c)
             ' The sale time is moved back by diferenciaHoraria hours. With a value of 6, 14:00 is
             ' sent as 08:00.
-            campos(7) = principal.acv.fecha.AddHours(-variablesGlobales.CurrentSession.diferenciaHoraria).ToString(StringTable.ResolveString(18811694))
+            campos(7) = principal.CurrentTransaction.fecha.AddHours(-variablesGlobales.CurrentSession.diferenciaHoraria).ToString(StringTable.ResolveString(18811694))
             ' This keeps only the last five digits of the trace number: 1234567 gives "34567" and
             ' 42 gives "00042".
-            campos(11) = Right(principal.acv.id_systemTraceNumber.ToString.PadLeft(5, "0"c), 5) & StringTable.ResolveString(18811711)
-            campos(12) = principal.acv.fecha.ToString(StringTable.ResolveString(18811847))
-            campos(13) = principal.acv.fecha.ToString(StringTable.ResolveString(18811856)) 'fecha acreditable
-            campos(17) = principal.acv.fecha.ToString(StringTable.ResolveString(18811856))
+            campos(11) = Right(principal.CurrentTransaction.id_systemTraceNumber.ToString.PadLeft(5, "0"c), 5) & StringTable.ResolveString(18811711)
+            campos(12) = principal.CurrentTransaction.fecha.ToString(StringTable.ResolveString(18811847))
+            campos(13) = principal.CurrentTransaction.fecha.ToString(StringTable.ResolveString(18811856)) 'fecha acreditable
+            campos(17) = principal.CurrentTransaction.fecha.ToString(StringTable.ResolveString(18811856))
             campos(22) = PosEntryMode
             campos(32) = StringTable.ResolveString(18814362)
 
-            campos(37) = principal.acv.id_transaccion.ToString.PadLeft(12, "0"c)
+            campos(37) = principal.CurrentTransaction.id_transaccion.ToString.PadLeft(12, "0"c)
             ' The terminal is padded to 8 digits, so 1234 becomes "00001234".
-            campos(41) = principal.acv.terminal.ToString.PadLeft(8, "0"c) & StringTable.ResolveString(18811876)
+            campos(41) = principal.CurrentTransaction.terminal.ToString.PadLeft(8, "0"c) & StringTable.ResolveString(18811876)
             ' The affiliation is padded with spaces on the right to 19 characters before the fixed
             ' suffix is added.
-            campos(48) = principal.acv.numAfiliacion.ToString.PadRight(19, " "c) & StringTable.ResolveString(18811895)
+            campos(48) = principal.CurrentTransaction.numAfiliacion.ToString.PadRight(19, " "c) & StringTable.ResolveString(18811895)
 
             campos(49) = StringTable.ResolveString(18811782)
             ' BuildRequestFrame reads nivelCAT and the tokens. It must therefore run after
             ' ValidateAmount and ParseCardResponse have set them.
             campos(63) = BuildRequestFrame()
 
-            principal.acv.ISOventa = m.dp(StringTable.ResolveString(18811816) & empaquetador.Pack(campos, StringTable.ResolveString(18811788)))
+            principal.CurrentTransaction.ISOventa = m.dp(StringTable.ResolveString(18811816) & empaquetador.Pack(campos, StringTable.ResolveString(18811788)))
 
             Return True
         Catch ex As Exception
-            principal.acv.causaDenegada = StringTable.ResolveString(18849290)
-            principal.acv.exMSG = m.dp(ex.ToString)
+            principal.CurrentTransaction.causaDenegada = StringTable.ResolveString(18849290)
+            principal.CurrentTransaction.exMSG = m.dp(ex.ToString)
             m.aot(String.Empty, ex.ToString)
             Return False
         End Try
     End Function
 
     Public Shared Function SetPosEntryMode() As Boolean
-        If principal.acv.ModoLectura = StringTable.ResolveString(18811466) Then
-            If principal.acv.respuestaC51.Contains(StringTable.ResolveString(18811473)) Then
+        If principal.CurrentTransaction.ModoLectura = StringTable.ResolveString(18811466) Then
+            If principal.CurrentTransaction.respuestaC51.Contains(StringTable.ResolveString(18811473)) Then
                 PosEntryMode = StringTable.ResolveString(18811488)
-            ElseIf (principal.acv.respuestaC51.Contains(StringTable.ResolveString(18811502))) Then
+            ElseIf (principal.CurrentTransaction.respuestaC51.Contains(StringTable.ResolveString(18811502))) Then
                 PosEntryMode = StringTable.ResolveString(18811513)
             Else
                 ' If the marker is absent, InStr returns 0 and the two characters at positions 6
                 ' and 7 are used instead.
-                PosEntryMode = Mid(principal.acv.respuestaC51, InStr(principal.acv.respuestaC51, StringTable.ResolveString(18811399)) + 6, 2) & StringTable.ResolveString(18812020)
+                PosEntryMode = Mid(principal.CurrentTransaction.respuestaC51, InStr(principal.CurrentTransaction.respuestaC51, StringTable.ResolveString(18811399)) + 6, 2) & StringTable.ResolveString(18812020)
             End If
-        ElseIf principal.acv.ModoLectura = StringTable.ResolveString(18811408) Then
+        ElseIf principal.CurrentTransaction.ModoLectura = StringTable.ResolveString(18811408) Then
             PosEntryMode = StringTable.ResolveString(18811427)
-        ElseIf principal.acv.ModoLectura = StringTable.ResolveString(18811433) Then
+        ElseIf principal.CurrentTransaction.ModoLectura = StringTable.ResolveString(18811433) Then
             PosEntryMode = StringTable.ResolveString(18811584)
         Else
             PosEntryMode = StringTable.ResolveString(18811598)
@@ -394,28 +394,28 @@ Public NotInheritable Class CardPaymentFlow
 
         ' Plan parameters are always concatenated in this order: diferimiento, parcializacion,
         ' tipoPlan.
-        Dim CatParamentro As String = StringTable.ResolveString(18849314) & principal.acv.diferimiento & principal.acv.parcializacion & principal.acv.tipoPlan
+        Dim CatParamentro As String = StringTable.ResolveString(18849314) & principal.CurrentTransaction.diferimiento & principal.CurrentTransaction.parcializacion & principal.CurrentTransaction.tipoPlan
         Dim TipoEntrada As String = StringTable.ResolveString(18814404)
 
-        If principal.acv.terminalAutoAtendida = StringTable.ResolveString(18811711) Then TipoEntrada = StringTable.ResolveString(18811604)
+        If principal.CurrentTransaction.terminalAutoAtendida = StringTable.ResolveString(18811711) Then TipoEntrada = StringTable.ResolveString(18811604)
 
         Dim paramCargo As String = StringTable.ResolveString(18811613) & TipoEntrada
         Dim lenCargo As String
 
-        If principal.acv.ModoLectura = StringTable.ResolveString(18811466) Then
-            If principal.acv.descripcion <= 2 Then
-                Cadenaseguridad = StringTable.ResolveString(18811634) & paramCargo & BuildTerminalTags() & principal.acv.tokenES & principal.acv.tokenEZ
+        If principal.CurrentTransaction.ModoLectura = StringTable.ResolveString(18811466) Then
+            If principal.CurrentTransaction.descripcion <= 2 Then
+                Cadenaseguridad = StringTable.ResolveString(18811634) & paramCargo & BuildTerminalTags() & principal.CurrentTransaction.tokenES & principal.CurrentTransaction.tokenEZ
                 lenCargo = StringTable.ResolveString(18817684)
             Else
-                Cadenaseguridad = StringTable.ResolveString(18811634) & paramCargo & CatParamentro & BuildTerminalTags() & principal.acv.tokenES & principal.acv.tokenEZ
+                Cadenaseguridad = StringTable.ResolveString(18811634) & paramCargo & CatParamentro & BuildTerminalTags() & principal.CurrentTransaction.tokenES & principal.CurrentTransaction.tokenEZ
                 lenCargo = StringTable.ResolveString(18817692)
             End If
         Else
-            If principal.acv.descripcion <= 2 Then
-                Cadenaseguridad = StringTable.ResolveString(18811634) & paramCargo & BuildTerminalTags() & principal.acv.tokenES & principal.acv.tokenEY & principal.acv.tokenEZ
+            If principal.CurrentTransaction.descripcion <= 2 Then
+                Cadenaseguridad = StringTable.ResolveString(18811634) & paramCargo & BuildTerminalTags() & principal.CurrentTransaction.tokenES & principal.CurrentTransaction.tokenEY & principal.CurrentTransaction.tokenEZ
                 lenCargo = StringTable.ResolveString(18817692)
             Else
-                Cadenaseguridad = StringTable.ResolveString(18811634) & paramCargo & CatParamentro & BuildTerminalTags() & principal.acv.tokenES & principal.acv.tokenEY & principal.acv.tokenEZ
+                Cadenaseguridad = StringTable.ResolveString(18811634) & paramCargo & CatParamentro & BuildTerminalTags() & principal.CurrentTransaction.tokenES & principal.CurrentTransaction.tokenEY & principal.CurrentTransaction.tokenEZ
                 lenCargo = StringTable.ResolveString(18811549)
             End If
         End If
@@ -433,8 +433,8 @@ Public NotInheritable Class CardPaymentFlow
         Dim ModoLectura As String = String.Empty
 
         ' This local ModoLectura holds the single-character tag value. It is separate from
-        ' principal.acv.ModoLectura.
-        If principal.acv.ModoLectura = StringTable.ResolveString(18811466) Then
+        ' principal.CurrentTransaction.ModoLectura.
+        If principal.CurrentTransaction.ModoLectura = StringTable.ResolveString(18811466) Then
             ModoLectura = StringTable.ResolveString(18811711)
         Else
             ModoLectura = StringTable.ResolveString(18812028)
@@ -443,50 +443,50 @@ Public NotInheritable Class CardPaymentFlow
         ' For that self-service value, longitudCargo and Afiliacion always change together.
         Dim longitudCargo As String = StringTable.ResolveString(18811549)
         Dim Afiliacion As String = StringTable.ResolveString(18812020)
-        If principal.acv.terminalAutoAtendida = StringTable.ResolveString(18811711) Then
+        If principal.CurrentTransaction.terminalAutoAtendida = StringTable.ResolveString(18811711) Then
             Afiliacion = StringTable.ResolveString(18812028)
             longitudCargo = StringTable.ResolveString(18811557)
         End If
 
-        ipm_power_pos_info = StringTable.ResolveString(18811565) & principal.acv.terminalAutoAtendida & StringTable.ResolveString(18811202) & ModoLectura & principal.acv.nivelCAT & longitudCargo & Afiliacion
+        ipm_power_pos_info = StringTable.ResolveString(18811565) & principal.CurrentTransaction.terminalAutoAtendida & StringTable.ResolveString(18811202) & ModoLectura & principal.CurrentTransaction.nivelCAT & longitudCargo & Afiliacion
 
         Return ipm_power_pos_info
     End Function
 
     Public Shared Function SendSale() As Boolean
         Try
-            AppContext.apv().aqy().afz().Text = StringTable.ResolveString(18811212)
-            AppContext.apv().aqy().__nbadf3f80600e60880f8d2f0e().Text = StringTable.ResolveString(18812584)
+            DraroDex.ProgressLabel.Text = StringTable.ResolveString(18811212)
+            DraroDex.InstructionLabel.Text = StringTable.ResolveString(18812584)
             m.dm(0.01)
 
-            principal.acv.respuestaISOventa = m.dm(StringTable.ResolveString(18811254) & principal.acv.ISOventa, StringTable.ResolveString(18817713))
+            principal.CurrentTransaction.respuestaISOventa = m.dm(StringTable.ResolveString(18811254) & principal.CurrentTransaction.ISOventa, StringTable.ResolveString(18817713))
 
-            If principal.acv.respuestaISOventa = StringTable.ResolveString(18811145) Then
-                AppContext.apv().aqy().afz().Text = StringTable.ResolveString(18849331)
-                AppContext.apv().aqy().__nbadf3f80600e60880f8d2f0e().Text = StringTable.ResolveString(18849512)
+            If principal.CurrentTransaction.respuestaISOventa = StringTable.ResolveString(18811145) Then
+                DraroDex.ProgressLabel.Text = StringTable.ResolveString(18849331)
+                DraroDex.InstructionLabel.Text = StringTable.ResolveString(18849512)
                 ' When the reversal succeeds, SendSale goes on to return True. ProcessSale then
                 ' handles the reversal reply, not a sale reply.
                 If Not ReverseTransaction(68) Then
-                    principal.acv.causaDenegada = StringTable.ResolveString(18849423)
+                    principal.CurrentTransaction.causaDenegada = StringTable.ResolveString(18849423)
                     Return False
                 End If
             End If
 
-            If principal.acv.respuestaISOventa = StringTable.ResolveString(18811184) Then
-                principal.acv.causaDenegada = StringTable.ResolveString(18811184)
+            If principal.CurrentTransaction.respuestaISOventa = StringTable.ResolveString(18811184) Then
+                principal.CurrentTransaction.causaDenegada = StringTable.ResolveString(18811184)
                 Return False
             End If
 
-            If principal.acv.respuestaISOventa = StringTable.ResolveString(18811163) Then
-                principal.acv.causaDenegada = StringTable.ResolveString(18811163)
+            If principal.CurrentTransaction.respuestaISOventa = StringTable.ResolveString(18811163) Then
+                principal.CurrentTransaction.causaDenegada = StringTable.ResolveString(18811163)
                 Return False
             End If
 
             Return True
 
         Catch ex As Exception
-            principal.acv.causaDenegada = StringTable.ResolveString(18817724)
-            principal.acv.exMSG = m.dp(ex.ToString)
+            principal.CurrentTransaction.causaDenegada = StringTable.ResolveString(18817724)
+            principal.CurrentTransaction.exMSG = m.dp(ex.ToString)
             m.aot(String.Empty, ex.ToString)
             Return False
         End Try
@@ -497,45 +497,45 @@ Public NotInheritable Class CardPaymentFlow
             ' Setting the count before sending makes ProcessSaleResponse read respuestaISOreverso
             ' instead of respuestaISOventa. It also stops ShowFinalStatus from starting another
             ' reversal.
-            principal.acv.intentosReverso = 1
-            principal.acv.motivoReverso = CStr(motivo)
+            principal.CurrentTransaction.intentosReverso = 1
+            principal.CurrentTransaction.motivoReverso = CStr(motivo)
 
             Dim empaquetador As New FieldPacker
             Dim campos(129) As String
-            Dim fechaReverso As Date = principal.acv.fecha.AddSeconds(variablesGlobales.CurrentSession.timeoutMensajes)
-            If principal.acv.respuestaC51.Contains(StringTable.ResolveString(18811664)) Then campos(23) = Mid(principal.acv.respuestaC51, InStr(principal.acv.respuestaC51, StringTable.ResolveString(18811664)) + 6, 2).PadLeft(3, "0"c)
+            Dim fechaReverso As Date = principal.CurrentTransaction.fecha.AddSeconds(variablesGlobales.CurrentSession.timeoutMensajes)
+            If principal.CurrentTransaction.respuestaC51.Contains(StringTable.ResolveString(18811664)) Then campos(23) = Mid(principal.CurrentTransaction.respuestaC51, InStr(principal.CurrentTransaction.respuestaC51, StringTable.ResolveString(18811664)) + 6, 2).PadLeft(3, "0"c)
 
             Dim codigo_autorizacion_venta As String
 
             ' When the sale has no approval number, a fixed placeholder is sent in field 38.
-            If principal.acv.numAprobacion = String.Empty Then codigo_autorizacion_venta = StringTable.ResolveString(18849458) Else codigo_autorizacion_venta = principal.acv.numAprobacion
+            If principal.CurrentTransaction.numAprobacion = String.Empty Then codigo_autorizacion_venta = StringTable.ResolveString(18849458) Else codigo_autorizacion_venta = principal.CurrentTransaction.numAprobacion
 
             ' Field 55 is only added when called with the same reason ShowFinalStatus passes.
             If motivo = StringTable.ResolveString(18813979) Then campos(55) = m.dn(m.aol())
 
             Dim ModoLectura As String = StringTable.ResolveString(18814404)
 
-            If principal.acv.terminalAutoAtendida = StringTable.ResolveString(18811711) Then ModoLectura = StringTable.ResolveString(18811604)
+            If principal.CurrentTransaction.terminalAutoAtendida = StringTable.ResolveString(18811711) Then ModoLectura = StringTable.ResolveString(18811604)
 
             Dim paramCargo As String = StringTable.ResolveString(18811613) & ModoLectura
             Dim Cadenaseguridad As String
             Dim bit_map_power As String
 
-            If (principal.acv.parcializacion = StringTable.ResolveString(18814644)) Or (Not motivo = StringTable.ResolveString(18849471)) Then 'Pago de contado y sin meses sin intereses
-                If principal.acv.ModoLectura = StringTable.ResolveString(18811466) Then
-                    Cadenaseguridad = StringTable.ResolveString(18811634) & paramCargo & BuildTerminalTags() & principal.acv.tokenES & principal.acv.tokenEZ
+            If (principal.CurrentTransaction.parcializacion = StringTable.ResolveString(18814644)) Or (Not motivo = StringTable.ResolveString(18849471)) Then 'Pago de contado y sin meses sin intereses
+                If principal.CurrentTransaction.ModoLectura = StringTable.ResolveString(18811466) Then
+                    Cadenaseguridad = StringTable.ResolveString(18811634) & paramCargo & BuildTerminalTags() & principal.CurrentTransaction.tokenES & principal.CurrentTransaction.tokenEZ
                     bit_map_power = 6
                 Else
-                    Cadenaseguridad = StringTable.ResolveString(18811634) & paramCargo & BuildTerminalTags() & principal.acv.tokenES & principal.acv.tokenEY & principal.acv.tokenEZ
+                    Cadenaseguridad = StringTable.ResolveString(18811634) & paramCargo & BuildTerminalTags() & principal.CurrentTransaction.tokenES & principal.CurrentTransaction.tokenEY & principal.CurrentTransaction.tokenEZ
                     bit_map_power = 7
                 End If
             Else  'Pago con meses sin intereses
-                Dim CatParamentro As String = StringTable.ResolveString(18849314) & principal.acv.diferimiento & principal.acv.parcializacion & principal.acv.tipoPlan
-                If principal.acv.ModoLectura = StringTable.ResolveString(18811466) Then
-                    Cadenaseguridad = StringTable.ResolveString(18811634) & paramCargo & CatParamentro & BuildTerminalTags() & principal.acv.tokenES & principal.acv.tokenEZ
+                Dim CatParamentro As String = StringTable.ResolveString(18849314) & principal.CurrentTransaction.diferimiento & principal.CurrentTransaction.parcializacion & principal.CurrentTransaction.tipoPlan
+                If principal.CurrentTransaction.ModoLectura = StringTable.ResolveString(18811466) Then
+                    Cadenaseguridad = StringTable.ResolveString(18811634) & paramCargo & CatParamentro & BuildTerminalTags() & principal.CurrentTransaction.tokenES & principal.CurrentTransaction.tokenEZ
                     bit_map_power = 7
                 Else
-                    Cadenaseguridad = StringTable.ResolveString(18811634) & paramCargo & CatParamentro & BuildTerminalTags() & principal.acv.tokenES & principal.acv.tokenEY & principal.acv.tokenEZ
+                    Cadenaseguridad = StringTable.ResolveString(18811634) & paramCargo & CatParamentro & BuildTerminalTags() & principal.CurrentTransaction.tokenES & principal.CurrentTransaction.tokenEY & principal.CurrentTransaction.tokenEZ
                     bit_map_power = 8
                 End If
             End If
@@ -547,42 +547,42 @@ Public NotInheritable Class CardPaymentFlow
             Cadenaseguridad = segCount & Cadenaseguridad
 
             campos(3) = ProcessingCode
-            campos(4) = Convert.ToInt64(principal.acv.importe * 100).ToString.PadLeft(12, "0"c)
+            campos(4) = Convert.ToInt64(principal.CurrentTransaction.importe * 100).ToString.PadLeft(12, "0"c)
             campos(7) = fechaReverso.AddHours(-variablesGlobales.CurrentSession.diferenciaHoraria).ToString(StringTable.ResolveString(18811694))
-            campos(11) = Right(principal.acv.id_systemTraceNumber.ToString.PadLeft(5, "0"c), 5) & (principal.acv.intentosReverso + 1).ToString
+            campos(11) = Right(principal.CurrentTransaction.id_systemTraceNumber.ToString.PadLeft(5, "0"c), 5) & (principal.CurrentTransaction.intentosReverso + 1).ToString
             campos(12) = fechaReverso.ToString(StringTable.ResolveString(18811847))
             campos(13) = fechaReverso.ToString(StringTable.ResolveString(18811856)) 'fecha acreditable
             campos(15) = fechaReverso.ToString(StringTable.ResolveString(18811856))
             campos(17) = fechaReverso.ToString(StringTable.ResolveString(18811856))
             campos(22) = PosEntryMode
             campos(32) = StringTable.ResolveString(18814362)
-            campos(37) = principal.acv.id_transaccion.ToString.PadLeft(12, "0"c)
+            campos(37) = principal.CurrentTransaction.id_transaccion.ToString.PadLeft(12, "0"c)
             campos(38) = codigo_autorizacion_venta
             campos(39) = CStr(motivo)
             campos(41) = variablesGlobales.CurrentSession.id_terminal.ToString.PadLeft(8, "0"c) & StringTable.ResolveString(18811876)
-            campos(48) = principal.acv.numAfiliacion.ToString.PadRight(19, " "c) & StringTable.ResolveString(18811895)
+            campos(48) = principal.CurrentTransaction.numAfiliacion.ToString.PadRight(19, " "c) & StringTable.ResolveString(18811895)
             campos(49) = StringTable.ResolveString(18811782)
             campos(63) = Cadenaseguridad
 
             ' Field 90 is built from the sale's fecha, not fechaReverso, so every retry refers
             ' back to the same original sale.
-            campos(90) = StringTable.ResolveString(18811788) & principal.acv.id_transaccion.ToString.PadLeft(12, "0"c) & principal.acv.fecha.ToString(StringTable.ResolveString(18811856)) & principal.acv.fecha.ToString(StringTable.ResolveString(18811847)) & StringTable.ResolveString(18814644) & principal.acv.fecha.ToString(StringTable.ResolveString(18811856)) & StringTable.ResolveString(18811803)
+            campos(90) = StringTable.ResolveString(18811788) & principal.CurrentTransaction.id_transaccion.ToString.PadLeft(12, "0"c) & principal.CurrentTransaction.fecha.ToString(StringTable.ResolveString(18811856)) & principal.CurrentTransaction.fecha.ToString(StringTable.ResolveString(18811847)) & StringTable.ResolveString(18814644) & principal.CurrentTransaction.fecha.ToString(StringTable.ResolveString(18811856)) & StringTable.ResolveString(18811803)
 
-            principal.acv.ISOreverso = m.dp(StringTable.ResolveString(18811816) & empaquetador.Pack(campos, StringTable.ResolveString(18811839)))
-            principal.acv.respuestaISOreverso = m.dm(StringTable.ResolveString(18811254) & principal.acv.ISOreverso, StringTable.ResolveString(18811138))
+            principal.CurrentTransaction.ISOreverso = m.dp(StringTable.ResolveString(18811816) & empaquetador.Pack(campos, StringTable.ResolveString(18811839)))
+            principal.CurrentTransaction.respuestaISOreverso = m.dm(StringTable.ResolveString(18811254) & principal.CurrentTransaction.ISOreverso, StringTable.ResolveString(18811138))
 
-            If principal.acv.respuestaISOreverso = StringTable.ResolveString(18811145) Then
-                AppContext.apv().aqy().afz().Text = StringTable.ResolveString(18849331)
+            If principal.CurrentTransaction.respuestaISOreverso = StringTable.ResolveString(18811145) Then
+                DraroDex.ProgressLabel.Text = StringTable.ResolveString(18849331)
                 ' The loop stops once a reply differs from the first one that triggered the
                 ' retries, or once intentosReverso reaches 7. It starts at 1 and SendReversal adds
                 ' 1 before each send, so there are at most six retries and seven reversal messages
                 ' in all.
-                While (principal.acv.respuestaISOreverso = StringTable.ResolveString(18811145) And principal.acv.intentosReverso < 7)
-                    AppContext.apv().aqy().__nbadf3f80600e60880f8d2f0e().Text = StringTable.ResolveString(18849101) & (principal.acv.intentosReverso + 1)
+                While (principal.CurrentTransaction.respuestaISOreverso = StringTable.ResolveString(18811145) And principal.CurrentTransaction.intentosReverso < 7)
+                    DraroDex.InstructionLabel.Text = StringTable.ResolveString(18849101) & (principal.CurrentTransaction.intentosReverso + 1)
                     SendReversal(campos)
                 End While
 
-                If principal.acv.respuestaISOreverso = StringTable.ResolveString(18811145) Then Return False
+                If principal.CurrentTransaction.respuestaISOreverso = StringTable.ResolveString(18811145) Then Return False
             End If
 
             Return True
@@ -596,7 +596,7 @@ Public NotInheritable Class CardPaymentFlow
     Public Shared Function SendReversal(ByVal fileLines() As String) As Boolean
 
         Try
-            principal.acv.intentosReverso = principal.acv.intentosReverso + 1
+            principal.CurrentTransaction.intentosReverso = principal.CurrentTransaction.intentosReverso + 1
 
             Dim empaquetador As New FieldPacker
             Dim campos(129) As String
@@ -604,7 +604,7 @@ Public NotInheritable Class CardPaymentFlow
             ' Each retry moves the message time further from the sale. For example, with
             ' timeoutMensajes 30, timeoutReversos 10 and intentosReverso 3, the time is fecha plus
             ' 60 seconds.
-            Dim fechaReverso As Date = principal.acv.fecha.AddSeconds(variablesGlobales.CurrentSession.timeoutMensajes + variablesGlobales.CurrentSession.timeoutReversos * principal.acv.intentosReverso)
+            Dim fechaReverso As Date = principal.CurrentTransaction.fecha.AddSeconds(variablesGlobales.CurrentSession.timeoutMensajes + variablesGlobales.CurrentSession.timeoutReversos * principal.CurrentTransaction.intentosReverso)
 
             ' Every field except the time and trace fields is copied from the first reversal's
             ' array, so both messages describe the same sale and reason.
@@ -613,7 +613,7 @@ Public NotInheritable Class CardPaymentFlow
             campos(7) = fechaReverso.AddHours(-variablesGlobales.CurrentSession.diferenciaHoraria).ToString(StringTable.ResolveString(18811694))
             ' SendReversal has already incremented intentosReverso, so the first retry ends its
             ' trace field in 3 and the sixth in 8. The suffix therefore always stays one digit.
-            campos(11) = Right(principal.acv.id_systemTraceNumber.ToString.PadLeft(5, "0"c), 5) & (principal.acv.intentosReverso + 1).ToString
+            campos(11) = Right(principal.CurrentTransaction.id_systemTraceNumber.ToString.PadLeft(5, "0"c), 5) & (principal.CurrentTransaction.intentosReverso + 1).ToString
             campos(12) = fechaReverso.ToString(StringTable.ResolveString(18811847))
             campos(13) = fechaReverso.ToString(StringTable.ResolveString(18811856))
             campos(15) = fechaReverso.ToString(StringTable.ResolveString(18811856))
@@ -631,8 +631,8 @@ Public NotInheritable Class CardPaymentFlow
             campos(63) = fileLines(63)
             campos(90) = fileLines(90)
 
-            principal.acv.ISOreverso = m.dp(StringTable.ResolveString(18811816) & empaquetador.Pack(campos, StringTable.ResolveString(18849138)))
-            principal.acv.respuestaISOreverso = m.dm(StringTable.ResolveString(18811254) & principal.acv.ISOreverso, StringTable.ResolveString(18811138))
+            principal.CurrentTransaction.ISOreverso = m.dp(StringTable.ResolveString(18811816) & empaquetador.Pack(campos, StringTable.ResolveString(18849138)))
+            principal.CurrentTransaction.respuestaISOreverso = m.dm(StringTable.ResolveString(18811254) & principal.CurrentTransaction.ISOreverso, StringTable.ResolveString(18811138))
 
             Return True
         Catch ex As Exception
@@ -667,16 +667,16 @@ Public NotInheritable Class CardPaymentFlow
 
     Public Shared Function ProcessSaleResponse() As Boolean ' Termina la Transaccion
         Try
-            AppContext.apv().aqy().afz().Text = StringTable.ResolveString(18811335)
-            AppContext.apv().aqy().__nbadf3f80600e60880f8d2f0e().Text = StringTable.ResolveString(18812584)
+            DraroDex.ProgressLabel.Text = StringTable.ResolveString(18811335)
+            DraroDex.InstructionLabel.Text = StringTable.ResolveString(18812584)
 
             Dim respuestaISO As String
             ' After any reversal attempt, the result comes from the reversal reply, even when
             ' SendSale itself returned True.
-            If principal.acv.intentosReverso >= 1 Then
-                respuestaISO = principal.acv.respuestaISOreverso
+            If principal.CurrentTransaction.intentosReverso >= 1 Then
+                respuestaISO = principal.CurrentTransaction.respuestaISOreverso
             Else
-                respuestaISO = principal.acv.respuestaISOventa
+                respuestaISO = principal.CurrentTransaction.respuestaISOventa
             End If
 
             respuestaISO = m.dn(respuestaISO)
@@ -691,36 +691,36 @@ Public NotInheritable Class CardPaymentFlow
             Dim rh_response_code As String = unpackedFields(129)
 
             If Not IsNothing(unpackedFields(38)) Then
-                principal.acv.numAprobacion = unpackedFields(38)
+                principal.CurrentTransaction.numAprobacion = unpackedFields(38)
             End If
 
             ' The three key-flag codes only set banderaLLaves. They leave status and causaDenegada
             ' as they were.
             Select Case unpackedFields(39)
                 Case StringTable.ResolveString(18813264)
-                    principal.acv.banderaLLaves = 3
+                    principal.CurrentTransaction.banderaLLaves = 3
                 Case StringTable.ResolveString(18813229)
-                    principal.acv.banderaLLaves = 4
+                    principal.CurrentTransaction.banderaLLaves = 4
                 Case StringTable.ResolveString(18813613)
-                    principal.acv.banderaLLaves = 5
+                    principal.CurrentTransaction.banderaLLaves = 5
                 Case Else
                     If unpackedFields(39) = StringTable.ResolveString(18814644) Then 'Aprobado
                         If rh_response_code = StringTable.ResolveString(18817713) Then
-                            principal.acv.status = 2
+                            principal.CurrentTransaction.status = 2
                         ElseIf rh_response_code = StringTable.ResolveString(18811138) Then
-                            principal.acv.status = 1
-                            principal.acv.causaDenegada = StringTable.ResolveString(18849081)
+                            principal.CurrentTransaction.status = 1
+                            principal.CurrentTransaction.causaDenegada = StringTable.ResolveString(18849081)
                         End If
 
-                        If principal.acv.ModoLectura = StringTable.ResolveString(18811466) Then
+                        If principal.CurrentTransaction.ModoLectura = StringTable.ResolveString(18811466) Then
                             If Not IsNothing(unpackedFields(55)) AndAlso (unpackedFields(55).StartsWith(StringTable.ResolveString(18817365)) Or unpackedFields(55).ToString.StartsWith(StringTable.ResolveString(18817380))) Then
-                                principal.acv.conSciptEMV = True
+                                principal.CurrentTransaction.conSciptEMV = True
                                 Dim codigoAutorizacion As String = ComputeAuthCode(unpackedFields(55).ToString)
                             End If
                         End If
                     Else
-                        principal.acv.status = 1 'Declinada
-                        principal.acv.causaDenegada = Sentinel.bg(unpackedFields(39))
+                        principal.CurrentTransaction.status = 1 'Declinada
+                        principal.CurrentTransaction.causaDenegada = Sentinel.bg(unpackedFields(39))
                     End If
 
                     ' The 12 characters from the marker carry the key flag at position 11 and the
@@ -729,13 +729,13 @@ Public NotInheritable Class CardPaymentFlow
                     If unpackedFields(63).Contains(StringTable.ResolveString(18811294)) Then
                         Dim codigosDeError As String = Mid(unpackedFields(63).ToString, InStr(unpackedFields(63).ToString, StringTable.ResolveString(18811294)), 12)
 
-                        principal.acv.banderaLLaves = CInt(Mid(codigosDeError, 11, 1))
-                        principal.acv.banderaBines = CInt(Mid(codigosDeError, 12, 1))
+                        principal.CurrentTransaction.banderaLLaves = CInt(Mid(codigosDeError, 11, 1))
+                        principal.CurrentTransaction.banderaBines = CInt(Mid(codigosDeError, 12, 1))
 
-                        If principal.acv.banderaBines = 1 And unpackedFields(63).Contains(StringTable.ResolveString(18811301)) Then
+                        If principal.CurrentTransaction.banderaBines = 1 And unpackedFields(63).Contains(StringTable.ResolveString(18811301)) Then
                             ' When the BIN flag is 1, tokenET is the 376 characters that start at
                             ' its marker.
-                            principal.acv.tokenET = Mid(unpackedFields(63).ToString, InStr(unpackedFields(63).ToString, StringTable.ResolveString(18811301)), 376)
+                            principal.CurrentTransaction.tokenET = Mid(unpackedFields(63).ToString, InStr(unpackedFields(63).ToString, StringTable.ResolveString(18811301)), 376)
                         End If
                     End If
             End Select
@@ -751,8 +751,8 @@ Public NotInheritable Class CardPaymentFlow
 
             ' After a reversal, the register receives one of two fixed codes chosen by
             ' motivoReverso. The processor's code is not used.
-            If principal.acv.intentosReverso >= 1 Then
-                Select Case principal.acv.motivoReverso
+            If principal.CurrentTransaction.intentosReverso >= 1 Then
+                Select Case principal.CurrentTransaction.motivoReverso
                     Case StringTable.ResolveString(18849471)
                         SetEcrResult(StringTable.ResolveString(18814330), unpackedFields(39), masktarjeta)
                     Case Else
@@ -768,29 +768,29 @@ Public NotInheritable Class CardPaymentFlow
                 ' The offsets reach character 135, so shorter strings are skipped and keep their
                 ' earlier values. Amounts are cents: "000000012345" becomes 123.45.
                 If CadenaPinPadIAVE.Length >= 139 Then
-                    principal.acv.PuntosAnterior = CadenaPinPadIAVE.Substring(36, 10)
-                    principal.acv.PesosAnterior = Convert.ToInt64(CadenaPinPadIAVE.Substring(46, 12)) / 100
-                    principal.acv.PuntosRedimidos = CadenaPinPadIAVE.Substring(12, 10)
-                    principal.acv.PuntosDisponibles = CadenaPinPadIAVE.Substring(125, 10)
-                    principal.acv.PesosRedimidos = Convert.ToInt64(CadenaPinPadIAVE.Substring(0, 12)) / 100
-                    principal.acv.PesosDisponibles = Convert.ToInt64(CadenaPinPadIAVE.Substring(24, 12)) / 100
+                    principal.CurrentTransaction.PuntosAnterior = CadenaPinPadIAVE.Substring(36, 10)
+                    principal.CurrentTransaction.PesosAnterior = Convert.ToInt64(CadenaPinPadIAVE.Substring(46, 12)) / 100
+                    principal.CurrentTransaction.PuntosRedimidos = CadenaPinPadIAVE.Substring(12, 10)
+                    principal.CurrentTransaction.PuntosDisponibles = CadenaPinPadIAVE.Substring(125, 10)
+                    principal.CurrentTransaction.PesosRedimidos = Convert.ToInt64(CadenaPinPadIAVE.Substring(0, 12)) / 100
+                    principal.CurrentTransaction.PesosDisponibles = Convert.ToInt64(CadenaPinPadIAVE.Substring(24, 12)) / 100
                 End If
             Else
                 ' With no points data, all six balances are zeroed so no values from an earlier
                 ' sale are shown.
-                principal.acv.PuntosAnterior = 0
-                principal.acv.PesosAnterior = 0
-                principal.acv.PuntosDisponibles = 0
-                principal.acv.PesosDisponibles = 0
-                principal.acv.PuntosRedimidos = 0
-                principal.acv.PesosRedimidos = 0
+                principal.CurrentTransaction.PuntosAnterior = 0
+                principal.CurrentTransaction.PesosAnterior = 0
+                principal.CurrentTransaction.PuntosDisponibles = 0
+                principal.CurrentTransaction.PesosDisponibles = 0
+                principal.CurrentTransaction.PuntosRedimidos = 0
+                principal.CurrentTransaction.PesosRedimidos = 0
             End If
 
             Return True
 
         Catch ex As Exception
-            principal.acv.causaDenegada = StringTable.ResolveString(18849248)
-            principal.acv.exMSG = m.dp(ex.ToString)
+            principal.CurrentTransaction.causaDenegada = StringTable.ResolveString(18849248)
+            principal.CurrentTransaction.exMSG = m.dp(ex.ToString)
             m.aot(String.Empty, ex.ToString)
             Return False
         End Try
@@ -877,38 +877,38 @@ Public NotInheritable Class CardPaymentFlow
             Dim codigo As Object = unpackedFields
 
             If codigo = StringTable.ResolveString(18814644) Then 'Aprobada
-                Dim acv As String = StringTable.ResolveString(18810948) & m.dp(principal.acv.numAprobacion.ToString.PadLeft(6, "0"c))
+                Dim acv As String = StringTable.ResolveString(18810948) & m.dp(principal.CurrentTransaction.numAprobacion.ToString.PadLeft(6, "0"c))
                 Dim addv As String = StringTable.ResolveString(18810963) & m.dp(secuencia.ToString.PadLeft(2, "0"c))
-                Dim det As String = StringTable.ResolveString(18810974) & principal.acv.fecha.ToString(StringTable.ResolveString(18810981))
-                Dim bileu As String = StringTable.ResolveString(18810974) & principal.acv.fecha.ToString(StringTable.ResolveString(18811847))
+                Dim det As String = StringTable.ResolveString(18810974) & principal.CurrentTransaction.fecha.ToString(StringTable.ResolveString(18810981))
+                Dim bileu As String = StringTable.ResolveString(18810974) & principal.CurrentTransaction.fecha.ToString(StringTable.ResolveString(18811847))
                 Dim longitud As String = StringTable.ResolveString(18810998) & acv & addv & codigoPromoc & det & bileu & StringTable.ResolveString(18810883)
                 ' The length is counted in hex pairs and written as four hex digits. For example,
                 ' 60 characters gives 30, sent as "001E".
                 Dim bileE1 As String = Hex(longitud.Length / 2).ToString.PadLeft(4, "0"c)
-                principal.acv.C54FinalECR = StringTable.ResolveString(18810916) & bileE1 & longitud & StringTable.ResolveString(18814233)
+                principal.CurrentTransaction.C54FinalECR = StringTable.ResolveString(18810916) & bileE1 & longitud & StringTable.ResolveString(18814233)
 
-                principal.acv.C54FinalECR = principal.acv.C54FinalECR & PinpadSerialLink.ComputeXorChecksum(principal.acv.C54FinalECR)
+                principal.CurrentTransaction.C54FinalECR = principal.CurrentTransaction.C54FinalECR & PinpadSerialLink.ComputeXorChecksum(principal.CurrentTransaction.C54FinalECR)
             ElseIf codigo = StringTable.ResolveString(18814289) Then
-                principal.acv.C54FinalECR = StringTable.ResolveString(18810929)
+                principal.CurrentTransaction.C54FinalECR = StringTable.ResolveString(18810929)
             ElseIf codigo = StringTable.ResolveString(18814330) Then
-                principal.acv.C54FinalECR = StringTable.ResolveString(18811026)
+                principal.CurrentTransaction.C54FinalECR = StringTable.ResolveString(18811026)
             ElseIf codigo = StringTable.ResolveString(18814233) Then
-                principal.acv.C54FinalECR = StringTable.ResolveString(18812160)
+                principal.CurrentTransaction.C54FinalECR = StringTable.ResolveString(18812160)
             Else
                 Dim abcd As String = StringTable.ResolveString(18817421)
                 Dim addv As String = StringTable.ResolveString(18810963) & m.dp(secuencia.ToString.PadLeft(2, "0"c))
-                Dim det As String = StringTable.ResolveString(18810974) & principal.acv.fecha.ToString(StringTable.ResolveString(18810981))
-                Dim bileu As String = StringTable.ResolveString(18810974) & principal.acv.fecha.ToString(StringTable.ResolveString(18811847))
+                Dim det As String = StringTable.ResolveString(18810974) & principal.CurrentTransaction.fecha.ToString(StringTable.ResolveString(18810981))
+                Dim bileu As String = StringTable.ResolveString(18810974) & principal.CurrentTransaction.fecha.ToString(StringTable.ResolveString(18811847))
                 Dim longitud As String = StringTable.ResolveString(18817432) & abcd & addv & codigoPromoc & det & bileu & StringTable.ResolveString(18810883)
                 Dim bileE1 As String = Hex(longitud.Length / 2).ToString.PadLeft(4, "0"c)
-                principal.acv.C54FinalECR = StringTable.ResolveString(18810916) & bileE1 & longitud & StringTable.ResolveString(18814233)
+                principal.CurrentTransaction.C54FinalECR = StringTable.ResolveString(18810916) & bileE1 & longitud & StringTable.ResolveString(18814233)
 
-                principal.acv.C54FinalECR = principal.acv.C54FinalECR & PinpadSerialLink.ComputeXorChecksum(principal.acv.C54FinalECR)
+                principal.CurrentTransaction.C54FinalECR = principal.CurrentTransaction.C54FinalECR & PinpadSerialLink.ComputeXorChecksum(principal.CurrentTransaction.C54FinalECR)
             End If
             Return True
         Catch ex As Exception
-            principal.acv.causaDenegada = StringTable.ResolveString(18817445)
-            principal.acv.exMSG = m.dp(ex.ToString)
+            principal.CurrentTransaction.causaDenegada = StringTable.ResolveString(18817445)
+            principal.CurrentTransaction.exMSG = m.dp(ex.ToString)
             m.aot(String.Empty, ex.ToString)
             Return False
         End Try
@@ -918,34 +918,34 @@ Public NotInheritable Class CardPaymentFlow
         Try
             ' An empty final reply means nothing is sent to the PIN pad and no late reversal is
             ' checked.
-            If principal.acv.C54FinalECR = String.Empty Then Exit Sub
-            AppContext.apv().aqy().afz().Text = StringTable.ResolveString(18822947)
-            AppContext.apv().aqy().__nbadf3f80600e60880f8d2f0e().Text = m.dm(CInt(principal.acv.status))
-            AppContext.apv().aqy().afz().Left = (AppContext.apv().aqy().ClientSize.Width / 2) - (AppContext.apv().aqy().afz().Width / 2)
+            If principal.CurrentTransaction.C54FinalECR = String.Empty Then Exit Sub
+            DraroDex.ProgressLabel.Text = StringTable.ResolveString(18822947)
+            DraroDex.InstructionLabel.Text = m.dm(CInt(principal.CurrentTransaction.status))
+            DraroDex.ProgressLabel.Left = (DraroDex.ClientSize.Width / 2) - (DraroDex.ProgressLabel.Width / 2)
 
             If variablesGlobales.CurrentSession.cat = False Then
-                AppContext.apv().aqy().__n43c15e00495fdc7dff35f315().Image = ImageResources.ii()
-                AppContext.apv().aqy().__n43c15e00495fdc7dff35f315().TabStop = False
-                AppContext.apv().aqy().afy().TabStop = True
-                AppContext.apv().aqy().__n43c15e00495fdc7dff35f315().Size = New Drawing.Size(164, 119)
-                AppContext.apv().aqy().__n43c15e00495fdc7dff35f315().Location = New System.Drawing.Point(156, 152)
-                AppContext.apv().aqy().__n43c15e00495fdc7dff35f315().Visible = True
+                DraroDex.TerminalPicture.Image = ImageResources.ii()
+                DraroDex.TerminalPicture.TabStop = False
+                DraroDex.GifPicture.TabStop = True
+                DraroDex.TerminalPicture.Size = New Drawing.Size(164, 119)
+                DraroDex.TerminalPicture.Location = New System.Drawing.Point(156, 152)
+                DraroDex.TerminalPicture.Visible = True
             End If
 
             m.dm(0.02)
 
-            principal.acv.C54FinalPinPad = PinpadSerialLink.ExchangeMessage(principal.acv.C54FinalECR)
+            principal.CurrentTransaction.C54FinalPinPad = PinpadSerialLink.ExchangeMessage(principal.CurrentTransaction.C54FinalECR)
 
             ' A late reversal happens only for an approved sale that has not been reversed yet,
             ' and only when the session allows it. The status is set to declined before the
             ' reversal is sent. A Nothing PIN pad reply throws on Contains and is caught below.
             If variablesGlobales.CurrentSession.genera_reverso40 And
-                principal.acv.C54FinalPinPad.Contains(StringTable.ResolveString(18849156)) And
-                principal.acv.intentosReverso = 0 And
-                principal.acv.status = 2 Then
+                principal.CurrentTransaction.C54FinalPinPad.Contains(StringTable.ResolveString(18849156)) And
+                principal.CurrentTransaction.intentosReverso = 0 And
+                principal.CurrentTransaction.status = 2 Then
 
-                principal.acv.status = 1
-                principal.acv.causaDenegada = StringTable.ResolveString(18849175)
+                principal.CurrentTransaction.status = 1
+                principal.CurrentTransaction.causaDenegada = StringTable.ResolveString(18849175)
                 ReverseTransaction(StringTable.ResolveString(18813979))
             End If
         Catch ex As Exception
@@ -956,65 +956,65 @@ Public NotInheritable Class CardPaymentFlow
     Public Shared Sub RunTransactionLoop()
         Dim contador As Integer = 0
         ' An approved sale must not carry a decline cause left over from an earlier step.
-        If principal.acv.status = 2 Then
-            principal.acv.causaDenegada = String.Empty
+        If principal.CurrentTransaction.status = 2 Then
+            principal.CurrentTransaction.causaDenegada = String.Empty
         End If
 
         Dim respuestaISO As String = String.Empty
 
-        If Not (principal.acv.titularTarjeta = String.Empty) Or Not IsNothing(principal.acv.titularTarjeta) Then
-            principal.acv.titularTarjeta = m.dn(StringTable.ResolveString(18812076), principal.acv.titularTarjeta)
+        If Not (principal.CurrentTransaction.titularTarjeta = String.Empty) Or Not IsNothing(principal.CurrentTransaction.titularTarjeta) Then
+            principal.CurrentTransaction.titularTarjeta = m.dn(StringTable.ResolveString(18812076), principal.CurrentTransaction.titularTarjeta)
         End If
-        principal.acv.transaccion_cerrada = False
+        principal.CurrentTransaction.transaccion_cerrada = False
 
 
-        While Not principal.acv.transaccion_cerrada
+        While Not principal.CurrentTransaction.transaccion_cerrada
             Try
-                principal.acv.cadenaEncriptada = (m.dq(principal.acv.terminal & variablesGlobales.TerminalId).ToString.ToLower)
+                principal.CurrentTransaction.cadenaEncriptada = (m.dq(principal.CurrentTransaction.terminal & variablesGlobales.TerminalId).ToString.ToLower)
 
-                respuestaISO = m.dm(principal.acv)
+                respuestaISO = m.dm(principal.CurrentTransaction)
                 Dim respuestaISOEncriptada As String = m.dp(respuestaISO)
                 Dim respuestaEncriptada As String = m.dm(StringTable.ResolveString(18823110) & respuestaISOEncriptada, 10, StringTable.ResolveString(18823130))
                 respuestaISO = m.dn(respuestaEncriptada)
                 If respuestaISO.StartsWith(StringTable.ResolveString(18823152)) Then
-                    principal.acv.transaccion_cerrada = True
+                    principal.CurrentTransaction.transaccion_cerrada = True
                     m.dm()
 
                     Exit While
                 Else
-                    principal.acv.transaccion_cerrada = False
+                    principal.CurrentTransaction.transaccion_cerrada = False
                     ' contador counts every reply that did not close the transaction, whatever its
                     ' value. The two exit branches below therefore depend on the position of the
                     ' reply as well as its value.
                     contador = contador + 1
                     If respuestaISO = StringTable.ResolveString(18823161) Then
                         m.aot(StringTable.ResolveString(18823095), respuestaISO)
-                        AppContext.apv().aqy().afz().Text = StringTable.ResolveString(18822669)
-                        AppContext.apv().aqy().__nbadf3f80600e60880f8d2f0e().Text = StringTable.ResolveString(18812584)
+                        DraroDex.ProgressLabel.Text = StringTable.ResolveString(18822669)
+                        DraroDex.InstructionLabel.Text = StringTable.ResolveString(18812584)
 
                         ' This reply ends the loop only if it is the fifth reply that did not
                         ' close the transaction.
                         If contador = 5 Then
-                            m.dm(StringTable.ResolveString(18849193) & principal.acv.id_transaccion, StringTable.ResolveString(18822864), StringTable.ResolveString(18822884), StringTable.ResolveString(18822786), StringTable.ResolveString(18811711))
+                            m.dm(StringTable.ResolveString(18849193) & principal.CurrentTransaction.id_transaccion, StringTable.ResolveString(18822864), StringTable.ResolveString(18822884), StringTable.ResolveString(18822786), StringTable.ResolveString(18811711))
                             m.aot(StringTable.ResolveString(18848848), String.Empty)
-                            principal.acv.status = 1
-                            principal.acv.causaDenegada = StringTable.ResolveString(18848848)
-                            principal.acv.AID = String.Empty
-                            principal.acv.ARQC = String.Empty
+                            principal.CurrentTransaction.status = 1
+                            principal.CurrentTransaction.causaDenegada = StringTable.ResolveString(18848848)
+                            principal.CurrentTransaction.AID = String.Empty
+                            principal.CurrentTransaction.ARQC = String.Empty
                             Exit While
                         End If
                     ElseIf respuestaISO = StringTable.ResolveString(18821772) And contador = 2 Then
-                        m.dm(StringTable.ResolveString(18849193) & principal.acv.id_transaccion, StringTable.ResolveString(18822864), StringTable.ResolveString(18822884), StringTable.ResolveString(18822786), StringTable.ResolveString(18811711))
+                        m.dm(StringTable.ResolveString(18849193) & principal.CurrentTransaction.id_transaccion, StringTable.ResolveString(18822864), StringTable.ResolveString(18822884), StringTable.ResolveString(18822786), StringTable.ResolveString(18811711))
                         m.aot(StringTable.ResolveString(18848875), String.Empty)
-                        principal.acv.status = 1
-                        principal.acv.causaDenegada = StringTable.ResolveString(18848961)
-                        principal.acv.AID = String.Empty
-                        principal.acv.ARQC = String.Empty
+                        principal.CurrentTransaction.status = 1
+                        principal.CurrentTransaction.causaDenegada = StringTable.ResolveString(18848961)
+                        principal.CurrentTransaction.AID = String.Empty
+                        principal.CurrentTransaction.ARQC = String.Empty
                         Exit While
                     Else
                         m.aot(Mid(respuestaISO, 4) & StringTable.ResolveString(18822402), respuestaISO)
-                        AppContext.apv().aqy().afz().Text = Mid(respuestaISO, 4)
-                        AppContext.apv().aqy().__nbadf3f80600e60880f8d2f0e().Text = StringTable.ResolveString(18812584)
+                        DraroDex.ProgressLabel.Text = Mid(respuestaISO, 4)
+                        DraroDex.InstructionLabel.Text = StringTable.ResolveString(18812584)
 
                     End If
                 End If

@@ -22,7 +22,7 @@ Public Class FormTicket
             Me.TypeComboBox.Text = String.Empty
             Me.FileTextBox.Text = String.Empty
             Me.UploadButton.Visible = False
-            Me.FolioLabel.Text = "Xing: " & principal.Session.id_transaccion
+            Me.FolioLabel.Text = "Xing: " & principal.CurrentTransaction.id_transaccion
 
             'Deseleccionar Items
             If Me.TypeComboBox.SelectedIndex > -1 Then Me.TypeComboBox.SelectedIndex = -1
@@ -39,7 +39,7 @@ Public Class FormTicket
         Try
             'Construir cadena para enviar
 
-            Dim xmlSerialized = Delay.serializar(principal.Session)
+            Dim xmlSerialized = Delay.serializar(principal.CurrentTransaction)
             Dim cadenaEncriptada = Delay.cadenaEnBase64ToUrl(xmlSerialized)
 
             Dim xmlRecibido = Delay.enviar("edc=" + cadenaEncriptada, 10, "http://Application.CrearOrden.acep")
@@ -54,7 +54,7 @@ Public Class FormTicket
                 End If
 
                 variablesGlobales.LastDialogResult = DialogResult.No
-                My.Forms.FormMenuPrincipal.Show()
+                My.Forms.principal.Show()
                 Me.Close()
                 Exit Sub
             End If
@@ -84,37 +84,37 @@ Public Class FormTicket
             'esta pantalla
             Me.Visible = False
 
-            Dim concepto = principal.Session.concepto
-            Dim referencia = "IPHD EMV ORDEN FOLIO " + principal.Session.id_transaccion.ToString() + " MANUAL " + principal.Session.referencia
+            Dim concepto = principal.CurrentTransaction.concepto
+            Dim referencia = "IPHD EMV ORDEN FOLIO " + principal.CurrentTransaction.id_transaccion.ToString() + " MANUAL " + principal.CurrentTransaction.referencia
 
-            variablesGlobales.LastResponse = principal.Session.numTarjeta
-            Dim nombre = principal.Session.nombre
-            Dim correo = principal.Session.correo
-            Dim idTrans = principal.Session.id_transaccion
+            variablesGlobales.LastResponse = principal.CurrentTransaction.numTarjeta
+            Dim nombre = principal.CurrentTransaction.nombre
+            Dim correo = principal.CurrentTransaction.correo
+            Dim idTrans = principal.CurrentTransaction.id_transaccion
 
-            variablesGlobales.AuthCode = principal.Session.numAfiliacion
-            variablesGlobales.LastRequest = principal.Session.nombreAfiliacion
+            variablesGlobales.AuthCode = principal.CurrentTransaction.numAfiliacion
+            variablesGlobales.LastRequest = principal.CurrentTransaction.nombreAfiliacion
 
             'actualizamos la transaccion
             Delay.resetear_transaccion()
 
             'cargar datos
             'Precio a operar
-            principal.Session.importe = 0.01D
-            principal.Session.tipoPlan = "3"
+            principal.CurrentTransaction.importe = 0.01D
+            principal.CurrentTransaction.tipoPlan = "3"
 
             'actualizamos todos los datos
-            principal.Session.referencia = referencia
-            principal.Session.concepto = concepto
-            principal.Session.nombre = nombre
-            principal.Session.correo = correo
+            principal.CurrentTransaction.referencia = referencia
+            principal.CurrentTransaction.concepto = concepto
+            principal.CurrentTransaction.nombre = nombre
+            principal.CurrentTransaction.correo = correo
 
             ' invocamos a las operaciones
-            My.Forms.FormOperaciones.iniciarOperaciones()
+            My.Forms.principal.iniciarOperaciones()
 
             'verificamos los estatus de la trasaccioN
-            If (principal.Session.status = 1) Then
-                Delay.mostrar_error(principal.Session.causaDenegada + StringCatalog.ResolveString(18820418), String.Empty)
+            If (principal.CurrentTransaction.status = 1) Then
+                Delay.mostrar_error(principal.CurrentTransaction.causaDenegada + StringCatalog.ResolveString(18820418), String.Empty)
                 variablesGlobales.LastDialogResult = DialogResult.No
                 Me.Close()
                 Exit Sub
@@ -126,11 +126,11 @@ Public Class FormTicket
 
             'actualizamos la transaccion inicial
             Delay.resetear_transaccion()
-            principal.Session.id_transaccion = idTrans
-            principal.Session.cadenaEncriptada = Delay.calcularMD5(principal.Session.terminal & principal.Session.id_transaccion & variablesGlobales.TerminalId).ToString.ToLower()
+            principal.CurrentTransaction.id_transaccion = idTrans
+            principal.CurrentTransaction.cadenaEncriptada = Delay.calcularMD5(principal.CurrentTransaction.terminal & principal.CurrentTransaction.id_transaccion & variablesGlobales.TerminalId).ToString.ToLower()
 
             'Construir cadena para enviar
-            Dim xmlSerialized = Delay.serializar(principal.Session)
+            Dim xmlSerialized = Delay.serializar(principal.CurrentTransaction)
             Dim cadenaEncriptada = Delay.cadenaEnBase64ToUrl(xmlSerialized)
 
             Dim xmlRecibido = Delay.enviar("edc=" + cadenaEncriptada, 10, "http://Application.CrearOrden.acep")
@@ -151,12 +151,12 @@ Public Class FormTicket
             'deserializamos el resultado y lo pasamos a un objeto en memoria de la clase TransaccionEstructura
             Dim serializador As New XmlSerializer(GetType(estructuras.TransaccionEstructura))
             Dim leer_texto_pantalla As New StringReader(xmlIso)
-            principal.Session = DirectCast(serializador.Deserialize(leer_texto_pantalla), estructuras.TransaccionEstructura)
+            principal.CurrentTransaction = DirectCast(serializador.Deserialize(leer_texto_pantalla), estructuras.TransaccionEstructura)
 
             'calcular md5
-            principal.Session.cadenaEncriptada = Delay.calcularMD5(principal.Session.id_transaccion & variablesGlobales.TerminalId).ToString.ToLower()
+            principal.CurrentTransaction.cadenaEncriptada = Delay.calcularMD5(principal.CurrentTransaction.id_transaccion & variablesGlobales.TerminalId).ToString.ToLower()
 
-            Dim enviarResultado = StringCatalog.ResolveString(18820362) & Delay.cadenaEnBase64ToUrl(CStr(principal.Session.id_transaccion)) & "&idc=" & Delay.cadenaEnBase64ToUrl(CStr(variablesGlobales.CurrentSession.id_terminal)) & "&em=" & principal.Session.cadenaEncriptada
+            Dim enviarResultado = StringCatalog.ResolveString(18820362) & Delay.cadenaEnBase64ToUrl(CStr(principal.CurrentTransaction.id_transaccion)) & "&idc=" & Delay.cadenaEnBase64ToUrl(CStr(variablesGlobales.CurrentSession.id_terminal)) & "&em=" & principal.CurrentTransaction.cadenaEncriptada
             Delay.enviar(enviarResultado, 10, "http://Application.EnviarResultado.acep")
 
             'le asignamos el valor OK a la variable de cancelo
@@ -209,7 +209,7 @@ Public Class FormTicket
 
             'armamos el nombre del archivo
             Dim extension As String = Path.GetExtension(archivo)
-            Dim nombreBase As String = tipo & StringCatalog.ResolveString(18820794) & principal.Session.id_transaccion & StringCatalog.ResolveString(18820794) & DateTime.Now.ToString(StringCatalog.ResolveString(18820127)) & StringCatalog.ResolveString(18820794) & DateTime.Now.ToString(StringCatalog.ResolveString(18811847))
+            Dim nombreBase As String = tipo & StringCatalog.ResolveString(18820794) & principal.CurrentTransaction.id_transaccion & StringCatalog.ResolveString(18820794) & DateTime.Now.ToString(StringCatalog.ResolveString(18820127)) & StringCatalog.ResolveString(18820794) & DateTime.Now.ToString(StringCatalog.ResolveString(18811847))
             Dim nombreArchivo As String = nombreBase & extension
 
             If File.Exists(archivo) Then
@@ -222,7 +222,7 @@ Public Class FormTicket
 
             'enviamos el documento al servicio
             Dim servicio As New mx_velraren.ws_documentos()
-            Dim guardado As Boolean = servicio.guardar(nombreArchivo, contenido.ToArray(), StringCatalog.ResolveString(18812028), tipo, principal.Session.id_transaccion, carpeta, variablesGlobales.CurrentSession.id_terminal, firma)
+            Dim guardado As Boolean = servicio.guardar(nombreArchivo, contenido.ToArray(), StringCatalog.ResolveString(18812028), tipo, principal.CurrentTransaction.id_transaccion, carpeta, variablesGlobales.CurrentSession.id_terminal, firma)
 
             If File.Exists(StringCatalog.ResolveString(18820136) & nombreArchivo) Then
                 File.Delete(StringCatalog.ResolveString(18820136) & nombreArchivo)
@@ -231,13 +231,13 @@ Public Class FormTicket
             If Not guardado Then
                 Delay.mostrar_error(StringCatalog.ResolveString(18820350), String.Empty)
                 variablesGlobales.IsTestMode = False
-                My.Forms.FormMenuPrincipal.Show()
+                My.Forms.principal.Show()
                 Exit Sub
             End If
 
-            Delay.mostrar_error(StringCatalog.ResolveString(18819922) & tipo.ToUpper() & StringCatalog.ResolveString(18819958) & principal.Session.id_transaccion, String.Empty)
+            Delay.mostrar_error(StringCatalog.ResolveString(18819922) & tipo.ToUpper() & StringCatalog.ResolveString(18819958) & principal.CurrentTransaction.id_transaccion, String.Empty)
 
-            Delay.enviar(StringCatalog.ResolveString(18819845) & principal.Session.id_transaccion & StringCatalog.ResolveString(18820381) & principal.Session.terminal & StringCatalog.ResolveString(18819876) & tipo, 20, StringCatalog.ResolveString(18819889))
+            Delay.enviar(StringCatalog.ResolveString(18819845) & principal.CurrentTransaction.id_transaccion & StringCatalog.ResolveString(18820381) & principal.CurrentTransaction.terminal & StringCatalog.ResolveString(18819876) & tipo, 20, StringCatalog.ResolveString(18819889))
 
             variablesGlobales.LastDialogResult = DialogResult.No
             Me.Close()
@@ -315,9 +315,9 @@ Public Class FormTicket
 
             Me.Visible = True
             'ACTUALIZAR LA ENCRIPTACION DE LA TRANSACCION
-            principal.Session.cadenaEncriptada = Delay.calcularMD5(principal.Session.id_transaccion & variablesGlobales.TerminalId).ToString.ToLower()
+            principal.CurrentTransaction.cadenaEncriptada = Delay.calcularMD5(principal.CurrentTransaction.id_transaccion & variablesGlobales.TerminalId).ToString.ToLower()
 
-            Dim enviarResultado = StringCatalog.ResolveString(18820362) & Delay.cadenaEnBase64ToUrl(CStr(principal.Session.id_transaccion)) & "&idc=" & Delay.cadenaEnBase64ToUrl(CStr(variablesGlobales.CurrentSession.id_terminal)) & "&em=" & principal.Session.cadenaEncriptada
+            Dim enviarResultado = StringCatalog.ResolveString(18820362) & Delay.cadenaEnBase64ToUrl(CStr(principal.CurrentTransaction.id_transaccion)) & "&idc=" & Delay.cadenaEnBase64ToUrl(CStr(variablesGlobales.CurrentSession.id_terminal)) & "&em=" & principal.CurrentTransaction.cadenaEncriptada
             Delay.enviar(enviarResultado, 10, "http://Application.EnviarResultado.acep")
 
             variablesGlobales.LastDialogResult = DialogResult.Yes

@@ -563,7 +563,7 @@ Public NotInheritable Class PinpadSerialLink
                     ' failure.
                     principal.CurrentTransaction.ModoLectura = StringTable.ResolveString(18834207)
 
-                    My.Forms.DraroDex.StatusLabel.Text = StringTable.ResolveString(18834222)
+                    My.Forms.DraroDex.InstructionLabel.Text = StringTable.ResolveString(18834222)
                     principal.CurrentTransaction.causaDenegada = StringTable.ResolveString(18834397)
 
                     ExchangeMessage(StringTable.ResolveString(18812160))
@@ -572,7 +572,7 @@ Public NotInheritable Class PinpadSerialLink
 
                 Case StringTable.ResolveString(18834314)
                     principal.CurrentTransaction.ModoLectura = StringTable.ResolveString(18834323)
-                    My.Forms.DraroDex.StatusLabel.Text = StringTable.ResolveString(18834358)
+                    My.Forms.DraroDex.InstructionLabel.Text = StringTable.ResolveString(18834358)
                     principal.CurrentTransaction.causaDenegada = StringTable.ResolveString(18834358)
                     ' This status is retried on earlier attempts. Only on the last attempt is the
                     ' closing command sent and its reply kept in C54FinalPinPad.
@@ -598,7 +598,7 @@ Public NotInheritable Class PinpadSerialLink
 
                 Case StringTable.ResolveString(18838838)
                     principal.CurrentTransaction.ModoLectura = StringTable.ResolveString(18834042)
-                    My.Forms.DraroDex.StatusLabel.Text = StringTable.ResolveString(18833933)
+                    My.Forms.DraroDex.InstructionLabel.Text = StringTable.ResolveString(18833933)
                     principal.CurrentTransaction.causaDenegada = StringTable.ResolveString(18834042)
 
                 Case StringTable.ResolveString(18823207)
@@ -619,7 +619,7 @@ Public NotInheritable Class PinpadSerialLink
 
                 Case StringTable.ResolveString(18813970)
                     principal.CurrentTransaction.causaDenegada = StringTable.ResolveString(18834103)
-                    My.Forms.DraroDex.StatusLabel.Text = StringTable.ResolveString(18833736)
+                    My.Forms.DraroDex.InstructionLabel.Text = StringTable.ResolveString(18833736)
                     AppHelpers.ErrorHandler(StringTable.ResolveString(18833736), String.Empty)
 
                 Case StringTable.ResolveString(18813731)

@@ -38,7 +38,7 @@ Public NotInheritable Class ReceiptPrinter
                 AppHelpers.aot(StringTable.ResolveString(18837131), String.Empty)
 
                 If AppHelpers.aou(variablesGlobales.CurrentSession.claveInstalador) Then
-                    AppContext.apv().aqh().ShowDialog()
+                    configImpresora.ShowDialog()
                 Else
                     AppHelpers.aot(StringTable.ResolveString(18830286), String.Empty)
                 End If
@@ -52,15 +52,15 @@ Public NotInheritable Class ReceiptPrinter
                 Exit Sub
             End If
 
-            If (principal.acv.tipoPlan = StringTable.ResolveString(18823207)) Then
+            If (principal.CurrentTransaction.tipoPlan = StringTable.ResolveString(18823207)) Then
                 ' The helper's reply goes through CLng, so a non-numeric reply throws. The Catch
                 ' below then ends the routine without printing.
-                variablesGlobales.OrderNumber = CLng(AppHelpers.dm(StringTable.ResolveString(18820381) & CStr(principal.acv.terminal) & StringTable.ResolveString(18836852) & CStr(principal.acv.id_corte), 10, StringTable.ResolveString(18836761)))
+                variablesGlobales.OrderNumber = CLng(AppHelpers.dm(StringTable.ResolveString(18820381) & CStr(principal.CurrentTransaction.terminal) & StringTable.ResolveString(18836852) & CStr(principal.CurrentTransaction.id_corte), 10, StringTable.ResolveString(18836761)))
             End If
 
-            If (principal.acv.tipoPlan = StringTable.ResolveString(18838869) And variablesGlobales.IsOnline) Then
+            If (principal.CurrentTransaction.tipoPlan = StringTable.ResolveString(18838869) And variablesGlobales.IsOnline) Then
 
-                variablesGlobales.OrderNumber = CLng(AppHelpers.dm(StringTable.ResolveString(18820381) & CStr(principal.acv.terminal) & StringTable.ResolveString(18836789) & principal.acv.fecha.ToString(StringTable.ResolveString(18836951)), 10, StringTable.ResolveString(18836964)))
+                variablesGlobales.OrderNumber = CLng(AppHelpers.dm(StringTable.ResolveString(18820381) & CStr(principal.CurrentTransaction.terminal) & StringTable.ResolveString(18836789) & principal.CurrentTransaction.fecha.ToString(StringTable.ResolveString(18836951)), 10, StringTable.ResolveString(18836964)))
 
                 ' A zero order number shows a message with LastTicket and prints nothing.
                 If variablesGlobales.OrderNumber = 0 Then
@@ -74,20 +74,20 @@ Public NotInheritable Class ReceiptPrinter
 
             ' For these three plans, order numbers above 30 go to ReceiptGenerator instead of this
             ' class; plan 18838993 always does. The check uses the OrderNumber refreshed above.
-            If ((principal.acv.tipoPlan = StringTable.ResolveString(18838869) And variablesGlobales.OrderNumber > 30) Or (principal.acv.tipoPlan = StringTable.ResolveString(18823168) And variablesGlobales.OrderNumber > 30) Or (principal.acv.tipoPlan = StringTable.ResolveString(18823207) And variablesGlobales.OrderNumber > 30) Or (principal.acv.tipoPlan = StringTable.ResolveString(18838993))) Then
+            If ((principal.CurrentTransaction.tipoPlan = StringTable.ResolveString(18838869) And variablesGlobales.OrderNumber > 30) Or (principal.CurrentTransaction.tipoPlan = StringTable.ResolveString(18823168) And variablesGlobales.OrderNumber > 30) Or (principal.CurrentTransaction.tipoPlan = StringTable.ResolveString(18823207) And variablesGlobales.OrderNumber > 30) Or (principal.CurrentTransaction.tipoPlan = StringTable.ResolveString(18838993))) Then
 
                 Dim generadorCorte As ReceiptGenerator = New ReceiptGenerator()
                 generadorCorte.PrintReceipt()
                 Exit Sub
             End If
 
-            If (principal.acv.terminalAutoAtendida = StringTable.ResolveString(18812020)) Then
+            If (principal.CurrentTransaction.terminalAutoAtendida = StringTable.ResolveString(18812020)) Then
 
                 ' Self-service terminals print two copies here: the first with an empty
                 ' ReceiptType, the second with 18836606. A message appears between them when
                 ' setting 18823957 is 0. Only the 18836606 copy gets the loyalty-points summary in
                 ' the sale layouts.
-                If Not (principal.acv.status = StringTable.ResolveString(18811711)) And Not (principal.acv.tipoPlan = StringTable.ResolveString(18838869)) And Not (principal.acv.tipoPlan = StringTable.ResolveString(18823168)) And Not (principal.acv.tipoPlan = StringTable.ResolveString(18823207)) And Not (principal.acv.tipoPlan = StringTable.ResolveString(18838993)) Then
+                If Not (principal.CurrentTransaction.status = StringTable.ResolveString(18811711)) And Not (principal.CurrentTransaction.tipoPlan = StringTable.ResolveString(18838869)) And Not (principal.CurrentTransaction.tipoPlan = StringTable.ResolveString(18823168)) And Not (principal.CurrentTransaction.tipoPlan = StringTable.ResolveString(18823207)) And Not (principal.CurrentTransaction.tipoPlan = StringTable.ResolveString(18838993)) Then
 
                     imprimeCierre(String.Empty)
 
@@ -101,7 +101,7 @@ Public NotInheritable Class ReceiptPrinter
                     imprimeCierre(StringTable.ResolveString(18836606))
 
                 End If
-            ElseIf (principal.acv.terminalAutoAtendida <> StringTable.ResolveString(18812020)) Then
+            ElseIf (principal.CurrentTransaction.terminalAutoAtendida <> StringTable.ResolveString(18812020)) Then
 
                 ' With impresion_cat 1, one copy prints; 2 prints none; 3 asks and prints one copy
                 ' only on Yes. Other values print nothing.
@@ -291,18 +291,18 @@ Public NotInheritable Class ReceiptPrinter
 
             Else
 
-                Select Case principal.acv.tipoPlan
+                Select Case principal.CurrentTransaction.tipoPlan
                     Case StringTable.ResolveString(18839226)
 
                         imprimeVentas()
                     Case StringTable.ResolveString(18838869)
 
-                        principal.acv.tipoPlan = StringTable.ResolveString(18838869)
+                        principal.CurrentTransaction.tipoPlan = StringTable.ResolveString(18838869)
 
                         imprimeBilletera()
                     Case StringTable.ResolveString(18823168)
 
-                        principal.acv.tipoPlan = StringTable.ResolveString(18823168)
+                        principal.CurrentTransaction.tipoPlan = StringTable.ResolveString(18823168)
 
                         imprimeBilletera()
 
@@ -339,7 +339,7 @@ Public NotInheritable Class ReceiptPrinter
         imprimeLineaCentrada(StringTable.ResolveString(18836735), 4, 12, FontStyle.Bold, 24)
         ponEspacio(11)
 
-        Dim datoToken As String = AppHelpers.dm(principal.acv)
+        Dim datoToken As String = AppHelpers.dm(principal.CurrentTransaction)
         Dim token As String = AppHelpers.dp(datoToken)
 
         strToken = AppHelpers.dm(StringTable.ResolveString(18823110) & token, 30, StringTable.ResolveString(18836638))
@@ -361,8 +361,8 @@ Public NotInheritable Class ReceiptPrinter
             imprimeLineaCentrada(StringTable.ResolveString(18836290) & CStr(operaciones), 7, 10, FontStyle.Regular, 30)
             imprimeLineaCentrada(StringTable.ResolveString(18836316) & String.Format(StringTable.ResolveString(18823195), importe), 2, 10, FontStyle.Regular, 30)
             imprimeLineaCentrada(StringTable.ResolveString(18836339), 24, 12, FontStyle.Bold, 25)
-            imprimeLineaCentrada(principal.acv.footerLinea4, 10, 10, FontStyle.Bold, 31)
-            imprimeLineaCentrada(principal.acv.footerLinea5, 0, 8, FontStyle.Bold, 38)
+            imprimeLineaCentrada(principal.CurrentTransaction.footerLinea4, 10, 10, FontStyle.Bold, 31)
+            imprimeLineaCentrada(principal.CurrentTransaction.footerLinea5, 0, 8, FontStyle.Bold, 38)
             imprimeLineaCentrada(StringTable.ResolveString(18818659), 15, 1, FontStyle.Regular, 39)
             Exit Sub
         End If
@@ -396,8 +396,8 @@ Public NotInheritable Class ReceiptPrinter
                     operaciones = 0
 
                     imprimeLineaCentrada(dt.Rows(i)(StringTable.ResolveString(18819767)).ToString() & StringTable.ResolveString(18819370) & dt.Rows(i)(StringTable.ResolveString(18836272)).ToString(), 7, 10, FontStyle.Bold, 28)
-                    imprimeLineaCentrada(StringTable.ResolveString(18836426) & principal.acv.fecha.ToString(StringTable.ResolveString(18836439)), 0, 12, FontStyle.Bold, 25)
-                    imprimeLineaCentrada(StringTable.ResolveString(18836454) & principal.acv.fecha.ToString(StringTable.ResolveString(18836466)), 0, 12, FontStyle.Bold, 25)
+                    imprimeLineaCentrada(StringTable.ResolveString(18836426) & principal.CurrentTransaction.fecha.ToString(StringTable.ResolveString(18836439)), 0, 12, FontStyle.Bold, 25)
+                    imprimeLineaCentrada(StringTable.ResolveString(18836454) & principal.CurrentTransaction.fecha.ToString(StringTable.ResolveString(18836466)), 0, 12, FontStyle.Bold, 25)
                 End If
 
                 ' Dots fill the space between date and amount so amounts end in the same column: a
@@ -431,9 +431,9 @@ Public NotInheritable Class ReceiptPrinter
 
         imprimeLineaCentrada(StringTable.ResolveString(18836339), 24, 12, FontStyle.Bold, 25)
 
-        imprimeLineaCentrada(principal.acv.footerLinea4, 10, 10, FontStyle.Bold, 31)
+        imprimeLineaCentrada(principal.CurrentTransaction.footerLinea4, 10, 10, FontStyle.Bold, 31)
 
-        imprimeLineaCentrada(principal.acv.footerLinea5, 0, 8, FontStyle.Bold, 38)
+        imprimeLineaCentrada(principal.CurrentTransaction.footerLinea5, 0, 8, FontStyle.Bold, 38)
 
         imprimeLineaCentrada(StringTable.ResolveString(18818659), 15, 1, FontStyle.Regular, 39)
 
@@ -455,11 +455,11 @@ Public NotInheritable Class ReceiptPrinter
 
         tipoConsulta = String.Empty
         ' Only plan 18823168 adds a query type to the request; other plans send it empty.
-        If principal.acv.tipoPlan = StringTable.ResolveString(18823168) Then
+        If principal.CurrentTransaction.tipoPlan = StringTable.ResolveString(18823168) Then
             tipoConsulta = StringTable.ResolveString(18836373)
         End If
 
-        Dim datoToken As String = AppHelpers.dm(principal.acv)
+        Dim datoToken As String = AppHelpers.dm(principal.CurrentTransaction)
         Dim token As String = AppHelpers.dp(datoToken)
 
         strToken = AppHelpers.dm(StringTable.ResolveString(18823110) & token & StringTable.ResolveString(18836396) & tipoConsulta, 30, StringTable.ResolveString(18821857))
@@ -481,8 +481,8 @@ Public NotInheritable Class ReceiptPrinter
             imprimeLineaCentrada(StringTable.ResolveString(18836290) & CStr(operaciones), 7, 10, FontStyle.Regular, 30)
             imprimeLineaCentrada(StringTable.ResolveString(18836316) & String.Format(StringTable.ResolveString(18823195), importe), 2, 10, FontStyle.Regular, 30)
             imprimeLineaCentrada(StringTable.ResolveString(18836339), 24, 12, FontStyle.Bold, 25)
-            imprimeLineaCentrada(principal.acv.footerLinea4, 10, 10, FontStyle.Bold, 31)
-            imprimeLineaCentrada(principal.acv.footerLinea5, 0, 8, FontStyle.Bold, 38)
+            imprimeLineaCentrada(principal.CurrentTransaction.footerLinea4, 10, 10, FontStyle.Bold, 31)
+            imprimeLineaCentrada(principal.CurrentTransaction.footerLinea5, 0, 8, FontStyle.Bold, 38)
             imprimeLineaCentrada(StringTable.ResolveString(18818659), 15, 1, FontStyle.Regular, 39)
             Exit Sub
         End If
@@ -496,10 +496,10 @@ Public NotInheritable Class ReceiptPrinter
         ' id_corte is overwritten from the last row, even when that row is filtered out below. It
         ' is read again by impruebaImpresora when building the order-number request. An empty
         ' table throws on Rows(-1).
-        principal.acv.id_corte = Convert.ToInt64(dt.Rows(dt.Rows.Count() - 1)(StringTable.ResolveString(18821608)).ToString())
+        principal.CurrentTransaction.id_corte = Convert.ToInt64(dt.Rows(dt.Rows.Count() - 1)(StringTable.ResolveString(18821608)).ToString())
 
-        If (principal.acv.id_corte <> 0 And principal.acv.tipoPlan = StringTable.ResolveString(18823168)) Then
-            imprimeLineaCentrada(StringTable.ResolveString(18836412) & CStr(principal.acv.id_corte), 0, 10, FontStyle.Regular, 30)
+        If (principal.CurrentTransaction.id_corte <> 0 And principal.CurrentTransaction.tipoPlan = StringTable.ResolveString(18823168)) Then
+            imprimeLineaCentrada(StringTable.ResolveString(18836412) & CStr(principal.CurrentTransaction.id_corte), 0, 10, FontStyle.Regular, 30)
         End If
 
         For i As Integer = 0 To dt.Rows.Count() - 1
@@ -531,8 +531,8 @@ Public NotInheritable Class ReceiptPrinter
         imprimeLineaCentrada(StringTable.ResolveString(18836290) & CStr(operaciones), 7, 10, FontStyle.Regular, 30)
         imprimeLineaCentrada(StringTable.ResolveString(18836316) & String.Format(StringTable.ResolveString(18823195), importe), 2, 10, FontStyle.Regular, 30)
         imprimeLineaCentrada(StringTable.ResolveString(18836339), 24, 12, FontStyle.Bold, 25)
-        imprimeLineaCentrada(principal.acv.footerLinea4, 10, 10, FontStyle.Bold, 31)
-        imprimeLineaCentrada(principal.acv.footerLinea5, 0, 8, FontStyle.Bold, 38)
+        imprimeLineaCentrada(principal.CurrentTransaction.footerLinea4, 10, 10, FontStyle.Bold, 31)
+        imprimeLineaCentrada(principal.CurrentTransaction.footerLinea5, 0, 8, FontStyle.Bold, 38)
         imprimeLineaCentrada(StringTable.ResolveString(18818659), 15, 1, FontStyle.Regular, 39)
 
     End Sub
@@ -550,7 +550,7 @@ Public NotInheritable Class ReceiptPrinter
         imprimeLineaCentrada(StringTable.ResolveString(18836735), 4, 12, FontStyle.Bold, 24)
         ponEspacio(11)
 
-        Dim datoToken As String = AppHelpers.dm(principal.acv)
+        Dim datoToken As String = AppHelpers.dm(principal.CurrentTransaction)
         Dim token As String = AppHelpers.dp(datoToken)
 
         strToken = AppHelpers.dm(StringTable.ResolveString(18823110) & token, 10, StringTable.ResolveString(18836761))
@@ -571,8 +571,8 @@ Public NotInheritable Class ReceiptPrinter
             imprimeLineaCentrada(StringTable.ResolveString(18836290) & CStr(operaciones), 7, 10, FontStyle.Regular, 30)
             imprimeLineaCentrada(StringTable.ResolveString(18836316) & String.Format(StringTable.ResolveString(18823195), importe), 2, 10, FontStyle.Regular, 30)
             imprimeLineaCentrada(StringTable.ResolveString(18836339), 24, 12, FontStyle.Bold, 25)
-            imprimeLineaCentrada(principal.acv.footerLinea4, 10, 10, FontStyle.Bold, 31)
-            imprimeLineaCentrada(principal.acv.footerLinea5, 0, 8, FontStyle.Bold, 38)
+            imprimeLineaCentrada(principal.CurrentTransaction.footerLinea4, 10, 10, FontStyle.Bold, 31)
+            imprimeLineaCentrada(principal.CurrentTransaction.footerLinea5, 0, 8, FontStyle.Bold, 38)
             imprimeLineaCentrada(StringTable.ResolveString(18818659), 15, 1, FontStyle.Regular, 39)
             Exit Sub
         End If
@@ -585,10 +585,10 @@ Public NotInheritable Class ReceiptPrinter
 
         ' As in imprimeBilletera, id_corte comes from the last row; here the cut number prints
         ' whenever it is nonzero, for any plan.
-        principal.acv.id_corte = Convert.ToInt64(dt.Rows(dt.Rows.Count() - 1)(StringTable.ResolveString(18821608)).ToString())
+        principal.CurrentTransaction.id_corte = Convert.ToInt64(dt.Rows(dt.Rows.Count() - 1)(StringTable.ResolveString(18821608)).ToString())
 
-        If principal.acv.id_corte <> 0 Then
-            imprimeLineaCentrada(StringTable.ResolveString(18836412) & CStr(principal.acv.id_corte), 0, 10, FontStyle.Regular, 30)
+        If principal.CurrentTransaction.id_corte <> 0 Then
+            imprimeLineaCentrada(StringTable.ResolveString(18836412) & CStr(principal.CurrentTransaction.id_corte), 0, 10, FontStyle.Regular, 30)
         End If
 
         For i As Integer = 0 To dt.Rows.Count() - 1
@@ -615,8 +615,8 @@ Public NotInheritable Class ReceiptPrinter
         imprimeLineaCentrada(StringTable.ResolveString(18836290) & CStr(operaciones), 7, 10, FontStyle.Regular, 30)
         imprimeLineaCentrada(StringTable.ResolveString(18836316) & String.Format(StringTable.ResolveString(18823195), importe), 2, 10, FontStyle.Regular, 30)
         imprimeLineaCentrada(StringTable.ResolveString(18836339), 24, 12, FontStyle.Bold, 25)
-        imprimeLineaCentrada(principal.acv.footerLinea4, 10, 10, FontStyle.Bold, 31)
-        imprimeLineaCentrada(principal.acv.footerLinea5, 0, 8, FontStyle.Bold, 38)
+        imprimeLineaCentrada(principal.CurrentTransaction.footerLinea4, 10, 10, FontStyle.Bold, 31)
+        imprimeLineaCentrada(principal.CurrentTransaction.footerLinea5, 0, 8, FontStyle.Bold, 38)
         imprimeLineaCentrada(StringTable.ResolveString(18818659), 15, 1, FontStyle.Regular, 39)
 
     End Sub
@@ -812,44 +812,44 @@ Public NotInheritable Class ReceiptPrinter
 
         ' VB's = treats Nothing as equal to String.Empty, so the first test alone already skips a
         ' Nothing value.
-        If Not (principal.acv.numTarjeta = String.Empty) And Not IsNothing(principal.acv.numTarjeta) Then
-            imprimeLineaCentrada(StringTable.ResolveString(18836069) & Right(principal.acv.numTarjeta, 4), 12, 14, FontStyle.Bold, 21)
+        If Not (principal.CurrentTransaction.numTarjeta = String.Empty) And Not IsNothing(principal.CurrentTransaction.numTarjeta) Then
+            imprimeLineaCentrada(StringTable.ResolveString(18836069) & Right(principal.CurrentTransaction.numTarjeta, 4), 12, 14, FontStyle.Bold, 21)
         End If
 
-        If principal.acv.parcializacion <> StringTable.ResolveString(18814644) Then
-            imprimeLineaCentrada(principal.acv.parcializacion & StringTable.ResolveString(18836095), 0, 10, FontStyle.Bold, 30)
+        If principal.CurrentTransaction.parcializacion <> StringTable.ResolveString(18814644) Then
+            imprimeLineaCentrada(principal.CurrentTransaction.parcializacion & StringTable.ResolveString(18836095), 0, 10, FontStyle.Bold, 30)
         End If
 
-        If Not (principal.acv.emisor = String.Empty) And Not IsNothing(principal.acv.emisor) Then
-            imprimeLineaCentrada(principal.acv.emisor, 0, 10, FontStyle.Regular, 31)
+        If Not (principal.CurrentTransaction.emisor = String.Empty) And Not IsNothing(principal.CurrentTransaction.emisor) Then
+            imprimeLineaCentrada(principal.CurrentTransaction.emisor, 0, 10, FontStyle.Regular, 31)
         End If
 
         armaTitulo()
 
         ' Any nonzero PesosRedimidos switches to the points layout. imprimePuntos then prints
         ' amount lines only when 0 < PesosRedimidos ≤ importe.
-        If principal.acv.PesosRedimidos <> 0 Then
+        If principal.CurrentTransaction.PesosRedimidos <> 0 Then
             imprimePuntos(StringTable.ResolveString(18811711))
         Else
-            imprimeLinea(String.Format(StringTable.ResolveString(18835984), String.Format(StringTable.ResolveString(18836008), principal.acv.importe)), 0, 12, FontStyle.Regular, 28)
+            imprimeLinea(String.Format(StringTable.ResolveString(18835984), String.Format(StringTable.ResolveString(18836008), principal.CurrentTransaction.importe)), 0, 12, FontStyle.Regular, 28)
         End If
 
         ponEspacio(2)
         imprimeDatosTarjeta(StringTable.ResolveString(18811711))
         ' Left truncates the reference to caracteres_referencia characters; that value must not be
         ' negative.
-        imprimeLinea(StringTable.ResolveString(18836021) & Left(principal.acv.referencia, CInt(variablesGlobales.CurrentSession.caracteres_referencia)), 0, 10, FontStyle.Regular, 31)
+        imprimeLinea(StringTable.ResolveString(18836021) & Left(principal.CurrentTransaction.referencia, CInt(variablesGlobales.CurrentSession.caracteres_referencia)), 0, 10, FontStyle.Regular, 31)
         imprimeAutorizacion()
         imprimeDatosTarjeta(StringTable.ResolveString(18811908))
 
         ' Signature and points are skipped for status 18811711, the same status that prints the
         ' denial block in imprimeAutorizacion.
-        If principal.acv.status <> StringTable.ResolveString(18811711) Then
+        If principal.CurrentTransaction.status <> StringTable.ResolveString(18811711) Then
             imprimeFirma()
 
             ' The points balance prints only on the copy whose ReceiptType is 18836606, and only
             ' when there was a previous balance.
-            If ReceiptType = StringTable.ResolveString(18836606) And Not (principal.acv.PuntosAnterior = 0) Then
+            If ReceiptType = StringTable.ResolveString(18836606) And Not (principal.CurrentTransaction.PuntosAnterior = 0) Then
                 imprimePuntos(StringTable.ResolveString(18811908))
             End If
         End If
@@ -860,35 +860,35 @@ Public NotInheritable Class ReceiptPrinter
         imprimeEncabezado()
         imprimeLineaCentrada(ReceiptType, 12, 12, FontStyle.Bold, 25)
 
-        If Not IsNothing(principal.acv.numTarjeta) Then
-            imprimeLineaCentrada(StringTable.ResolveString(18836069) & Right(principal.acv.numTarjeta, 4), 12, 14, FontStyle.Bold, 21)
+        If Not IsNothing(principal.CurrentTransaction.numTarjeta) Then
+            imprimeLineaCentrada(StringTable.ResolveString(18836069) & Right(principal.CurrentTransaction.numTarjeta, 4), 12, 14, FontStyle.Bold, 21)
         End If
 
-        If Not (principal.acv.parcializacion = StringTable.ResolveString(18814644)) And Not IsNothing(principal.acv.parcializacion) Then
-            imprimeLineaCentrada(principal.acv.parcializacion & StringTable.ResolveString(18836095), 0, 10, FontStyle.Bold, 30)
+        If Not (principal.CurrentTransaction.parcializacion = StringTable.ResolveString(18814644)) And Not IsNothing(principal.CurrentTransaction.parcializacion) Then
+            imprimeLineaCentrada(principal.CurrentTransaction.parcializacion & StringTable.ResolveString(18836095), 0, 10, FontStyle.Bold, 30)
         End If
 
-        If Not IsNothing(principal.acv.emisor) And Not (principal.acv.emisor = StringTable.ResolveString(18812020)) Then
-            imprimeLineaCentrada(principal.acv.emisor, 0, 10, FontStyle.Regular, 31)
+        If Not IsNothing(principal.CurrentTransaction.emisor) And Not (principal.CurrentTransaction.emisor = StringTable.ResolveString(18812020)) Then
+            imprimeLineaCentrada(principal.CurrentTransaction.emisor, 0, 10, FontStyle.Regular, 31)
         End If
 
         armaTitulo()
 
-        If principal.acv.PesosRedimidos <> 0 Then
+        If principal.CurrentTransaction.PesosRedimidos <> 0 Then
             imprimePuntos(StringTable.ResolveString(18811711))
         Else
-            imprimeLinea(String.Format(StringTable.ResolveString(18835984), String.Format(StringTable.ResolveString(18836008), principal.acv.importe)), 0, 12, FontStyle.Regular, 28)
+            imprimeLinea(String.Format(StringTable.ResolveString(18835984), String.Format(StringTable.ResolveString(18836008), principal.CurrentTransaction.importe)), 0, 12, FontStyle.Regular, 28)
         End If
 
         imprimeDatosTarjeta(StringTable.ResolveString(18811711))
-        imprimeLinea(StringTable.ResolveString(18836021) & Left(principal.acv.referencia, CInt(variablesGlobales.CurrentSession.caracteres_referencia)), 0, 10, FontStyle.Regular, 31)
+        imprimeLinea(StringTable.ResolveString(18836021) & Left(principal.CurrentTransaction.referencia, CInt(variablesGlobales.CurrentSession.caracteres_referencia)), 0, 10, FontStyle.Regular, 31)
         imprimeAutorizacion()
         imprimeDatosTarjeta(StringTable.ResolveString(18811908))
 
-        If principal.acv.status <> StringTable.ResolveString(18811711) Then
+        If principal.CurrentTransaction.status <> StringTable.ResolveString(18811711) Then
             imprimeFirma()
 
-            If ReceiptType = StringTable.ResolveString(18836606) And Not (principal.acv.PuntosAnterior = 0) Then
+            If ReceiptType = StringTable.ResolveString(18836606) And Not (principal.CurrentTransaction.PuntosAnterior = 0) Then
                 imprimePuntos(StringTable.ResolveString(18811908))
             End If
         End If
@@ -897,50 +897,50 @@ Public NotInheritable Class ReceiptPrinter
     End Sub
     Public Shared Sub imprimeEncabezado()
 
-        imprimeLineaCentrada(principal.acv.nombreComercial, 7, 10, FontStyle.Bold, 28)
+        imprimeLineaCentrada(principal.CurrentTransaction.nombreComercial, 7, 10, FontStyle.Bold, 28)
 
-        imprimeLineaCentrada(principal.acv.direccionLinea1, 0, 8, FontStyle.Regular, 39)
-        imprimeLineaCentrada(principal.acv.direccionLinea2, 0, 8, FontStyle.Regular, 39)
-        imprimeLineaCentrada(principal.acv.direccionLinea3, 0, 8, FontStyle.Regular, 39)
+        imprimeLineaCentrada(principal.CurrentTransaction.direccionLinea1, 0, 8, FontStyle.Regular, 39)
+        imprimeLineaCentrada(principal.CurrentTransaction.direccionLinea2, 0, 8, FontStyle.Regular, 39)
+        imprimeLineaCentrada(principal.CurrentTransaction.direccionLinea3, 0, 8, FontStyle.Regular, 39)
 
-        imprimeLineaCentrada(principal.acv.numAfiliacion & StringTable.ResolveString(18832960) & Convert.ToInt64(principal.acv.terminal).ToString(), 12, 14, FontStyle.Bold, 21)
-        imprimeLineaCentrada(principal.acv.nombreAfiliacion, 0, 8, FontStyle.Regular, 39)
+        imprimeLineaCentrada(principal.CurrentTransaction.numAfiliacion & StringTable.ResolveString(18832960) & Convert.ToInt64(principal.CurrentTransaction.terminal).ToString(), 12, 14, FontStyle.Bold, 21)
+        imprimeLineaCentrada(principal.CurrentTransaction.nombreAfiliacion, 0, 8, FontStyle.Regular, 39)
 
         ' Sales with status 18817684 or 18817692, and the listed plans, show fechaCancelacion;
         ' everything else shows fecha.
-        If principal.acv.tipoPlan = StringTable.ResolveString(18839226) And (principal.acv.status = StringTable.ResolveString(18817684) Or principal.acv.status = StringTable.ResolveString(18817692)) Then
-            imprimeLineaCentrada(StringTable.ResolveString(18836426) & principal.acv.fechaCancelacion.ToString(StringTable.ResolveString(18836439)), 0, 12, FontStyle.Bold, 25)
-            imprimeLineaCentrada(StringTable.ResolveString(18836454) & principal.acv.fechaCancelacion.ToString(StringTable.ResolveString(18836466)), 0, 12, FontStyle.Bold, 25)
+        If principal.CurrentTransaction.tipoPlan = StringTable.ResolveString(18839226) And (principal.CurrentTransaction.status = StringTable.ResolveString(18817684) Or principal.CurrentTransaction.status = StringTable.ResolveString(18817692)) Then
+            imprimeLineaCentrada(StringTable.ResolveString(18836426) & principal.CurrentTransaction.fechaCancelacion.ToString(StringTable.ResolveString(18836439)), 0, 12, FontStyle.Bold, 25)
+            imprimeLineaCentrada(StringTable.ResolveString(18836454) & principal.CurrentTransaction.fechaCancelacion.ToString(StringTable.ResolveString(18836466)), 0, 12, FontStyle.Bold, 25)
 
-        ElseIf principal.acv.tipoPlan = StringTable.ResolveString(18821890) Or principal.acv.tipoPlan = StringTable.ResolveString(18811871) Or principal.acv.tipoPlan = StringTable.ResolveString(18838869) Or principal.acv.tipoPlan = StringTable.ResolveString(18838993) Then
+        ElseIf principal.CurrentTransaction.tipoPlan = StringTable.ResolveString(18821890) Or principal.CurrentTransaction.tipoPlan = StringTable.ResolveString(18811871) Or principal.CurrentTransaction.tipoPlan = StringTable.ResolveString(18838869) Or principal.CurrentTransaction.tipoPlan = StringTable.ResolveString(18838993) Then
 
-            imprimeLineaCentrada(StringTable.ResolveString(18836426) & principal.acv.fechaCancelacion.ToString(StringTable.ResolveString(18836439)), 0, 12, FontStyle.Bold, 25)
-            imprimeLineaCentrada(StringTable.ResolveString(18836454) & principal.acv.fechaCancelacion.ToString(StringTable.ResolveString(18836466)), 0, 12, FontStyle.Bold, 25)
-        ElseIf principal.acv.tipoPlan = StringTable.ResolveString(18823168) Or principal.acv.tipoPlan = StringTable.ResolveString(18823207) Then
+            imprimeLineaCentrada(StringTable.ResolveString(18836426) & principal.CurrentTransaction.fechaCancelacion.ToString(StringTable.ResolveString(18836439)), 0, 12, FontStyle.Bold, 25)
+            imprimeLineaCentrada(StringTable.ResolveString(18836454) & principal.CurrentTransaction.fechaCancelacion.ToString(StringTable.ResolveString(18836466)), 0, 12, FontStyle.Bold, 25)
+        ElseIf principal.CurrentTransaction.tipoPlan = StringTable.ResolveString(18823168) Or principal.CurrentTransaction.tipoPlan = StringTable.ResolveString(18823207) Then
 
-            imprimeLineaCentrada(StringTable.ResolveString(18836426) & principal.acv.fechaCancelacion.ToString(StringTable.ResolveString(18836439)), 0, 12, FontStyle.Bold, 25)
-            imprimeLineaCentrada(StringTable.ResolveString(18836454) & principal.acv.fechaCancelacion.ToString(StringTable.ResolveString(18836466)), 0, 12, FontStyle.Bold, 25)
+            imprimeLineaCentrada(StringTable.ResolveString(18836426) & principal.CurrentTransaction.fechaCancelacion.ToString(StringTable.ResolveString(18836439)), 0, 12, FontStyle.Bold, 25)
+            imprimeLineaCentrada(StringTable.ResolveString(18836454) & principal.CurrentTransaction.fechaCancelacion.ToString(StringTable.ResolveString(18836466)), 0, 12, FontStyle.Bold, 25)
 
         Else
 
-            imprimeLineaCentrada(StringTable.ResolveString(18836426) & principal.acv.fecha.ToString(StringTable.ResolveString(18836439)), 0, 12, FontStyle.Bold, 25)
-            imprimeLineaCentrada(StringTable.ResolveString(18836454) & principal.acv.fecha.ToString(StringTable.ResolveString(18836466)), 0, 12, FontStyle.Bold, 25)
+            imprimeLineaCentrada(StringTable.ResolveString(18836426) & principal.CurrentTransaction.fecha.ToString(StringTable.ResolveString(18836439)), 0, 12, FontStyle.Bold, 25)
+            imprimeLineaCentrada(StringTable.ResolveString(18836454) & principal.CurrentTransaction.fecha.ToString(StringTable.ResolveString(18836466)), 0, 12, FontStyle.Bold, 25)
         End If
     End Sub
     Public Shared Sub armaTitulo()
 
-        If principal.acv.tipoPlan = StringTable.ResolveString(18821890) Then
+        If principal.CurrentTransaction.tipoPlan = StringTable.ResolveString(18821890) Then
             imprimeLineaCentrada(StringTable.ResolveString(18822535), 14, 12, FontStyle.Bold, 25)
 
-        ElseIf principal.acv.tipoPlan = StringTable.ResolveString(18811871) Then
+        ElseIf principal.CurrentTransaction.tipoPlan = StringTable.ResolveString(18811871) Then
 
             imprimeLineaCentrada(StringTable.ResolveString(18822569), 14, 12, FontStyle.Bold, 25)
 
-        ElseIf principal.acv.tipoPlan = StringTable.ResolveString(18839226) Or principal.acv.servicio = StringTable.ResolveString(18812028) Or principal.acv.servicio = StringTable.ResolveString(18830128) Or principal.acv.servicio = StringTable.ResolveString(18811557) Then
+        ElseIf principal.CurrentTransaction.tipoPlan = StringTable.ResolveString(18839226) Or principal.CurrentTransaction.servicio = StringTable.ResolveString(18812028) Or principal.CurrentTransaction.servicio = StringTable.ResolveString(18830128) Or principal.CurrentTransaction.servicio = StringTable.ResolveString(18811557) Then
 
             ' Only statuses 18817684 and 18817692 change the title, to the texts used for plans
             ' 18821890 and 18811871. Every other status prints 18836161.
-            Select Case principal.acv.status
+            Select Case principal.CurrentTransaction.status
 
                 Case StringTable.ResolveString(18811711)
                     imprimeLineaCentrada(StringTable.ResolveString(18836161), 14, 12, FontStyle.Bold, 25)
@@ -970,19 +970,19 @@ Public NotInheritable Class ReceiptPrinter
         End If
     End Sub
     Public Shared Sub imprimoPiePagina()
-        If (principal.acv.status <> StringTable.ResolveString(18811711)) Then
+        If (principal.CurrentTransaction.status <> StringTable.ResolveString(18811711)) Then
 
-            imprimeLineaCentrada(principal.acv.footerLinea1, 7, 8, FontStyle.Regular, 39)
-            imprimeLineaCentrada(principal.acv.footerLinea2, 0, 8, FontStyle.Regular, 39)
-            imprimeLineaCentrada(principal.acv.footerLinea3, 8, 6, FontStyle.Regular, 50)
+            imprimeLineaCentrada(principal.CurrentTransaction.footerLinea1, 7, 8, FontStyle.Regular, 39)
+            imprimeLineaCentrada(principal.CurrentTransaction.footerLinea2, 0, 8, FontStyle.Regular, 39)
+            imprimeLineaCentrada(principal.CurrentTransaction.footerLinea3, 8, 6, FontStyle.Regular, 50)
 
         End If
 
-        imprimeLineaCentrada(principal.acv.footerLinea4, 7, 10, FontStyle.Bold, 31)
+        imprimeLineaCentrada(principal.CurrentTransaction.footerLinea4, 7, 10, FontStyle.Bold, 31)
 
-        imprimeLineaCentrada(principal.acv.footerLinea5, 0, 8, FontStyle.Bold, 39)
+        imprimeLineaCentrada(principal.CurrentTransaction.footerLinea5, 0, 8, FontStyle.Bold, 39)
 
-        If (principal.acv.terminalAutoAtendida = StringTable.ResolveString(18811711)) Then
+        If (principal.CurrentTransaction.terminalAutoAtendida = StringTable.ResolveString(18811711)) Then
             imprimeLineaCentrada(StringTable.ResolveString(18818659), 30, 2, FontStyle.Regular, 25)
         End If
     End Sub
@@ -991,17 +991,17 @@ Public NotInheritable Class ReceiptPrinter
 
             ' Partial redemption: importe 500 with 200 redeemed prints 500, 200 and a remainder of
             ' 300. PesosRedimidos above importe, or negative, prints none of these lines.
-            If principal.acv.PesosRedimidos < principal.acv.importe And principal.acv.PesosRedimidos > 0 Then
-                imprimeLinea(String.Format(StringTable.ResolveString(18836173), String.Format(StringTable.ResolveString(18836008), principal.acv.importe)), 0, 10, FontStyle.Regular, 30)
-                imprimeLinea(String.Format(StringTable.ResolveString(18836197), String.Format(StringTable.ResolveString(18836008), principal.acv.PesosRedimidos)), 0, 8, FontStyle.Regular, 39)
+            If principal.CurrentTransaction.PesosRedimidos < principal.CurrentTransaction.importe And principal.CurrentTransaction.PesosRedimidos > 0 Then
+                imprimeLinea(String.Format(StringTable.ResolveString(18836173), String.Format(StringTable.ResolveString(18836008), principal.CurrentTransaction.importe)), 0, 10, FontStyle.Regular, 30)
+                imprimeLinea(String.Format(StringTable.ResolveString(18836197), String.Format(StringTable.ResolveString(18836008), principal.CurrentTransaction.PesosRedimidos)), 0, 8, FontStyle.Regular, 39)
                 imprimeLinea(String.Format(StringTable.ResolveString(18836109), StringTable.ResolveString(18836126)), 0, 10, FontStyle.Regular, 30)
-                imprimeLinea(String.Format(StringTable.ResolveString(18836137), String.Format(StringTable.ResolveString(18836008), principal.acv.importe - principal.acv.PesosRedimidos)), 0, 10, FontStyle.Regular, 39)
+                imprimeLinea(String.Format(StringTable.ResolveString(18836137), String.Format(StringTable.ResolveString(18836008), principal.CurrentTransaction.importe - principal.CurrentTransaction.PesosRedimidos)), 0, 10, FontStyle.Regular, 39)
 
-            ElseIf principal.acv.PesosRedimidos = principal.acv.importe Then
-                imprimeLinea(String.Format(StringTable.ResolveString(18836173), String.Format(StringTable.ResolveString(18836008), principal.acv.importe)), 0, 10, FontStyle.Regular, 30)
-                imprimeLinea(String.Format(StringTable.ResolveString(18835781), String.Format(StringTable.ResolveString(18836008), principal.acv.PesosRedimidos)), 0, 8, FontStyle.Bold, 39)
+            ElseIf principal.CurrentTransaction.PesosRedimidos = principal.CurrentTransaction.importe Then
+                imprimeLinea(String.Format(StringTable.ResolveString(18836173), String.Format(StringTable.ResolveString(18836008), principal.CurrentTransaction.importe)), 0, 10, FontStyle.Regular, 30)
+                imprimeLinea(String.Format(StringTable.ResolveString(18835781), String.Format(StringTable.ResolveString(18836008), principal.CurrentTransaction.PesosRedimidos)), 0, 8, FontStyle.Bold, 39)
                 imprimeLinea(String.Format(StringTable.ResolveString(18836109), StringTable.ResolveString(18836126)), 0, 10, FontStyle.Regular, 30)
-                imprimeLinea(String.Format(StringTable.ResolveString(18836137), String.Format(StringTable.ResolveString(18836008), principal.acv.importe - principal.acv.PesosRedimidos)), 0, 10, FontStyle.Regular, 39)
+                imprimeLinea(String.Format(StringTable.ResolveString(18836137), String.Format(StringTable.ResolveString(18836008), principal.CurrentTransaction.importe - principal.CurrentTransaction.PesosRedimidos)), 0, 10, FontStyle.Regular, 39)
             End If
 
         ElseIf tipo = StringTable.ResolveString(18811908) Then
@@ -1010,48 +1010,48 @@ Public NotInheritable Class ReceiptPrinter
             imprimeLineaCentrada(StringTable.ResolveString(18835721), 0, 10, FontStyle.Bold, 31)
             ' FormatNumber with 0 decimals and digit grouping prints 12345 as 12,345 under a
             ' culture that groups with commas.
-            imprimeLinea(String.Format(StringTable.ResolveString(18835747), FormatNumber(principal.acv.PuntosAnterior, 0, TriState.UseDefault, TriState.UseDefault, TriState.True)), 0, 10, FontStyle.Regular, 30)
-            imprimeLinea(String.Format(StringTable.ResolveString(18835907), String.Format(StringTable.ResolveString(18836008), principal.acv.PesosAnterior)), 0, 10, FontStyle.Regular, 30)
+            imprimeLinea(String.Format(StringTable.ResolveString(18835747), FormatNumber(principal.CurrentTransaction.PuntosAnterior, 0, TriState.UseDefault, TriState.UseDefault, TriState.True)), 0, 10, FontStyle.Regular, 30)
+            imprimeLinea(String.Format(StringTable.ResolveString(18835907), String.Format(StringTable.ResolveString(18836008), principal.CurrentTransaction.PesosAnterior)), 0, 10, FontStyle.Regular, 30)
             ponEspacio(10)
-            imprimeLinea(String.Format(StringTable.ResolveString(18835935), FormatNumber(principal.acv.PuntosRedimidos, 0, TriState.UseDefault, TriState.UseDefault, TriState.True)), 0, 10, FontStyle.Regular, 30)
-            imprimeLinea(String.Format(StringTable.ResolveString(18835907), String.Format(StringTable.ResolveString(18836008), principal.acv.PesosRedimidos)), 0, 10, FontStyle.Regular, 30)
+            imprimeLinea(String.Format(StringTable.ResolveString(18835935), FormatNumber(principal.CurrentTransaction.PuntosRedimidos, 0, TriState.UseDefault, TriState.UseDefault, TriState.True)), 0, 10, FontStyle.Regular, 30)
+            imprimeLinea(String.Format(StringTable.ResolveString(18835907), String.Format(StringTable.ResolveString(18836008), principal.CurrentTransaction.PesosRedimidos)), 0, 10, FontStyle.Regular, 30)
             ponEspacio(10)
-            imprimeLinea(String.Format(StringTable.ResolveString(18835962), FormatNumber(principal.acv.PuntosDisponibles, 0, TriState.UseDefault, TriState.UseDefault, TriState.True)), 0, 10, FontStyle.Regular, 30)
-            imprimeLinea(String.Format(StringTable.ResolveString(18835907), String.Format(StringTable.ResolveString(18836008), principal.acv.PesosDisponibles)), 0, 10, FontStyle.Regular, 30)
+            imprimeLinea(String.Format(StringTable.ResolveString(18835962), FormatNumber(principal.CurrentTransaction.PuntosDisponibles, 0, TriState.UseDefault, TriState.UseDefault, TriState.True)), 0, 10, FontStyle.Regular, 30)
+            imprimeLinea(String.Format(StringTable.ResolveString(18835907), String.Format(StringTable.ResolveString(18836008), principal.CurrentTransaction.PesosDisponibles)), 0, 10, FontStyle.Regular, 30)
             imprimeLineaCentrada(StringTable.ResolveString(18835821), 14, 14, FontStyle.Bold, 21)
         End If
     End Sub
     Public Shared Sub imprimeAutorizacion()
-        If principal.acv.status = StringTable.ResolveString(18811711) Then
+        If principal.CurrentTransaction.status = StringTable.ResolveString(18811711) Then
             imprimeLineaCentrada(StringTable.ResolveString(18835860), 12, 16, FontStyle.Regular, 20)
-            imprimeLineaCentrada(principal.acv.causaDenegada, 0, 12, FontStyle.Regular, 25)
-        ElseIf Not IsNothing(principal.acv.numAprobacion) Then
-            imprimeLinea(StringTable.ResolveString(18835879) & principal.acv.numAprobacion, 12, 14, FontStyle.Bold, 21)
+            imprimeLineaCentrada(principal.CurrentTransaction.causaDenegada, 0, 12, FontStyle.Regular, 25)
+        ElseIf Not IsNothing(principal.CurrentTransaction.numAprobacion) Then
+            imprimeLinea(StringTable.ResolveString(18835879) & principal.CurrentTransaction.numAprobacion, 12, 14, FontStyle.Bold, 21)
         End If
     End Sub
     Public Shared Sub imprimeDatosTarjeta(ByVal tipo As String)
         If tipo = StringTable.ResolveString(18811711) Then
 
-            Select Case principal.acv.ModoLectura
+            Select Case principal.CurrentTransaction.ModoLectura
                 Case StringTable.ResolveString(18811466)
-                    imprimeLinea(StringTable.ResolveString(18835898) & CStr(principal.acv.id_transaccion), 0, 10, FontStyle.Regular, 39)
+                    imprimeLinea(StringTable.ResolveString(18835898) & CStr(principal.CurrentTransaction.id_transaccion), 0, 10, FontStyle.Regular, 39)
                 Case StringTable.ResolveString(18834009)
-                    imprimeLinea(StringTable.ResolveString(18835527) & CStr(principal.acv.id_transaccion), 0, 10, FontStyle.Regular, 39)
+                    imprimeLinea(StringTable.ResolveString(18835527) & CStr(principal.CurrentTransaction.id_transaccion), 0, 10, FontStyle.Regular, 39)
                 Case StringTable.ResolveString(18811408)
-                    imprimeLinea(StringTable.ResolveString(18835527) & CStr(principal.acv.id_transaccion), 0, 10, FontStyle.Regular, 39)
+                    imprimeLinea(StringTable.ResolveString(18835527) & CStr(principal.CurrentTransaction.id_transaccion), 0, 10, FontStyle.Regular, 39)
                 Case StringTable.ResolveString(18811433)
-                    imprimeLinea(StringTable.ResolveString(18835536) & CStr(principal.acv.id_transaccion), 0, 10, FontStyle.Regular, 39)
+                    imprimeLinea(StringTable.ResolveString(18835536) & CStr(principal.CurrentTransaction.id_transaccion), 0, 10, FontStyle.Regular, 39)
                 Case Else
-                    imprimeLinea(CStr(principal.acv.id_transaccion), 0, 10, FontStyle.Regular, 39)
+                    imprimeLinea(CStr(principal.CurrentTransaction.id_transaccion), 0, 10, FontStyle.Regular, 39)
             End Select
 
         ElseIf tipo = StringTable.ResolveString(18811908) Then
 
             ' Chip data prints only for reading mode 18811466 with both ARQC and AID non-empty;
             ' Nothing counts as empty here.
-            If principal.acv.ModoLectura = StringTable.ResolveString(18811466) And Not (principal.acv.ARQC = String.Empty) And Not (principal.acv.AID = String.Empty) Then
-                imprimeLinea(StringTable.ResolveString(18835549) & principal.acv.ARQC, 0, 8, FontStyle.Regular, 39)
-                imprimeLinea(StringTable.ResolveString(18835566) & principal.acv.AID, 0, 8, FontStyle.Regular, 39)
+            If principal.CurrentTransaction.ModoLectura = StringTable.ResolveString(18811466) And Not (principal.CurrentTransaction.ARQC = String.Empty) And Not (principal.CurrentTransaction.AID = String.Empty) Then
+                imprimeLinea(StringTable.ResolveString(18835549) & principal.CurrentTransaction.ARQC, 0, 8, FontStyle.Regular, 39)
+                imprimeLinea(StringTable.ResolveString(18835566) & principal.CurrentTransaction.AID, 0, 8, FontStyle.Regular, 39)
             End If
         End If
     End Sub
@@ -1061,52 +1061,52 @@ Public NotInheritable Class ReceiptPrinter
         ' The signature block prints only for terminalAutoAtendida 18812020, and this first branch
         ' covers services 18812028, 18830128 and 18811557. Other terminals get only the leading
         ' gap.
-        If principal.acv.terminalAutoAtendida = StringTable.ResolveString(18812020) And (principal.acv.servicio = StringTable.ResolveString(18812028) Or principal.acv.servicio = StringTable.ResolveString(18830128) Or principal.acv.servicio = StringTable.ResolveString(18811557)) Then
+        If principal.CurrentTransaction.terminalAutoAtendida = StringTable.ResolveString(18812020) And (principal.CurrentTransaction.servicio = StringTable.ResolveString(18812028) Or principal.CurrentTransaction.servicio = StringTable.ResolveString(18830128) Or principal.CurrentTransaction.servicio = StringTable.ResolveString(18811557)) Then
 
             imprimeLineaCentrada(StringTable.ResolveString(18835579), 0, 8, FontStyle.Bold, 39)
-            imprimeLineaCentrada(principal.acv.concepto, 0, 10, FontStyle.Bold, 30)
+            imprimeLineaCentrada(principal.CurrentTransaction.concepto, 0, 10, FontStyle.Bold, 30)
             ponEspacio(100)
             imprimeLineaCentrada(StringTable.ResolveString(18835473), 14, 16, FontStyle.Bold, 19)
             imprimeLineaCentrada(StringTable.ResolveString(18835502), 0, 10, FontStyle.Bold, 31)
 
-            If Not (principal.acv.titularTarjeta = StringTable.ResolveString(18832339)) And Not IsNothing(principal.acv.titularTarjeta) Then
-                imprimeLineaCentrada(principal.acv.titularTarjeta, 0, 10, FontStyle.Bold, 30)
+            If Not (principal.CurrentTransaction.titularTarjeta = StringTable.ResolveString(18832339)) And Not IsNothing(principal.CurrentTransaction.titularTarjeta) Then
+                imprimeLineaCentrada(principal.CurrentTransaction.titularTarjeta, 0, 10, FontStyle.Bold, 30)
             End If
 
             ponEspacio(10)
 
-            If Not IsNothing(principal.acv.referencia2) And Not (principal.acv.referencia2 = String.Empty) Then
-                If principal.acv.referencia2 = StringTable.ResolveString(18835651) Then
+            If Not IsNothing(principal.CurrentTransaction.referencia2) And Not (principal.CurrentTransaction.referencia2 = String.Empty) Then
+                If principal.CurrentTransaction.referencia2 = StringTable.ResolveString(18835651) Then
                     imprimeLineaCentrada(StringTable.ResolveString(18835657), 0, 10, FontStyle.Regular, 31)
                     imprimeLineaCentrada(StringTable.ResolveString(18835687), 15, 10, FontStyle.Bold, 30)
                 Else
                     imprimeLineaCentrada(StringTable.ResolveString(18835586), 0, 10, FontStyle.Regular, 31)
-                    imprimeLineaCentrada(principal.acv.referencia2, 0, 10, FontStyle.Bold, 30)
+                    imprimeLineaCentrada(principal.CurrentTransaction.referencia2, 0, 10, FontStyle.Bold, 30)
                 End If
             End If
 
             imprimeLineaCentrada(StringTable.ResolveString(18835618), 6, 8, FontStyle.Bold, 37)
 
-        ElseIf principal.acv.terminalAutoAtendida = StringTable.ResolveString(18812020) Then
+        ElseIf principal.CurrentTransaction.terminalAutoAtendida = StringTable.ResolveString(18812020) Then
 
             ' The signature area depends on the last two characters of tokenE1_9f34 and on
             ' tokenE1_C2. A combination not listed prints no signature line, only the holder name.
-            If Right(principal.acv.tokenE1_9f34, 2) = StringTable.ResolveString(18814330) And principal.acv.tokenE1_C2 = StringTable.ResolveString(18814644) Then
+            If Right(principal.CurrentTransaction.tokenE1_9f34, 2) = StringTable.ResolveString(18814330) And principal.CurrentTransaction.tokenE1_C2 = StringTable.ResolveString(18814644) Then
                 imprimeLineaCentrada(StringTable.ResolveString(18847490), 14, 10, FontStyle.Bold, 30)
 
-            ElseIf (Right(principal.acv.tokenE1_9f34, 2) = StringTable.ResolveString(18814644) And principal.acv.tokenE1_C2 = StringTable.ResolveString(18814289)) Or (Right(principal.acv.tokenE1_9f34, 2) = StringTable.ResolveString(18814330) And principal.acv.tokenE1_C2 = StringTable.ResolveString(18814289)) Then
+            ElseIf (Right(principal.CurrentTransaction.tokenE1_9f34, 2) = StringTable.ResolveString(18814644) And principal.CurrentTransaction.tokenE1_C2 = StringTable.ResolveString(18814289)) Or (Right(principal.CurrentTransaction.tokenE1_9f34, 2) = StringTable.ResolveString(18814330) And principal.CurrentTransaction.tokenE1_C2 = StringTable.ResolveString(18814289)) Then
                 ponEspacio(50)
                 imprimeLineaCentrada(StringTable.ResolveString(18835473), 14, 16, FontStyle.Bold, 19)
                 imprimeLineaCentrada(StringTable.ResolveString(18847534), 0, 10, FontStyle.Bold, 31)
 
-            ElseIf principal.acv.tokenE1_9f34 = String.Empty And principal.acv.tokenE1_C2 = String.Empty Then
+            ElseIf principal.CurrentTransaction.tokenE1_9f34 = String.Empty And principal.CurrentTransaction.tokenE1_C2 = String.Empty Then
                 ponEspacio(50)
                 imprimeLineaCentrada(StringTable.ResolveString(18835473), 14, 16, FontStyle.Bold, 19)
                 imprimeLineaCentrada(StringTable.ResolveString(18847534), 0, 10, FontStyle.Bold, 31)
             End If
 
-            If principal.acv.titularTarjeta <> StringTable.ResolveString(18832339) Then
-                imprimeLineaCentrada(principal.acv.titularTarjeta, 0, 10, FontStyle.Bold, 30)
+            If principal.CurrentTransaction.titularTarjeta <> StringTable.ResolveString(18832339) Then
+                imprimeLineaCentrada(principal.CurrentTransaction.titularTarjeta, 0, 10, FontStyle.Bold, 30)
             End If
         End If
     End Sub

@@ -10,7 +10,7 @@ Public NotInheritable Class SessionInitializer
     Public Shared Function InitializeSession() As Boolean
         Try
             Dim respuesta As String, Archivo As String, flexigrid As String, ClaveMD5 As String
-            My.Forms.MainForm.StatusLabel.Text = StringTable.ResolveString(18832119)
+            My.Forms.principal.StatusLabel.Text = StringTable.ResolveString(18832119)
             variablesGlobales.CurrentSession.usuario = AppSettings.ReadSetting(StringTable.ResolveString(18833389))
             ' These fields are serialized into the request, so they must be set before
             ' SerializeObject.

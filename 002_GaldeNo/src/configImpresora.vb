@@ -9,7 +9,7 @@ Public Class configImpresora
         If AppSettings.iw("Impresora") <> String.Empty Then
             ' The saved name becomes the global name even when the printer is not installed.
             variablesGlobales.OperatorName = AppSettings.iw("Impresora")
-            If ReceiptPrinter.aoz() Then
+            If ReceiptPrinter.esImpresoraValida() Then
                 PrinterComboBox.SelectedItem = variablesGlobales.OperatorName
             Else
                 ' The suffix keeps a saved but uninstalled printer visible; the save handler

@@ -85,24 +85,24 @@ Public Class creditodebito
             End If
         End If
 
-        principal.Session.tipoPlan = "400"
+        principal.CurrentTransaction.tipoPlan = "400"
 
-        principal.Session.importe = Convert.ToDecimal(ImporteTextBox.Text)
-        principal.Session.concepto = ConceptTextBox.Text
-        principal.Session.nombre = NameTextBox.Text
+        principal.CurrentTransaction.importe = Convert.ToDecimal(ImporteTextBox.Text)
+        principal.CurrentTransaction.concepto = ConceptTextBox.Text
+        principal.CurrentTransaction.nombre = NameTextBox.Text
         Dim sDato As String = ""
 
         ' The reference text gets a space and the time as dd-MM-yy HHmmss appended, so an empty
         ' reference still stores a leading space plus the timestamp.
         sDato = ReferenceTextBox.Text + " " + DateTime.Now.ToString("dd-MM-yy HHmmss")
-        principal.Session.referencia = sDato
-        principal.Session.terminalPuente = variablesGlobales.CurrentSession.id_terminal
+        principal.CurrentTransaction.referencia = sDato
+        principal.CurrentTransaction.terminalPuente = variablesGlobales.CurrentSession.id_terminal
 
-        principal.Session.correo = EmailTextBox.Text
+        principal.CurrentTransaction.correo = EmailTextBox.Text
         ' An empty e-mail skips validation. The session fields above are already written when this
         ' check fails.
-        If principal.Session.correo <> String.Empty And Not IsNothing(principal.Session.correo) Then
-            If AppHelpers.ValidarCorreo(principal.Session.correo) = False Then
+        If principal.CurrentTransaction.correo <> String.Empty And Not IsNothing(principal.CurrentTransaction.correo) Then
+            If AppHelpers.ValidarCorreo(principal.CurrentTransaction.correo) = False Then
                 AppHelpers.efMsgBoxIcono("Esa dirección de correo no es valida.", String.Empty)
                 EmailTextBox.Focus()
                 variablesGlobales.IsTestMode = False
@@ -111,10 +111,10 @@ Public Class creditodebito
         End If
 
         'CIERRA FORM
-        AppContext.Apv.getMenu.Close()
+        Me.Close()
 
         'INICIA OPERACIONES
-        AppContext.Apv.getPaginas.iniciarOperaciones()
+        principal.iniciarOperaciones()
 
     End Sub
 #End Region
@@ -215,7 +215,7 @@ Public Class creditodebito
             If ImporteTextBox.Text = String.Empty Then Exit Sub
 
             ' Reformats to two decimals on every key up and moves the caret to the end.
-            ImporteTextBox.Text = AppContext.Apv.getFormato.Puntos(ImporteTextBox.Text, 2)
+            ImporteTextBox.Text = principal.Puntos(ImporteTextBox.Text, 2)
 
             ImporteTextBox.Select(ImporteTextBox.TextLength, 0)
             ' A zero amount is fully selected, so the next digit replaces it.

@@ -35,40 +35,40 @@ Public Class promociones
             ' Else.
             Select Case Me.PromotionCombo.SelectedItem
                 Case "3MSIVM"
-                    principal.Session.parcializacion = "3mSIFS"
+                    principal.CurrentTransaction.parcializacion = "3mSIFS"
                 Case "6MSIVM"
-                    principal.Session.parcializacion = "6mSIFS"
+                    principal.CurrentTransaction.parcializacion = "6mSIFS"
                 Case "9MSIVM"
-                    principal.Session.parcializacion = "9mSIFS"
+                    principal.CurrentTransaction.parcializacion = "9mSIFS"
                 Case "12MSIVM"
-                    principal.Session.parcializacion = "12mSIFS"
+                    principal.CurrentTransaction.parcializacion = "12mSIFS"
                 Case "15MSIVM"
-                    principal.Session.parcializacion = "15mSIFS"
+                    principal.CurrentTransaction.parcializacion = "15mSIFS"
                 Case "18MSIVM"
-                    principal.Session.parcializacion = "18mSIFS"
+                    principal.CurrentTransaction.parcializacion = "18mSIFS"
                 Case "24MSIVM"
-                    principal.Session.parcializacion = "24mSIFS"
+                    principal.CurrentTransaction.parcializacion = "24mSIFS"
                 Case Else
-                    principal.Session.parcializacion = "00"
+                    principal.CurrentTransaction.parcializacion = "00"
                     Delay.MostrarMensaje("DEBE SELCCIONAR UNA PROMOCION ", String.Empty)
                     PromotionCombo.Focus()
                     variablesGlobales.IsTestMode = False
                     Exit Sub
             End Select
-            principal.Session.tipoPlan = "3mSIFS"
-            principal.Session.importe = Convert.ToDecimal(AmountBox.Text)
-            principal.Session.concepto = ConceptBox.Text
+            principal.CurrentTransaction.tipoPlan = "3mSIFS"
+            principal.CurrentTransaction.importe = Convert.ToDecimal(AmountBox.Text)
+            principal.CurrentTransaction.concepto = ConceptBox.Text
             ' A timestamp is always appended, even to an empty reference, giving for example "ABC
             ' | dd/MM/yyyy HH:mm", or " | dd/MM/yyyy HH:mm" when nothing was typed.
             Dim cs_referencia = ReferenceBox.Text + " | " + DateTime.Now.ToString("dd/MM/yyyy HH:mm")
-            principal.Session.referencia = cs_referencia
-            principal.Session.correo = EmailBox.Text  'CORREO DEL PARTNER
-            principal.Session.terminalPuente = variablesGlobales.CurrentSession.id_terminal
+            principal.CurrentTransaction.referencia = cs_referencia
+            principal.CurrentTransaction.correo = EmailBox.Text  'CORREO DEL PARTNER
+            principal.CurrentTransaction.terminalPuente = variablesGlobales.CurrentSession.id_terminal
 
-            principal.Session.nombre = NameBox.Text
-            principal.Session.correo = EmailBox.Text
-            If principal.Session.correo <> String.Empty And Not IsNothing(principal.Session.correo) Then
-                If Not Delay.ValidarCorreo(principal.Session.correo) Then
+            principal.CurrentTransaction.nombre = NameBox.Text
+            principal.CurrentTransaction.correo = EmailBox.Text
+            If principal.CurrentTransaction.correo <> String.Empty And Not IsNothing(principal.CurrentTransaction.correo) Then
+                If Not Delay.ValidarCorreo(principal.CurrentTransaction.correo) Then
                     Delay.MostrarMensaje("El Correo No es Válido ", String.Empty)
                     EmailBox.Focus()
                     variablesGlobales.IsTestMode = False
@@ -76,9 +76,9 @@ Public Class promociones
                 End If
             End If
             '-------------------------------------------------------------------------
-            principal_Load.Close()
+            Me.Close()
 
-            promocionesOPOM.iniciarOperaciones()
+            principal.iniciarOperaciones()
             '------------------------------------------------------------------------------------------
         End If
     End Sub
@@ -138,13 +138,13 @@ Public Class promociones
         ' When IsSaved is False the minimums are copied from the current session; otherwise they
         ' are fetched by posting the encrypted, serialized session to the web service.
         If variablesGlobales.IsSaved = False Then
-            principal.Session.minimo3MSIVM = variablesGlobales.CurrentSession.minimo3MSIVM  'solo se utiliza para limitar los cobros NO PARA TRANSACCIONAR CON PROMOCIONES, LAS PROMOCIONES VIAJAN EN EL MAPEO
-            principal.Session.minimo6MSIVM = variablesGlobales.CurrentSession.minimo6MSIVM
-            principal.Session.minimo9MSIVM = variablesGlobales.CurrentSession.minimo9MSIVM
-            principal.Session.minimo12MSIVM = variablesGlobales.CurrentSession.minimo12MSIVM
-            principal.Session.minimo15MSIVM = variablesGlobales.CurrentSession.minimo15MSIVM
-            principal.Session.minimo18MSIVM = variablesGlobales.CurrentSession.minimo18MSIVM
-            principal.Session.minimo24MSIVM = variablesGlobales.CurrentSession.minimo24MSIVM
+            principal.CurrentTransaction.minimo3MSIVM = variablesGlobales.CurrentSession.minimo3MSIVM  'solo se utiliza para limitar los cobros NO PARA TRANSACCIONAR CON PROMOCIONES, LAS PROMOCIONES VIAJAN EN EL MAPEO
+            principal.CurrentTransaction.minimo6MSIVM = variablesGlobales.CurrentSession.minimo6MSIVM
+            principal.CurrentTransaction.minimo9MSIVM = variablesGlobales.CurrentSession.minimo9MSIVM
+            principal.CurrentTransaction.minimo12MSIVM = variablesGlobales.CurrentSession.minimo12MSIVM
+            principal.CurrentTransaction.minimo15MSIVM = variablesGlobales.CurrentSession.minimo15MSIVM
+            principal.CurrentTransaction.minimo18MSIVM = variablesGlobales.CurrentSession.minimo18MSIVM
+            principal.CurrentTransaction.minimo24MSIVM = variablesGlobales.CurrentSession.minimo24MSIVM
         Else
             Dim cs_serializado As String
             Dim cs_encriptado As String
@@ -153,7 +153,7 @@ Public Class promociones
             Dim tr As StringReader
             Dim dt As DataTable
 
-            cs_serializado = Delay.serializarObjeto(principal.Session)
+            cs_serializado = Delay.serializarObjeto(principal.CurrentTransaction)
 
             cs_encriptado = Delay.Encriptar(cs_serializado)
 
@@ -178,26 +178,26 @@ Public Class promociones
                 ' Every row overwrites the same session fields, so only the last row's minimums
                 ' remain; an empty table leaves the previous values untouched.
                 For index = 0 To dt.Rows.Count - 1
-                    principal.Session.minimo3MSIVM = Convert.ToDecimal(dt.Rows(index).Item("minimo3mSIFS").ToString())  'solo se utiliza para limitar los cobros NO PARA TRANSACCIONAR CON PROMOCIONES, LAS PROMOCIONES VIAJAN EN EL MAPEO
-                    principal.Session.minimo6MSIVM = Convert.ToDecimal(dt.Rows(index).Item("minimo6mSIFS").ToString())
-                    principal.Session.minimo9MSIVM = Convert.ToDecimal(dt.Rows(index).Item("minimo9mSIFS").ToString())
-                    principal.Session.minimo12MSIVM = Convert.ToDecimal(dt.Rows(index).Item("minimo12mSIFS").ToString())
-                    principal.Session.minimo15MSIVM = Convert.ToDecimal(dt.Rows(index).Item("minimo15mSIFS").ToString())
-                    principal.Session.minimo18MSIVM = Convert.ToDecimal(dt.Rows(index).Item("minimo18mSIFS").ToString())
-                    principal.Session.minimo24MSIVM = Convert.ToDecimal(dt.Rows(index).Item("minimo24mSIFS").ToString())
+                    principal.CurrentTransaction.minimo3MSIVM = Convert.ToDecimal(dt.Rows(index).Item("minimo3mSIFS").ToString())  'solo se utiliza para limitar los cobros NO PARA TRANSACCIONAR CON PROMOCIONES, LAS PROMOCIONES VIAJAN EN EL MAPEO
+                    principal.CurrentTransaction.minimo6MSIVM = Convert.ToDecimal(dt.Rows(index).Item("minimo6mSIFS").ToString())
+                    principal.CurrentTransaction.minimo9MSIVM = Convert.ToDecimal(dt.Rows(index).Item("minimo9mSIFS").ToString())
+                    principal.CurrentTransaction.minimo12MSIVM = Convert.ToDecimal(dt.Rows(index).Item("minimo12mSIFS").ToString())
+                    principal.CurrentTransaction.minimo15MSIVM = Convert.ToDecimal(dt.Rows(index).Item("minimo15mSIFS").ToString())
+                    principal.CurrentTransaction.minimo18MSIVM = Convert.ToDecimal(dt.Rows(index).Item("minimo18mSIFS").ToString())
+                    principal.CurrentTransaction.minimo24MSIVM = Convert.ToDecimal(dt.Rows(index).Item("minimo24mSIFS").ToString())
                 Next
             End If
         End If
 
         ' Only promotions whose minimum is above zero are offered, so a zero minimum hides that
         ' option.
-        If principal.Session.minimo3MSIVM > 0 Then PromotionCombo.Items.Add("3MSIVM")
-        If principal.Session.minimo6MSIVM > 0 Then PromotionCombo.Items.Add("6MSIVM")
-        If principal.Session.minimo9MSIVM > 0 Then PromotionCombo.Items.Add("9MSIVM")
-        If principal.Session.minimo12MSIVM > 0 Then PromotionCombo.Items.Add("12MSIVM")
-        If principal.Session.minimo15MSIVM > 0 Then PromotionCombo.Items.Add("15MSIVM")
-        If principal.Session.minimo18MSIVM > 0 Then PromotionCombo.Items.Add("18MSIVM")
-        If principal.Session.minimo24MSIVM > 0 Then PromotionCombo.Items.Add("24MSIVM")
+        If principal.CurrentTransaction.minimo3MSIVM > 0 Then PromotionCombo.Items.Add("3MSIVM")
+        If principal.CurrentTransaction.minimo6MSIVM > 0 Then PromotionCombo.Items.Add("6MSIVM")
+        If principal.CurrentTransaction.minimo9MSIVM > 0 Then PromotionCombo.Items.Add("9MSIVM")
+        If principal.CurrentTransaction.minimo12MSIVM > 0 Then PromotionCombo.Items.Add("12MSIVM")
+        If principal.CurrentTransaction.minimo15MSIVM > 0 Then PromotionCombo.Items.Add("15MSIVM")
+        If principal.CurrentTransaction.minimo18MSIVM > 0 Then PromotionCombo.Items.Add("18MSIVM")
+        If principal.CurrentTransaction.minimo24MSIVM > 0 Then PromotionCombo.Items.Add("24MSIVM")
 
     End Sub
 

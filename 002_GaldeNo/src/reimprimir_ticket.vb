@@ -23,7 +23,7 @@ Public Class reimprimir_ticket
                 Me.Lsalir.Visible = True
             Else
                 LastResponse = String.Empty
-                principal.Session.id_transaccion = TBfolio.Text
+                principal.CurrentTransaction.id_transaccion = TBfolio.Text
                 If solicitarT() Then
                     Me.Close()
                 End If
@@ -46,15 +46,15 @@ Public Class reimprimir_ticket
         IsTestMode = True
         Dim A As Xml.Serialization.XmlSerializer
         Dim R As StringReader
-        principal.Session.tipoPlan = "SOLICITAR_TICKET"
+        principal.CurrentTransaction.tipoPlan = "SOLICITAR_TICKET"
         Dim Str As String
         equipo.Close()
         Delay.dm(0.01)
         Dim cadenaLeida As String = String.Empty
         ' The signature covers plan, terminal, transaction id and terminal id in this order,
         ' lowercased, so id_transaccion must be set before this call.
-        principal.Session.cadenaEncriptada = Delay.dq(principal.Session.tipoPlan & principal.Session.terminal & principal.Session.id_transaccion & TerminalId).ToString.ToLower()
-        cadenaLeida = Delay.dm(principal.Session)
+        principal.CurrentTransaction.cadenaEncriptada = Delay.dq(principal.CurrentTransaction.tipoPlan & principal.CurrentTransaction.terminal & principal.CurrentTransaction.id_transaccion & TerminalId).ToString.ToLower()
+        cadenaLeida = Delay.dm(principal.CurrentTransaction)
         Dim mensajeEncriptado As String = Delay.dp(cadenaLeida)
         Str = ConfigTerminal + mensajeEncriptado
         cadenaLeida = Delay.dm(Str, 10, mensajeEncriptado)
@@ -73,14 +73,14 @@ Public Class reimprimir_ticket
             R = New StringReader(mensaje)
             ' The server reply replaces the whole session, so importe and the later fields come
             ' from it.
-            principal.Session = A.Deserialize(R)
+            principal.CurrentTransaction = A.Deserialize(R)
             Ticket_exitoso.Show()
-            Ticket_exitoso.obtMonto.Text = String.Format("TOTAL: ${0:n2}", principal.Session.importe) + " "
+            Ticket_exitoso.obtMonto.Text = String.Format("TOTAL: ${0:n2}", principal.CurrentTransaction.importe) + " "
             Ticket_exitoso.LcantidadsG.Text = "DISPUESTOS"
             Ticket_exitoso.obtMonto.Text = String.Empty
             Ticket_exitoso.Monto_subgiro.Text = "  ESPERANDO IMPRIMIR "
             Delay.dm(0.01)
-            ReceiptPrinter.es()
+            ReceiptPrinter.impruebaImpresora()
             Ticket_exitoso.Hide()
             IsTestMode = False
             Return True
@@ -106,7 +106,7 @@ Public Class reimprimir_ticket
             Me.Lsalir.Visible = True
         Else
             LastResponse = String.Empty
-            principal.Session.id_transaccion = TBfolio.Text
+            principal.CurrentTransaction.id_transaccion = TBfolio.Text
             If solicitarT() Then
                 Me.Close()
             End If
@@ -115,7 +115,7 @@ Public Class reimprimir_ticket
 
     Private Sub B_imp_Click(sender As Object, e As EventArgs) Handles B_imp.Click
         ' Id zero asks for the last transaction instead of a typed folio.
-        principal.Session.id_transaccion = 0
+        principal.CurrentTransaction.id_transaccion = 0
         If solicitarT() Then
             Me.Close()
         End If

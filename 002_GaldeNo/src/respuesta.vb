@@ -4,9 +4,9 @@ Public Class respuesta
         Me.TopMost = True 'Pongo el formulario por encima de todos los demás
 
         'Tratamiento de la respuesta que debe mostrarse en el formulario
-        Select Case principal.Session.status
+        Select Case principal.CurrentTransaction.status
             Case 1 'Denegado por fallos el código del establecimiento, la clave de acceso al WS o la firma de la petición
-                LabelRespuesta.Text = "Respuesta: " + principal.Session.causaDenegada
+                LabelRespuesta.Text = "Respuesta: " + principal.CurrentTransaction.causaDenegada
                 LabelRespuesta.ForeColor = Color.FromArgb(192, 0, 0)
             Case 2 'Aceptado, se ha realizado el pago con éxito
                 LabelRespuesta.Text = "Respuesta: petición aceptada."

@@ -43,20 +43,20 @@ Public Class servicios
         ' The designer lists only "CFE", so "otro" is reached only if other items are added.
         Select Case ServiceComboBox2.SelectedItem
             Case "CFE"
-                principal.Session.proveedor_de_servicio = "CFE"
+                principal.CurrentTransaction.proveedor_de_servicio = "CFE"
             Case Else
-                principal.Session.proveedor_de_servicio = "otro"
+                principal.CurrentTransaction.proveedor_de_servicio = "otro"
         End Select
-        principal.Session.tipoPlan = "ElectroBanco"
-        principal.Session.importe = imp
+        principal.CurrentTransaction.tipoPlan = "ElectroBanco"
+        principal.CurrentTransaction.importe = imp
         ' The stored reference gets " --> " plus today's short date in the current culture's
         ' format, while referencia2 keeps the operator's text unchanged.
         c = ReferenceTextBox2.Text + " --> " + System.DateTime.Now.ToString("d")
-        principal.Session.referencia = c
-        principal.Session.referencia2 = ReferenceTextBox2.Text
+        principal.CurrentTransaction.referencia = c
+        principal.CurrentTransaction.referencia2 = ReferenceTextBox2.Text
         ' Every Session field is set before this form closes and processing starts.
-        AppHost.Forms().ServiciosForm().Close()
-        AppHost.Forms().PrincipalForm().iniciarOperaciones()
+        Me.Close()
+        principal.iniciarOperaciones()
 
     End Sub
 End Class

@@ -17,11 +17,11 @@ Public Class ticketWeb
         If Not IsNumeric(Me.TBfolio.Text) Then : msg("El folio de la solicitud es inválido.", String.Empty) : Me.TBfolio.Text = String.Empty : Me.Label2.Text = "Verificar folio." : IsTestMode = False : Return False : End If
         Me.Label2.Text = String.Empty
         LastResponse = String.Empty
-        principal.Session.tipoPlan = MovimientosVelraren.TicketWeb
-        principal.Session.id_transaccion = CLng(Me.TBfolio.Text)
-        AppHost.subPrincipal.SpTW.Close()
+        principal.CurrentTransaction.tipoPlan = MovimientosVelraren.TicketWeb
+        principal.CurrentTransaction.id_transaccion = CLng(Me.TBfolio.Text)
+        Me.Close()
         conectarWS(0.01)
-        AppHost.subPrincipal.WSConsultas.iniciarOperaciones()
+        principal.iniciarOperaciones()
         Return True
     End Function
     Function TicketWeb() As Boolean
@@ -29,18 +29,18 @@ Public Class ticketWeb
             Try : AppHost.subPrincipal.WSventas.Close() : AppHost.subPrincipal.WSrecargas.Close() : Catch ex As Exception : End Try
             ' With no AID stored there is nothing to show, so the confirmation is skipped and
             ' treated as Yes.
-            If principal.Session.AID <> String.Empty Then : msgFijo("Datos de la última transacción", principal.Session.AID & vbCrLf) : Else : LastDialogResult = DialogResult.Yes : End If
+            If principal.CurrentTransaction.AID <> String.Empty Then : msgFijo("Datos de la última transacción", principal.CurrentTransaction.AID & vbCrLf) : Else : LastDialogResult = DialogResult.Yes : End If
             If LastDialogResult = DialogResult.Yes Then
                 LastDialogResult = rePrintVelraren()
                 If LastDialogResult = DialogResult.Yes Then
                     ' Asks for the reprint password only from vecesImpreso 2 on, e.g. 1 gives 0
                     ' and skips it. A wrong password returns False.
-                    If (principal.Session.vecesImpreso - 1) >= 1 Then If Not claveRP(CurrentSession.claveReimpresion) Then Exit Function
+                    If (principal.CurrentTransaction.vecesImpreso - 1) >= 1 Then If Not claveRP(CurrentSession.claveReimpresion) Then Exit Function
                     If LastDialogResult = DialogResult.Yes Or LastDialogResult = DialogResult.OK Then
-                        AppHost.subPrincipal.Ssr.Show()
-                        AppHost.subPrincipal.Ssr.Ltitulo.Text = "Imprimiendo..."
-                        AppHost.subPrincipal.Ssr.TBnip.Text = String.Empty
-                        AppHost.subPrincipal.Ssr.Lmensaje.Text = "Detenga la impresión..."
+                        Ssr.Show()
+                        Ssr.Ltitulo.Text = "Imprimiendo..."
+                        Ssr.TBnip.Text = String.Empty
+                        Ssr.Lmensaje.Text = "Detenga la impresión..."
                         conectarWS(0.01)
                         desconectar()
                         salvarReimpresion()
