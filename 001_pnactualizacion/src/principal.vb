@@ -31,6 +31,7 @@ Public Class principal
         If minimizarDespues = "minimizar" Then
             Visible = False
         Else
+            Visible = False 'Bajo Mono la ventana solo aparece durante Load si cambia de estado.
             Visible = True
         End If
 
@@ -52,8 +53,9 @@ Public Class principal
         Label1Control.Text = "Comprobando Versiones"
 
 
+        If ConfigReader.leer_valor("ip_ws") <> String.Empty Then ip_ws = ConfigReader.leer_valor("ip_ws")
         ServerGateway.pause(0.001)
-        Dim xm2 = ServerGateway.Descargar("http://203.0.113.10:8080/cajero_spay_2111/archivos/version_dv.spay?random=" + CStr(id_terminal), 5, "Error al buscar actualizaciones, se cerrará el programa.")
+        Dim xm2 = ServerGateway.Descargar("http://" + ip_ws + "/cajero_spay_2111/archivos/version_dv.spay?random=" + CStr(id_terminal), 5, "Error al buscar actualizaciones, se cerrará el programa.")
         Dim xm3 As String = ServerGateway.Descompress(xm2) 'Esta línea descomprime el documento XML.
         If xm3.StartsWith("ERR") Then
             MsgBox(Mid(xm3, 4) + " Se cerrará el programa.")

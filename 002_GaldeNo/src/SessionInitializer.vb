@@ -72,7 +72,7 @@ Public NotInheritable Class SessionInitializer
         ' id_terminal and clave come from the session loaded by InitializeSession, so that must
         ' run first.
         flexigrid = variablesGlobales.CurrentSession.id_terminal & StringTable.ResolveString(18832960) & variablesGlobales.CurrentSession.clave
-        Dim mensaje As String = My.Forms.CommunicationForm.enviarComando(StringTable.ResolveString(18831633) & flexigrid, 60)
+        Dim mensaje As String = My.Forms.principal.enviarComando(StringTable.ResolveString(18831633) & flexigrid, 60)
         If mensaje.StartsWith(StringTable.ResolveString(18823152)) Then
             AppHelpers.ShowNotification(StringTable.ResolveString(18831645), StringTable.ResolveString(18831669), ToolTipIcon.Info, 3)
             Return True

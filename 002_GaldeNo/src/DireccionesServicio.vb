@@ -1,0 +1,16 @@
+''' <summary>
+''' Addresses of the promotions and ticket services, read from the settings.
+''' </summary>
+Public Module DireccionesServicio
+    Public ReadOnly Property wb_parametro As String
+        Get
+            Return AppSettings.iw("wb_parametro")
+        End Get
+    End Property
+
+    Public ReadOnly Property ConfigTerminal As String
+        Get
+            Return AppSettings.iw("ConfigTerminal")
+        End Get
+    End Property
+End Module

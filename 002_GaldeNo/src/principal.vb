@@ -1,0 +1,94 @@
+Public Class principal
+    Public Shared CurrentTransaction As estructuras.TransaccionEstructura
+
+    ''' <summary>
+    ''' Quita los puntos y los vuelve a poner: las cifras tecleadas son el importe y las últimas
+    ''' "decimales" cifras son los decimales, así "5" da "0.05" y "0.052" da "0.52".
+    ''' </summary>
+    Public Shared Function Puntos(ByVal texto As String, ByVal decimales As Integer) As String
+        Dim cifras As String = String.Empty
+        For Each c As Char In texto
+            If Char.IsDigit(c) Then cifras &= c
+        Next
+        If cifras = String.Empty Then cifras = "0"
+        Return (Decimal.Parse(cifras) / CDec(10 ^ decimales)).ToString("F" & decimales, Globalization.CultureInfo.InvariantCulture)
+    End Function
+
+    Public Sub iniciarOperaciones()
+        DraroDex.Show()
+        Select Case CurrentTransaction.tipoPlan
+            Case "400", "3mSIFS", "ElectroBanco", "3"
+                CurrentTransaction.terminal = variablesGlobales.CurrentSession.id_terminal
+                CurrentTransaction.fecha = Now
+                CurrentTransaction.minimoVM = variablesGlobales.CurrentSession.minimoVM
+                CurrentTransaction.maximoVM = variablesGlobales.CurrentSession.maximoVM
+                CurrentTransaction.maximoPromocionesVM = variablesGlobales.CurrentSession.maximoPromocionesVM
+                CurrentTransaction.importeMaxDeslizadas = variablesGlobales.CurrentSession.importeMaxDeslizadas
+                CurrentTransaction.importeMaxDigitadas = variablesGlobales.CurrentSession.importeMaxDigitadas
+                CurrentTransaction.nombreComercial = variablesGlobales.CurrentSession.nombreComercial_sesion
+                CurrentTransaction.direccionLinea1 = variablesGlobales.CurrentSession.direccionLinea1
+                CurrentTransaction.direccionLinea2 = variablesGlobales.CurrentSession.direccionLinea2
+                CurrentTransaction.direccionLinea3 = variablesGlobales.CurrentSession.direccionLinea3
+                CardPaymentFlow.ProcessSale()
+                CardPaymentFlow.ShowFinalStatus()
+                CardPaymentFlow.RunTransactionLoop()
+                If CurrentTransaction.imprimirTicket Then ReceiptPrinter.impruebaImpresora()
+            Case MovimientosVelraren.TicketWeb
+                ticketWeb.TicketWeb()
+        End Select
+        terminarOperacion()
+    End Sub
+
+    Private Sub terminarOperacion()
+        DraroDex.Hide()
+        respuesta.Show()
+        variablesGlobales.IsTestMode = False
+    End Sub
+
+    Public Function enviarComando(ByVal comando As String, ByVal segundos As Integer) As String
+        Return AppHelpers.DecodeText(AppHelpers.SendRequest(comando, segundos, String.Empty))
+    End Function
+
+    Private Sub principal_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown
+        ' ReportTerminalStatus reads id_terminal and clave from the session that InitializeSession loads.
+        If SessionInitializer.InitializeSession() Then SessionInitializer.ReportTerminalStatus()
+    End Sub
+
+    Private Sub CancelacionMenu_Click(ByVal sender As Object, ByVal e As EventArgs) Handles CancelacionMenu.Click
+        CurrentTransaction.fechaCancelacion = Now
+        DraroDex.Show()
+        CancellationHandler.ProcessCancellation()
+        CancellationHandler.SendEcrResponseToPinPad()
+        CancellationHandler.RunTransactionLoop()
+        If CurrentTransaction.imprimirTicket Then ReceiptPrinter.impruebaImpresora()
+        terminarOperacion()
+    End Sub
+
+    Private Sub CreditoDebitoMenu_Click(ByVal sender As Object, ByVal e As EventArgs) Handles CreditoDebitoMenu.Click
+        creditodebito.Show()
+    End Sub
+    Private Sub PromocionesMenu_Click(ByVal sender As Object, ByVal e As EventArgs) Handles PromocionesMenu.Click
+        promociones.Show()
+    End Sub
+    Private Sub ServiciosMenu_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ServiciosMenu.Click
+        servicios.Show()
+    End Sub
+    Private Sub TicketWebMenu_Click(ByVal sender As Object, ByVal e As EventArgs) Handles TicketWebMenu.Click
+        ticketWeb.Show()
+    End Sub
+    Private Sub ReimprimirMenu_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ReimprimirMenu.Click
+        reimprimir_ticket.Show()
+    End Sub
+    Private Sub VerificacionMenu_Click(ByVal sender As Object, ByVal e As EventArgs) Handles VerificacionMenu.Click
+        FormTicket.Show()
+    End Sub
+    Private Sub ImpresoraMenu_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ImpresoraMenu.Click
+        configImpresora.ShowDialog()
+    End Sub
+    Private Sub ComercioMenu_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ComercioMenu.Click
+        datos_comercio.ShowDialog()
+    End Sub
+    Private Sub AcercaMenu_Click(ByVal sender As Object, ByVal e As EventArgs) Handles AcercaMenu.Click
+        acerca.Show()
+    End Sub
+End Class
