@@ -141,7 +141,7 @@ Public NotInheritable Class CancellationHandler
         Try
             ' ShowDialog blocks until the login form closes, so IsLogged is read only after the
             ' operator has finished.
-            AppContext.GetInstance().LoginForm.ShowDialog()
+            LoginForm.ShowDialog()
 
             If Not (variablesGlobales.IsLogged) Then
                 principal.CurrentTransaction.causaDenegada = "adfa"

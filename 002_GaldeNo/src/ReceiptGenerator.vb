@@ -512,8 +512,8 @@ Public NotInheritable Class ReceiptGenerator
         result = AppHelpers.CallService(StringTable.ResolveString(18823110) & parametros, timeOut, StringTable.ResolveString(18836638))
         IDTerminal = AppHelpers.DecodeResponse(result)
         If IDTerminal.StartsWith(StringTable.ResolveString(18821766)) Then
-            AppContext.Current().GetConnection().Close()
-            AppContext.Current().GetReader().Close()
+            AppHelpers.conexion.Close()
+            AppHelpers.lector.Close()
             If IDTerminal = StringTable.ResolveString(18821772) Then
                 ' Mid(…, 4) drops the first three characters of the reply before showing it.
                 AppHelpers.ShowMessage(Mid(IDTerminal, 4) & StringTable.ResolveString(18821791), IDTerminal)
@@ -629,8 +629,8 @@ Public NotInheritable Class ReceiptGenerator
         ' other error a statement with zero totals and the footer is printed in place of a
         ' message, since totalTrans and totalImporte are still 0 here.
         If IDTerminal.StartsWith(StringTable.ResolveString(18821766)) Then
-            AppContext.Current().GetConnection().Close()
-            AppContext.Current().GetReader().Close()
+            AppHelpers.conexion.Close()
+            AppHelpers.lector.Close()
             If IDTerminal = StringTable.ResolveString(18821772) Then
                 AppHelpers.ShowMessage(Mid(IDTerminal, 4) & StringTable.ResolveString(18821791), IDTerminal)
             Else
@@ -712,8 +712,8 @@ Public NotInheritable Class ReceiptGenerator
         result = AppHelpers.CallService(StringTable.ResolveString(18823110) & parametros, timeOut, StringTable.ResolveString(18836761))
         IDTerminal = AppHelpers.DecodeResponse(result)
         If IDTerminal.StartsWith(StringTable.ResolveString(18821766)) Then
-            AppContext.Current().GetConnection().Close()
-            AppContext.Current().GetReader().Close()
+            AppHelpers.conexion.Close()
+            AppHelpers.lector.Close()
             If IDTerminal = StringTable.ResolveString(18821772) Then
                 AppHelpers.ShowMessage(Mid(IDTerminal, 4) & StringTable.ResolveString(18821791), IDTerminal)
             Else

@@ -350,8 +350,8 @@ Public NotInheritable Class ReceiptPrinter
         ' shows a message and stops; any other prints the footer with zero count and amount.
         If datoToken.StartsWith(StringTable.ResolveString(18821766)) Then
 
-            AppContext.apv().aqe().Close()
-            AppContext.apv().arf().Close()
+            AppHelpers.conexion.Close()
+            AppHelpers.lector.Close()
 
             If datoToken = StringTable.ResolveString(18821772) Then
                 AppHelpers.aot(Mid(datoToken, 4) & StringTable.ResolveString(18821791), datoToken)
@@ -470,8 +470,8 @@ Public NotInheritable Class ReceiptPrinter
         ' prints a zero-total footer.
         If datoToken.StartsWith(StringTable.ResolveString(18821766)) Then
 
-            AppContext.apv().aqe().Close()
-            AppContext.apv().arf().Close()
+            AppHelpers.conexion.Close()
+            AppHelpers.lector.Close()
 
             If datoToken = StringTable.ResolveString(18821772) Then
                 AppHelpers.aot(Mid(datoToken, 4) & StringTable.ResolveString(18821791), datoToken)
@@ -560,8 +560,8 @@ Public NotInheritable Class ReceiptPrinter
         ' Same error handling as imprimeCobroDeServicio.
         If datoToken.StartsWith(StringTable.ResolveString(18821766)) Then
 
-            AppContext.apv().aqe().Close()
-            AppContext.apv().arf().Close()
+            AppHelpers.conexion.Close()
+            AppHelpers.lector.Close()
 
             If datoToken = StringTable.ResolveString(18821772) Then
                 AppHelpers.aot(Mid(datoToken, 4) & StringTable.ResolveString(18821791), datoToken)

@@ -48,7 +48,7 @@ Public Class reimprimir_ticket
         Dim R As StringReader
         principal.CurrentTransaction.tipoPlan = "SOLICITAR_TICKET"
         Dim Str As String
-        equipo.Close()
+        creditodebito.Close()
         Delay.dm(0.01)
         Dim cadenaLeida As String = String.Empty
         ' The signature covers plan, terminal, transaction id and terminal id in this order,

@@ -26,7 +26,7 @@ Public Class ticketWeb
     End Function
     Function TicketWeb() As Boolean
         Try
-            Try : AppHost.subPrincipal.WSventas.Close() : AppHost.subPrincipal.WSrecargas.Close() : Catch ex As Exception : End Try
+            Try : creditodebito.Close() : servicios.Close() : Catch ex As Exception : End Try
             ' With no AID stored there is nothing to show, so the confirmation is skipped and
             ' treated as Yes.
             If principal.CurrentTransaction.AID <> String.Empty Then : msgFijo("Datos de la última transacción", principal.CurrentTransaction.AID & vbCrLf) : Else : LastDialogResult = DialogResult.Yes : End If
@@ -48,7 +48,7 @@ Public Class ticketWeb
                     Return True
                 End If
             End If
-            Try : AppHost.subPrincipal.SpPY.Close() : Me.Finalize() : Me.Close() : Catch ex As Exception : End Try
+            Try : DraroDex.Close() : Me.Finalize() : Me.Close() : Catch ex As Exception : End Try
         Catch ex As Exception : End Try
     End Function
 

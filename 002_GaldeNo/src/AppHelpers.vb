@@ -1,0 +1,386 @@
+' Módulo de ayuda (también m y Delay): mensajes, pausas, codificación, servicios web, base de datos y transacción.
+Public Module AppHelpers
+    Public conexion As New Data.Odbc.OdbcConnection()
+    Public lector As Data.Odbc.OdbcDataReader
+
+    '--- Mensajes al operador (el detalle va al log) y preguntas
+    Private Sub Aviso(texto As String, detalle As String, icono As MsgBoxStyle)
+        WriteLog(texto, detalle)
+        If texto <> String.Empty Then MsgBox(texto, icono)
+    End Sub
+    Public Sub aot(texto As String, detalle As String)
+        Aviso(texto, detalle, MsgBoxStyle.OkOnly)
+    End Sub
+    Public Sub ShowMessage(texto As String, detalle As String)
+        aot(texto, detalle)
+    End Sub
+    Public Sub MostrarMensaje(texto As String, detalle As String)
+        aot(texto, detalle)
+    End Sub
+    Public Sub msg(texto As String, detalle As String)
+        aot(texto, detalle)
+    End Sub
+    Public Sub NoVaciar(texto As String, detalle As String)
+        aot(texto, detalle)
+    End Sub
+    Public Sub efMsgBoxIcono(texto As String, detalle As String)
+        Aviso(texto, detalle, MsgBoxStyle.Exclamation)
+    End Sub
+    Public Sub ShowError(texto As String, detalle As String)
+        Aviso(texto, detalle, MsgBoxStyle.Critical)
+    End Sub
+    Public Sub mostrar_error(texto As String, detalle As String)
+        ShowError(texto, detalle)
+    End Sub
+    Public Sub ErrorHandler(texto As String, detalle As String)
+        ShowError(texto, detalle)
+    End Sub
+
+    Public Sub WriteLog(texto As String, detalle As String)
+        IO.File.AppendAllText(IO.Path.Combine(Application.StartupPath, "Drarodex.log"), Now.ToString("yyyy-MM-dd HH:mm:ss") & " " & texto & " " & detalle & vbCrLf)
+    End Sub
+
+    Public Function aos(titulo As String, texto As String) As DialogResult
+        LastDialogResult = CType(MsgBox(texto, MsgBoxStyle.YesNo Or MsgBoxStyle.Question, titulo), DialogResult)
+        Return LastDialogResult
+    End Function
+    Public Function AskQuestion(titulo As String, texto As String) As DialogResult
+        Return aos(titulo, texto)
+    End Function
+    Public Function msgFijo(titulo As String, texto As String) As DialogResult
+        Return aos(titulo, texto)
+    End Function
+
+    ' Pide la contraseña en Ssr y la compara con la esperada.
+    Public Function aou(clave As String) As Boolean
+        Ssr.Ltitulo.Text = "Contraseña"
+        Ssr.Lmensaje.Text = String.Empty
+        Ssr.TBnip.Text = String.Empty
+        LastDialogResult = Ssr.ShowDialog()
+        Return LastDialogResult = DialogResult.OK AndAlso Ssr.TBnip.Text = clave
+    End Function
+    Public Function claveRP(clave As String) As Boolean
+        Return aou(clave)
+    End Function
+
+    '--- Pausa que deja pintar los formularios
+    Public Sub dm(segundos As Double)
+        Dim fin As Date = Now.AddSeconds(segundos)
+        Do
+            Application.DoEvents()
+            Threading.Thread.Sleep(5)
+        Loop While Now < fin
+    End Sub
+    Public Sub Espera(segundos As Double)
+        dm(segundos)
+    End Sub
+    Public Sub Wait(segundos As Double)
+        dm(segundos)
+    End Sub
+    Public Sub Esperar(segundos As Double)
+        dm(segundos)
+    End Sub
+    Public Sub SpeedWrite(segundos As Double)
+        dm(segundos)
+    End Sub
+
+    '--- XML, hex, MD5
+    Public Function dm(objeto As Object) As String
+        Dim escritor As New IO.StringWriter()
+        Dim xs As New System.Xml.Serialization.XmlSerializer(objeto.GetType())
+        xs.Serialize(escritor, objeto)
+        Return escritor.ToString()
+    End Function
+    Public Function SerializeObject(objeto As Object) As String
+        Return dm(objeto)
+    End Function
+    Public Function SerializeTransaction(objeto As Object) As String
+        Return dm(objeto)
+    End Function
+    Public Function serializar(objeto As Object) As String
+        Return dm(objeto)
+    End Function
+    Public Function serializarObjeto(objeto As Object) As String
+        Return dm(objeto)
+    End Function
+
+    Public Function dp(texto As String) As String
+        Dim sb As New Text.StringBuilder()
+        For Each b As Byte In Text.Encoding.UTF8.GetBytes(If(texto, String.Empty))
+            sb.Append(b.ToString("X2"))
+        Next
+        Return sb.ToString()
+    End Function
+    Public Function AsciiToHex(texto As String) As String
+        Return dp(texto)
+    End Function
+    Public Function EncodeText(texto As String) As String
+        Return dp(texto)
+    End Function
+    Public Function EncodeParameter(texto As String) As String
+        Return dp(texto)
+    End Function
+    Public Function Encriptar(texto As String) As String
+        Return dp(texto)
+    End Function
+    Public Function cadenaEnBase64ToUrl(texto As String) As String
+        Return dp(texto)
+    End Function
+
+    Public Function dn(hex As String) As String
+        Dim bytes(Len(hex) \ 2 - 1) As Byte
+        For i As Integer = 0 To bytes.Length - 1
+            bytes(i) = Convert.ToByte(hex.Substring(i * 2, 2), 16)
+        Next
+        Return Text.Encoding.UTF8.GetString(bytes)
+    End Function
+    Public Function HexToAscii(hex As String) As String
+        Return dn(hex)
+    End Function
+    Public Function DecodeText(hex As String) As String
+        Return dn(hex)
+    End Function
+    Public Function DecodeResponse(hex As String) As String
+        Return dn(hex)
+    End Function
+    Public Function xmlADecodificar(hex As String) As String
+        Return dn(hex)
+    End Function
+    Public Function post_se_webservice(hex As String) As String
+        Return dn(hex)
+    End Function
+
+    Public Function dm(hex As String) As Long
+        Return Convert.ToInt64(hex, 16)
+    End Function
+    Public Function HexToNumber(hex As String) As Long
+        Return dm(hex)
+    End Function
+
+    Public Function dq(texto As String) As String
+        Using md5 As Security.Cryptography.MD5 = Security.Cryptography.MD5.Create()
+            Return BitConverter.ToString(md5.ComputeHash(Text.Encoding.UTF8.GetBytes(texto))).Replace("-", String.Empty).ToLower()
+        End Using
+    End Function
+    Public Function ComputeHash(texto As String) As String
+        Return dq(texto)
+    End Function
+    Public Function calcularMD5(texto As String) As String
+        Return dq(texto)
+    End Function
+
+    '--- Servicios web y envío al host
+    Public Function dm(url As String, segundos As Double, operacion As String) As String
+        Try
+            Dim solicitud As Net.WebRequest = Net.WebRequest.Create(url)
+            solicitud.Timeout = CInt(segundos * 1000)
+            Using respuesta As Net.WebResponse = solicitud.GetResponse(), lectorWeb As New IO.StreamReader(respuesta.GetResponseStream(), Text.Encoding.UTF8)
+                Return lectorWeb.ReadToEnd()
+            End Using
+        Catch ex As Exception
+            WriteLog(operacion, ex.ToString)
+            Return String.Empty
+        End Try
+    End Function
+    Public Function SendRequest(url As String, segundos As Double, operacion As String) As String
+        Return dm(url, segundos, operacion)
+    End Function
+    Public Function PostRequest(url As String, segundos As Double, operacion As String) As String
+        Return dm(url, segundos, operacion)
+    End Function
+    Public Function CallService(url As String, segundos As Double, operacion As String) As String
+        Return dm(url, segundos, operacion)
+    End Function
+    Public Function enviar(url As String, segundos As Double, operacion As String) As String
+        Return dm(url, segundos, operacion)
+    End Function
+    Public Function encodeUTF8(url As String, segundos As Double, operacion As String) As String
+        Return dm(url, segundos, operacion)
+    End Function
+
+    Public Function dm(mensaje As String, servicio As String) As String
+        Return dm(mensaje, variablesGlobales.CurrentSession.timeoutMensajes, servicio)
+    End Function
+    Public Function SendToHost(mensaje As String, servicio As String) As String
+        Return dm(mensaje, servicio)
+    End Function
+
+    '--- Aviso en la bandeja y alertas (al log)
+    Public Sub dm(texto As String, titulo As String, segundos As Integer, icono As ToolTipIcon)
+        Dim aviso As New NotifyIcon With {.Icon = SystemIcons.Information, .Visible = True}
+        Dim reloj As New System.Windows.Forms.Timer With {.Interval = segundos * 1000}
+        AddHandler reloj.Tick, Sub()
+                                   reloj.Dispose()
+                                   aviso.Dispose()
+                               End Sub
+        aviso.ShowBalloonTip(segundos * 1000, titulo, texto, icono)
+        reloj.Start()
+    End Sub
+    Public Sub ShowNotification(texto As String, titulo As String, icono As ToolTipIcon, segundos As Integer)
+        dm(texto, titulo, segundos, icono)
+    End Sub
+
+    Public Sub dm(texto As String, a As String, b As String, c As String, d As String)
+        WriteLog(texto, String.Join(" | ", a, b, c, d))
+    End Sub
+    Public Sub SendAlert(texto As String, a As String, b As String, c As String, d As String)
+        dm(texto, a, b, c, d)
+    End Sub
+    Public Sub Espera(texto As String, a As String, b As String, c As String, d As String)
+        dm(texto, a, b, c, d)
+    End Sub
+
+    ' Nombre de un código (proveedor o estado); sin nombre conocido, el propio código.
+    Public Function dm(codigo As Integer) As String
+        Dim nombre As String = Nothing
+        If StatusMessages.TryGetValue(codigo, nombre) Then Return nombre
+        Return CStr(codigo)
+    End Function
+    Public Function GetProviderName(codigo As Integer) As String
+        Return dm(codigo)
+    End Function
+
+    '--- Transacción
+    Public Sub resetear_transaccion()
+        Dim t As New estructuras.TransaccionEstructura()
+        With variablesGlobales.CurrentSession
+            t.terminal = .id_terminal
+            t.id_cliente = .id_cliente
+            t.fecha = Now
+            t.minimoVM = .minimoVM
+            t.minimo3MSIVM = .minimo3MSIVM
+            t.minimo6MSIVM = .minimo6MSIVM
+            t.minimo9MSIVM = .minimo9MSIVM
+            t.minimo12MSIVM = .minimo12MSIVM
+            t.minimo15MSIVM = .minimo15MSIVM
+            t.minimo18MSIVM = .minimo18MSIVM
+            t.minimo24MSIVM = .minimo24MSIVM
+            t.maximoVM = .maximoVM
+            t.maximoPromocionesVM = .maximoPromocionesVM
+            t.importeMaxDeslizadas = .importeMaxDeslizadas
+            t.importeMaxDigitadas = .importeMaxDigitadas
+        End With
+        principal.CurrentTransaction = t
+        ds()
+    End Sub
+    Public Sub PrepararOperacion()
+        resetear_transaccion()
+    End Sub
+    Public Sub Inicio()
+        resetear_transaccion()
+        ConectarsuWS()
+    End Sub
+
+    ' Datos del encabezado del ticket, tomados de la sesión.
+    Public Sub ds()
+        principal.CurrentTransaction.nombreComercial = variablesGlobales.CurrentSession.nombreComercial_sesion
+        principal.CurrentTransaction.direccionLinea1 = variablesGlobales.CurrentSession.direccionLinea1
+        principal.CurrentTransaction.direccionLinea2 = variablesGlobales.CurrentSession.direccionLinea2
+        principal.CurrentTransaction.direccionLinea3 = variablesGlobales.CurrentSession.direccionLinea3
+    End Sub
+    Public Sub PrepareReceiptData()
+        ds()
+    End Sub
+
+    Public Sub dr()
+        FolioByCard(principal.CurrentTransaction.numTarjeta) = principal.CurrentTransaction.id_transaccion
+    End Sub
+    Public Sub StoreCardData()
+        dr()
+    End Sub
+
+    Public Sub dm()
+        IsTestMode = False
+    End Sub
+    Public Sub ClearPendingTransaction()
+        dm()
+    End Sub
+    Public Sub EndSession()
+        dm()
+    End Sub
+
+    Public Sub eb()
+        dm()
+        resetear_transaccion()
+    End Sub
+    Public Sub anularSolicitud()
+        eb()
+    End Sub
+
+    Public Sub ee()
+        principal.CurrentTransaction.numAfiliacion = AuthCode
+        principal.CurrentTransaction.nombreAfiliacion = LastRequest
+    End Sub
+
+    ' Token E2 de la respuesta final del PIN pad.
+    Public Function aol() As String
+        PinpadSerialLink.ExtractTokenE2Fallback(principal.CurrentTransaction.C54FinalPinPad)
+        Return principal.CurrentTransaction.tokenE2
+    End Function
+
+    Public Function rePrintVelraren() As DialogResult
+        Return aos("Reimpresión", "¿Desea reimprimir el ticket?")
+    End Function
+    Public Sub salvarReimpresion()
+        principal.CurrentTransaction.vecesImpreso += 1
+        ReceiptPrinter.impruebaImpresora()
+        Ssr.Hide()
+    End Sub
+
+    '--- Estado del servicio web
+    Public Sub ConectarsuWS()
+        IsSaved = wb_parametro <> String.Empty
+    End Sub
+    Public Sub conectarWS(segundos As Double)
+        ConectarsuWS()
+        dm(segundos)
+    End Sub
+    Public Sub desconectar()
+        IsSaved = False
+    End Sub
+    Public Function dp() As Boolean
+        Return IsSaved
+    End Function
+    Public Function versiones(mensaje As String) As Boolean
+        If variablesGlobales.CurrentSession.version > CommissionRate Then
+            aot(mensaje, String.Empty)
+            Return False
+        End If
+        Return True
+    End Function
+    Public Function bloquear_Cmd(comando As String) As Boolean
+        Return Not IsTestMode
+    End Function
+
+    '--- Comprobaciones
+    Public Function ValidarCorreo(correo As String) As Boolean
+        Return Text.RegularExpressions.Regex.IsMatch(correo, "^[^@\s]+@[^@\s]+\.[^@\s]+$")
+    End Function
+    Public Function es_nulo(valor As Object) As Boolean
+        Return IsNothing(valor) OrElse IsDBNull(valor) OrElse CStr(valor) = String.Empty
+    End Function
+    Public Function dn(formato As String, texto As String) As String
+        Return Trim(texto)
+    End Function
+    Public Function ApplyFormat(formato As String, texto As String) As String
+        Return dn(formato, texto)
+    End Function
+
+    '--- Base de datos
+    Public Function obtenerImporteDisponible(sql As String, segundos As Integer, origen As String) As Decimal
+        Try
+            conexion.ConnectionString = "DSN=" & origen
+            conexion.Open()
+            Dim comando As New Data.Odbc.OdbcCommand(sql, conexion) With {.CommandTimeout = segundos}
+            lector = comando.ExecuteReader()
+            If lector.Read() AndAlso Not lector.IsDBNull(0) Then Return CDec(lector(0))
+            Return 0
+        Catch ex As Exception
+            ShowError(ex.Message, ex.ToString)
+            Return 0
+        Finally
+            If lector IsNot Nothing Then lector.Close()
+            conexion.Close()
+        End Try
+    End Function
+End Module

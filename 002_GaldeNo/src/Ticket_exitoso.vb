@@ -1,0 +1,3 @@
+Public Class Ticket_exitoso
+
+End Class
