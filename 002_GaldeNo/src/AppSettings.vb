@@ -18,7 +18,8 @@ Public NotInheritable Class AppSettings
     Public Shared Function iw(clave As String) As String
         Dim l As List(Of String) = Lineas()
         Dim i As Integer = Indice(l, clave)
-        If i < 0 Then Return String.Empty
+        ' Sin la clave: Nothing, que VB toma por "" al comparar texto y por 0 en iw(clave) = 1.
+        If i < 0 Then Return Nothing
         Return l(i).Substring(l(i).IndexOf("="c) + 1)
     End Function
 

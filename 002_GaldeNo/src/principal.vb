@@ -86,7 +86,7 @@ Public Class principal
         configImpresora.ShowDialog()
     End Sub
     Private Sub ComercioMenu_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ComercioMenu.Click
-        datos_comercio.ShowDialog()
+        datos_comercio.Show()
     End Sub
     Private Sub AcercaMenu_Click(ByVal sender As Object, ByVal e As EventArgs) Handles AcercaMenu.Click
         acerca.Show()
