@@ -51,13 +51,14 @@ Public Module AppHelpers
         Return aos(titulo, texto)
     End Function
 
-    ' Pide la contraseña en Ssr y la compara con la esperada.
+    ' Pide la contraseña en un Ssr nuevo (el de siempre puede estar a la vista como aviso) y la compara con la esperada.
     Public Function aou(clave As String) As Boolean
-        Ssr.Ltitulo.Text = "Contraseña"
-        Ssr.Lmensaje.Text = String.Empty
-        Ssr.TBnip.Text = String.Empty
-        LastDialogResult = Ssr.ShowDialog()
-        Return LastDialogResult = DialogResult.OK AndAlso Ssr.TBnip.Text = clave
+        Using f As New Ssr()
+            f.Ltitulo.Text = "Contraseña"
+            f.Lmensaje.Text = String.Empty
+            LastDialogResult = f.ShowDialog()
+            Return LastDialogResult = DialogResult.OK AndAlso f.TBnip.Text = clave
+        End Using
     End Function
     Public Function claveRP(clave As String) As Boolean
         Return aou(clave)

@@ -25,10 +25,7 @@ Public Class principal
                 CurrentTransaction.maximoPromocionesVM = variablesGlobales.CurrentSession.maximoPromocionesVM
                 CurrentTransaction.importeMaxDeslizadas = variablesGlobales.CurrentSession.importeMaxDeslizadas
                 CurrentTransaction.importeMaxDigitadas = variablesGlobales.CurrentSession.importeMaxDigitadas
-                CurrentTransaction.nombreComercial = variablesGlobales.CurrentSession.nombreComercial_sesion
-                CurrentTransaction.direccionLinea1 = variablesGlobales.CurrentSession.direccionLinea1
-                CurrentTransaction.direccionLinea2 = variablesGlobales.CurrentSession.direccionLinea2
-                CurrentTransaction.direccionLinea3 = variablesGlobales.CurrentSession.direccionLinea3
+                AppHelpers.ds()
                 CardPaymentFlow.ProcessSale()
                 CardPaymentFlow.ShowFinalStatus()
                 CardPaymentFlow.RunTransactionLoop()
