@@ -46,6 +46,12 @@ Public Class principal
         Return AppHelpers.DecodeText(AppHelpers.SendRequest(comando, segundos, String.Empty))
     End Function
 
+    Private Sub CargarImpresora(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
+        ' La impresora y el porcentaje de la fuente que guarda configImpresora.
+        variablesGlobales.OperatorName = AppSettings.iw("Impresora")
+        variablesGlobales.RetryCount = Val(AppSettings.iw("PorFte"))
+    End Sub
+
     Private Sub principal_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown
         ' ReportTerminalStatus reads id_terminal and clave from the session that InitializeSession loads.
         If SessionInitializer.InitializeSession() Then SessionInitializer.ReportTerminalStatus()

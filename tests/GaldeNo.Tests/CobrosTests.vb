@@ -106,24 +106,6 @@ Public Class CobrosTests
             Assert.StartsWith(" | " & Now.ToString("dd/MM/yyyy"), .referencia)
         End With
         f.Close()
-
-        ' Con wb_parametro los mínimos vienen del servicio de promociones (respuesta en hexadecimal).
-        Dim xml = "<a><t>" & String.Concat({3, 6, 9, 12, 15, 18, 24}.Select(Function(n) $"<minimo{n}mSIFS>{If(n = 6, 600, 0)}</minimo{n}mSIFS>")) & "</t></a>"
-        Dim servidor As New Net.HttpListener()
-        servidor.Prefixes.Add("http://127.0.0.1:18472/")
-        servidor.Start()
-        servidor.BeginGetContext(Sub(r)
-                                     Dim c = servidor.EndGetContext(r), b = Text.Encoding.UTF8.GetBytes(AppHelpers.dp(xml))
-                                     c.Response.OutputStream.Write(b, 0, b.Length)
-                                     c.Response.Close()
-                                 End Sub, Nothing)
-        ConAjuste("wb_parametro", "http://127.0.0.1:18472/p?d=", Sub()
-                                                                      Dim g As New promociones()
-                                                                      g.Show()
-                                                                      Assert.Equal({"6MSIVM"}, g.PromotionCombo.Items.Cast(Of String)())
-                                                                      g.Close()
-                                                                  End Sub)
-        servidor.Close()
     End Sub
 
     ' El plan de ticket web es la única operación que termina sin RunTransactionLoop.

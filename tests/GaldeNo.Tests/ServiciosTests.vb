@@ -1,0 +1,212 @@
+Imports System.Data.Odbc
+Imports System.Diagnostics
+Imports System.Reflection
+
+' Servicios (G4, G6, G9), impresoras (G8) y recibos (G15): base "pay", stand-in ServidorPruebas y cola CUPS "PDF".
+Public Class ServiciosTests
+    Implements IDisposable
+    Private ReadOnly ini As String = Path.Combine(Application.StartupPath, "config.ini")
+    Private ReadOnly iniAntes As String = If(File.Exists(ini), File.ReadAllText(ini), Nothing)
+    Private ReadOnly carpeta As String = Path.Combine(Path.GetTempPath(), "srv" + Guid.NewGuid().ToString("N"))
+    Private proceso As Process
+
+    ' Arranca el stand-in en un puerto libre; devuelve el puerto.
+    Private Function Servidor(opciones As String) As Integer
+        Directory.CreateDirectory(carpeta)
+        Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        l.Start()
+        Dim puerto = CType(l.LocalEndpoint, Net.IPEndPoint).Port
+        l.Stop()
+        Dim exe = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ServidorPruebas.exe")
+        proceso = Process.Start(New ProcessStartInfo("mono", exe & " " & puerto & " " & exe & " 1 " & opciones) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        proceso.StandardOutput.ReadLine()
+        Return puerto
+    End Function
+
+    Private Function Tecla(caja As Control, c As Char) As Boolean
+        Dim e As New KeyPressEventArgs(c)
+        GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(caja, {e})
+        Return e.Handled
+    End Function
+
+    ' Número del último trabajo de la cola PDF.
+    Private Function UltimoTrabajo() As Integer
+        Dim p = Process.Start(New ProcessStartInfo("lpstat", "-W all -o PDF") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim ids = p.StandardOutput.ReadToEnd().Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).Select(Function(l) CInt(l.Split(" "c)(0).Substring(4)))
+        p.WaitForExit()
+        Return ids.DefaultIfEmpty(0).Max()
+    End Function
+
+    ' Una transacción completa: cada campo de texto lleva su propio nombre.
+    Private Function Transaccion(folio As Long) As estructuras.TransaccionEstructura
+        Dim t As ValueType = New estructuras.TransaccionEstructura With {.id_transaccion = folio, .importe = 88.5D}
+        For Each c In t.GetType().GetFields().Where(Function(x) x.FieldType Is GetType(String))
+            c.SetValue(t, c.Name)
+        Next
+        Return CType(t, estructuras.TransaccionEstructura)
+    End Function
+
+    <Fact>
+    Public Sub Promociones_ListaDelServicio()
+        Directory.CreateDirectory(carpeta)
+        Dim datos = Path.Combine(carpeta, "promociones.xml")
+        File.WriteAllText(datos, "<a><t>" & String.Concat({3, 6, 9, 12, 15, 18, 24}.Select(Function(n) $"<minimo{n}mSIFS>{If(n = 6, 600, 0)}</minimo{n}mSIFS>")) & "</t></a>")
+        AppSettings.iw("wb_parametro", "http://127.0.0.1:" & Servidor("--promociones=" & datos) & "/promociones?d=")
+        Dim f As New promociones()
+        f.Show()
+        Assert.True(variablesGlobales.IsSaved)
+        Assert.Equal({"6MSIVM"}, f.PromotionCombo.Items.Cast(Of String)())
+        f.Close()
+        variablesGlobales.IsSaved = False
+    End Sub
+
+    <Fact>
+    Public Sub Servicios_SaldoDeLaBaseYRechazos()
+        Dim id = New Random().Next(100000, 999999)
+        Using c As New OdbcConnection("DSN=pay")
+            c.Open()
+            Dim cmd As New OdbcCommand("INSERT INTO clientes (id_cliente, saldo, credito) VALUES (?, ?, ?)", c)
+            cmd.Parameters.AddWithValue("id", id)
+            cmd.Parameters.AddWithValue("saldo", 100.5D)
+            cmd.Parameters.AddWithValue("credito", 20.25D)
+            cmd.ExecuteNonQuery()
+            Try
+                variablesGlobales.CurrentSession.id_cliente = id
+                Dim f As New servicios()
+                Assert.Empty(Dialogos.Responder(Sub() f.Show()))
+                Assert.Equal(120.75D, CDec(f.AvailableBalanceLabel2.Text))
+                For Each caso In {({"", "5"}, "Debe de ingresar un valor en el campo de referencia para continuar"),
+                                 ({"R1", ""}, "Debe ingresar un valor en el campo de importe antes de continuar"),
+                                 ({"R1", "5x"}, "Debe ingresar un importe valido antes de continuar"),
+                                 ({"R1", "0.00"}, "0")}
+                    f.ReferenceTextBox2.Text = caso.Item1(0)
+                    f.AmountTextBox.Text = caso.Item1(1)
+                    Assert.Equal({caso.Item2}, Dialogos.Responder(Sub() f.ChargeButton.PerformClick()))
+                Next
+                f.AmountTextBox.Text = "12.50"
+                variablesGlobales.OperatorName = "PDF"
+                variablesGlobales.CurrentSession.impresion_cat = 2
+                ' Sin host ni PIN pad la operación no acaba: al primer aviso se mira la transacción y se cierra el ciclo.
+                Dim vista As estructuras.TransaccionEstructura = Nothing
+                Dialogos.Responder(Sub() f.ChargeButton.PerformClick(), alAbrir:=Sub(d)
+                                                                                     If vista.tipoPlan Is Nothing Then vista = principal.CurrentTransaction
+                                                                                     principal.CurrentTransaction.transaccion_cerrada = True
+                                                                                 End Sub)
+                Assert.True(f.IsDisposed)
+                Assert.Equal({"ElectroBanco", "CFE", "R1"}, {vista.tipoPlan, vista.proveedor_de_servicio, vista.referencia2})
+                Assert.Equal(12.5D, vista.importe)
+            Finally
+                cmd = New OdbcCommand("DELETE FROM clientes WHERE id_cliente = ?", c)
+                cmd.Parameters.AddWithValue("id", id)
+                cmd.ExecuteNonQuery()
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Reimpresion_FolioConocidoYDesconocido()
+        Dim puerto = Servidor("--tickets=" & carpeta)
+        File.WriteAllText(Path.Combine(carpeta, "41.xml"), AppHelpers.dm(Transaccion(41)))
+        AppSettings.iw("ConfigTerminal", "http://127.0.0.1:" & puerto & "/ticket?t=")
+        variablesGlobales.OperatorName = "PDF"
+        variablesGlobales.RetryCount = 100
+        variablesGlobales.CurrentSession.impresion_cat = 1
+        variablesGlobales.IsTestMode = False
+        Dim antes = UltimoTrabajo()
+        Dim f As New reimprimir_ticket()
+        f.Show()
+        f.TBfolio.Text = "41"
+        Assert.Empty(Dialogos.Responder(Sub() f.Bimprimir.PerformClick()))
+        Assert.Equal({41D, 88.5D}, {principal.CurrentTransaction.id_transaccion, principal.CurrentTransaction.importe})
+        Assert.Equal("  ESPERANDO IMPRIMIR ", GaldeNo.My.MyProject.Forms.Ticket_exitoso.Monto_subgiro.Text)
+        Assert.Equal(antes + 1, UltimoTrabajo())
+        f = New reimprimir_ticket()
+        f.Show()
+        f.TBfolio.Text = "999"
+        Assert.Equal({"OR: EL FOLIO 999 NO EXISTE"}, Dialogos.Responder(Sub() f.Bimprimir.PerformClick()))
+        Assert.False(f.IsDisposed)
+        f.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub DatosComercio_GuardarLlegaAlServicioYOmitirNoCambiaLaSesion()
+        Dim puerto = Servidor("--terminal=" & Path.Combine(carpeta, "terminal.txt"))
+        Dim proxy = Net.WebRequest.DefaultWebProxy
+        Net.WebRequest.DefaultWebProxy = New Net.WebProxy("http://127.0.0.1:" & puerto)
+        Try
+            Dim f As New datos_comercio()
+            f.Show()
+            For Each caja In {f.BranchNameTextBox, f.AddressLine1TextBox, f.AddressLine2TextBox, f.AddressLine3TextBox}
+                Assert.Equal({False, False, False, True}, {Tecla(caja, "5"c), Tecla(caja, "-"c), Tecla(caja, ChrW(8)), Tecla(caja, "a"c)})
+                Clipboard.SetText("pegar")
+                GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(caja, {New KeyEventArgs(Keys.V Or Keys.Control)})
+                Assert.False(Clipboard.ContainsText())
+            Next
+            f.BranchNameTextBox.Text = "101"
+            f.AddressLine1TextBox.Text = "1-2"
+            f.AddressLine2TextBox.Text = "3.4"
+            f.AddressLine3TextBox.Text = "+56"
+            f.SaveButton.PerformClick()
+            Assert.Equal("101" & vbLf & "1-2" & vbLf & "3.4" & vbLf & "+56", File.ReadAllText(Path.Combine(carpeta, "terminal.txt")))
+            f = New datos_comercio()
+            f.Show()
+            f.BranchNameTextBox.Text = "999"
+            f.SkipButton.PerformClick()
+            Assert.Equal("101", variablesGlobales.CurrentSession.descripcion_terminal)
+        Finally
+            Net.WebRequest.DefaultWebProxy = proxy
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ConfigImpresora_ListaLaColaYLaComprueba()
+        AppSettings.iw("Impresora", "PDF")
+        AppSettings.iw("AutoCorte", "0")
+        Dim f As New configImpresora()
+        f.Show()
+        Assert.Contains("PDF", f.PrinterComboBox.Items.Cast(Of String))
+        Assert.Equal("PDF", f.PrinterComboBox.SelectedItem)
+        f.Dispose()
+        Application.DoEvents() ' Mono: sin esto el próximo cuadro modal se cierra solo.
+        variablesGlobales.OperatorName = "NoExiste"
+        Assert.False(ReceiptPrinter.esImpresoraValida())
+    End Sub
+
+    <Fact>
+    Public Sub ReceiptPrinter_CentradoYRelleno()
+        variablesGlobales.RetryCount = 100
+        Dim izq = ReceiptPrinter.centrarTexto("ABCD", 10)
+        Dim relleno = izq.Substring(0, izq.Length - 4)
+        Assert.Equal(relleno & "ABCD", izq)
+        Dim mitad = relleno.Substring(0, relleno.Length \ 2)
+        Assert.Equal(mitad & "ABCD" & mitad, ReceiptPrinter.centrarTextoPorCompleto("ABCD", 10))
+        Assert.Equal("ABCDEFGH", ReceiptPrinter.centrarTexto("ABCDEFGH", 4))
+        Assert.Equal(ReceiptPrinter.saltoDeLineaSimple(1) & ReceiptPrinter.saltoDeLineaSimple(2), ReceiptPrinter.saltoDeLineaSimple(3))
+        Assert.Equal("", ReceiptPrinter.saltoDeLineaSimple(0))
+        variablesGlobales.RetryCount = 50
+        Assert.Equal(ReceiptPrinter.centrarTexto("ABCD", 5), izq)
+        variablesGlobales.RetryCount = 100
+    End Sub
+
+    <Fact>
+    Public Sub Recibos_CopiasSegunImpresionCat()
+        variablesGlobales.OperatorName = "PDF"
+        variablesGlobales.RetryCount = 100
+        principal.CurrentTransaction = Transaccion(1)
+        For Each caso In {(1, DialogResult.OK, 1), (2, DialogResult.OK, 0), (3, DialogResult.No, 0), (3, DialogResult.Yes, 1)}
+            variablesGlobales.CurrentSession.impresion_cat = caso.Item1
+            Dim antes = UltimoTrabajo()
+            Assert.Equal(If(caso.Item1 = 3, 1, 0), Dialogos.Responder(Sub() ReceiptPrinter.impruebaImpresora(), caso.Item2).Count)
+            Assert.Equal(antes + caso.Item3, UltimoTrabajo())
+            Dialogos.Responder(Sub() Call New ReceiptGenerator().PrintReceipt(), caso.Item2)
+            Dim datos = File.ReadAllText("/var/spool/cups/d" & UltimoTrabajo().ToString("00000") & "-001")
+            Assert.Equal(caso.Item3, (datos.Length - datos.Replace("footerLinea4", "").Length) \ 12)
+        Next
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If proceso IsNot Nothing Then proceso.Kill()
+        If iniAntes Is Nothing Then File.Delete(ini) Else File.WriteAllText(ini, iniAntes)
+        If Directory.Exists(carpeta) Then Directory.Delete(carpeta, True)
+    End Sub
+End Class
