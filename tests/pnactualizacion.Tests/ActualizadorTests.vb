@@ -81,7 +81,7 @@ Public Class ActualizadorTests
                                                           If dialogo <> "" Then Exit For
                                                           Threading.Thread.Sleep(200)
                                                       Next
-                                                      Xdotool("key Return")
+                                                      Xdotool("key --window " + dialogo.Split(CChar(vbLf))(0) + " Return")
                                                   End Sub)
         Assert.NotEqual("", dialogo)
         Assert.False(File.Exists(drarodex))
