@@ -245,10 +245,7 @@ Public Module AppHelpers
     Public Sub resetear_transaccion()
         Dim t As New estructuras.TransaccionEstructura()
         With variablesGlobales.CurrentSession
-            t.terminal = .id_terminal
             t.id_cliente = .id_cliente
-            t.fecha = Now
-            t.minimoVM = .minimoVM
             t.minimo3MSIVM = .minimo3MSIVM
             t.minimo6MSIVM = .minimo6MSIVM
             t.minimo9MSIVM = .minimo9MSIVM
@@ -256,12 +253,22 @@ Public Module AppHelpers
             t.minimo15MSIVM = .minimo15MSIVM
             t.minimo18MSIVM = .minimo18MSIVM
             t.minimo24MSIVM = .minimo24MSIVM
-            t.maximoVM = .maximoVM
-            t.maximoPromocionesVM = .maximoPromocionesVM
-            t.importeMaxDeslizadas = .importeMaxDeslizadas
-            t.importeMaxDigitadas = .importeMaxDigitadas
         End With
         principal.CurrentTransaction = t
+        datosDeSesion()
+    End Sub
+
+    ' Terminal, fecha, límites de importe y encabezado del ticket, tomados de la sesión.
+    Public Sub datosDeSesion()
+        With variablesGlobales.CurrentSession
+            principal.CurrentTransaction.terminal = .id_terminal
+            principal.CurrentTransaction.fecha = Now
+            principal.CurrentTransaction.minimoVM = .minimoVM
+            principal.CurrentTransaction.maximoVM = .maximoVM
+            principal.CurrentTransaction.maximoPromocionesVM = .maximoPromocionesVM
+            principal.CurrentTransaction.importeMaxDeslizadas = .importeMaxDeslizadas
+            principal.CurrentTransaction.importeMaxDigitadas = .importeMaxDigitadas
+        End With
         ds()
     End Sub
     Public Sub PrepararOperacion()

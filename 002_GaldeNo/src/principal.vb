@@ -18,14 +18,7 @@ Public Class principal
         DraroDex.Show()
         Select Case CurrentTransaction.tipoPlan
             Case "400", "3mSIFS", "ElectroBanco", "3"
-                CurrentTransaction.terminal = variablesGlobales.CurrentSession.id_terminal
-                CurrentTransaction.fecha = Now
-                CurrentTransaction.minimoVM = variablesGlobales.CurrentSession.minimoVM
-                CurrentTransaction.maximoVM = variablesGlobales.CurrentSession.maximoVM
-                CurrentTransaction.maximoPromocionesVM = variablesGlobales.CurrentSession.maximoPromocionesVM
-                CurrentTransaction.importeMaxDeslizadas = variablesGlobales.CurrentSession.importeMaxDeslizadas
-                CurrentTransaction.importeMaxDigitadas = variablesGlobales.CurrentSession.importeMaxDigitadas
-                AppHelpers.ds()
+                AppHelpers.datosDeSesion()
                 CardPaymentFlow.ProcessSale()
                 CardPaymentFlow.ShowFinalStatus()
                 CardPaymentFlow.RunTransactionLoop()
