@@ -172,9 +172,24 @@ Public Module AppHelpers
 
     '--- Servicios web y envío al host
     Public Function dm(url As String, segundos As Double, operacion As String) As String
+        Return Solicitar(url, segundos, operacion, Nothing)
+    End Function
+    ' Envío de formulario: los datos van en el cuerpo de un POST a la dirección.
+    Public Function enviar(datos As String, segundos As Double, direccion As String) As String
+        Return Solicitar(direccion, segundos, direccion, datos)
+    End Function
+    Private Function Solicitar(url As String, segundos As Double, operacion As String, datos As String) As String
         Try
             Dim solicitud As Net.WebRequest = Net.WebRequest.Create(url)
             solicitud.Timeout = CInt(segundos * 1000)
+            If datos IsNot Nothing Then
+                solicitud.Method = "POST"
+                solicitud.ContentType = "application/x-www-form-urlencoded"
+                Dim cuerpo As Byte() = Text.Encoding.UTF8.GetBytes(datos)
+                Using flujo As IO.Stream = solicitud.GetRequestStream()
+                    flujo.Write(cuerpo, 0, cuerpo.Length)
+                End Using
+            End If
             Using respuesta As Net.WebResponse = solicitud.GetResponse(), lectorWeb As New IO.StreamReader(respuesta.GetResponseStream(), Text.Encoding.UTF8)
                 Return lectorWeb.ReadToEnd()
             End Using
@@ -192,11 +207,22 @@ Public Module AppHelpers
     Public Function CallService(url As String, segundos As Double, operacion As String) As String
         Return dm(url, segundos, operacion)
     End Function
-    Public Function enviar(url As String, segundos As Double, operacion As String) As String
-        Return dm(url, segundos, operacion)
-    End Function
     Public Function encodeUTF8(url As String, segundos As Double, operacion As String) As String
         Return dm(url, segundos, operacion)
+    End Function
+    ' Pide al servicio de tickets la transacción de principal.CurrentTransaction (su plan e id_transaccion)
+    ' y devuelve la respuesta decodificada: la transacción en XML o un texto "ERROR...".
+    Public Function pedirTicket() As String
+        Dim Str As String
+        Dim cadenaLeida As String = String.Empty
+        ' The signature covers plan, terminal, transaction id and terminal id in this order,
+        ' lowercased, so id_transaccion must be set before this call.
+        principal.CurrentTransaction.cadenaEncriptada = Delay.dq(principal.CurrentTransaction.tipoPlan & principal.CurrentTransaction.terminal & principal.CurrentTransaction.id_transaccion & TerminalId).ToString.ToLower()
+        cadenaLeida = Delay.dm(principal.CurrentTransaction)
+        Dim mensajeEncriptado As String = Delay.dp(cadenaLeida)
+        Str = ConfigTerminal + mensajeEncriptado
+        cadenaLeida = Delay.dm(Str, 10, mensajeEncriptado)
+        Return Delay.dn(cadenaLeida)
     End Function
 
     Public Function dm(mensaje As String, servicio As String) As String

@@ -24,7 +24,14 @@ Public Class principal
                 CardPaymentFlow.RunTransactionLoop()
                 If CurrentTransaction.imprimirTicket Then ReceiptPrinter.impruebaImpresora()
             Case MovimientosVelraren.TicketWeb
-                ticketWeb.TicketWeb()
+                ' Primero el folio pedido al servicio de tickets, como lo pide reimprimir_ticket.
+                Dim mensaje As String = AppHelpers.pedirTicket()
+                If mensaje.StartsWith("ERROR") Then
+                    AppHelpers.aot(Mid(mensaje, 4), mensaje)
+                Else
+                    CurrentTransaction = New Xml.Serialization.XmlSerializer(GetType(estructuras.TransaccionEstructura)).Deserialize(New IO.StringReader(mensaje))
+                    ticketWeb.TicketWeb()
+                End If
         End Select
         terminarOperacion()
     End Sub

@@ -47,18 +47,9 @@ Public Class reimprimir_ticket
         Dim A As Xml.Serialization.XmlSerializer
         Dim R As StringReader
         principal.CurrentTransaction.tipoPlan = "SOLICITAR_TICKET"
-        Dim Str As String
         creditodebito.Close()
         Delay.dm(0.01)
-        Dim cadenaLeida As String = String.Empty
-        ' The signature covers plan, terminal, transaction id and terminal id in this order,
-        ' lowercased, so id_transaccion must be set before this call.
-        principal.CurrentTransaction.cadenaEncriptada = Delay.dq(principal.CurrentTransaction.tipoPlan & principal.CurrentTransaction.terminal & principal.CurrentTransaction.id_transaccion & TerminalId).ToString.ToLower()
-        cadenaLeida = Delay.dm(principal.CurrentTransaction)
-        Dim mensajeEncriptado As String = Delay.dp(cadenaLeida)
-        Str = ConfigTerminal + mensajeEncriptado
-        cadenaLeida = Delay.dm(Str, 10, mensajeEncriptado)
-        Dim mensaje As String = Delay.dn(cadenaLeida)
+        Dim mensaje As String = Delay.pedirTicket()
         If mensaje.StartsWith("ERROR") Then
             If mensaje = "ERROR: BONO NO EXISTE EN LA BASE DE DATOS" Then
                 Delay.aot(Mid(mensaje, 4) + " NO SE PUEDE CAPTURAR CUENTA", mensaje)

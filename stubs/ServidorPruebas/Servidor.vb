@@ -4,7 +4,9 @@
 ' También hace de servicio de tickets (/ticket?t=<hex de la transacción>: responde en hex <carpeta>/<folio>.xml,
 ' folio 0 el mayor) y de servicio de terminales (terminales.example por http_proxy: anota en consola y en
 ' <archivo> la descripción y las tres líneas de dirección de la sesión recibida) y de servicio de promociones
-' (/promociones: responde en hex los mínimos de las promociones que guarda <archivo>).
+' (/promociones: responde en hex los mínimos de las promociones que guarda <archivo>) y de servicio de órdenes
+' (Application.CrearOrden.acep por http_proxy: guarda en <carpeta> la transacción del campo edc con el folio
+' siguiente al mayor y la responde en hex).
 Public Module Servidor
     Public Structure version_sistemas
         Public Drarodex As Double
@@ -40,12 +42,25 @@ Public Module Servidor
         Return x
     End Function
 
+    Function Folios(carpeta As String) As IEnumerable(Of Long)
+        Return Directory.GetFiles(carpeta, "*.xml").Select(Function(f) Path.GetFileNameWithoutExtension(f)).Where(Function(f) IsNumeric(f)).Select(Function(f) CLng(f))
+    End Function
+
     Function Ticket(carpeta As String, hex As String) As String
         Dim folio = DeHex(hex).DocumentElement("id_transaccion").InnerText
-        Dim folios = Directory.GetFiles(carpeta, "*.xml").Select(Function(f) Path.GetFileNameWithoutExtension(f)).Where(Function(f) IsNumeric(f))
-        If folio = "0" AndAlso folios.Any() Then folio = folios.OrderBy(Function(f) CLng(f)).Last()
+        If folio = "0" AndAlso Folios(carpeta).Any() Then folio = CStr(Folios(carpeta).Max())
         Dim archivo = Path.Combine(carpeta, folio + ".xml")
         Return EnHex(If(File.Exists(archivo), File.ReadAllText(archivo), "ERROR: EL FOLIO " + folio + " NO EXISTE"))
+    End Function
+
+    ' Crea la orden: guarda la transacción del campo edc con el folio siguiente y la responde en hex.
+    Function Orden(carpeta As String, cuerpo As String) As String
+        Dim x = DeHex(cuerpo.Split("&"c).First(Function(c) c.StartsWith("edc=")).Substring(4))
+        Dim folio = Folios(carpeta).DefaultIfEmpty(0).Max() + 1
+        x.DocumentElement("id_transaccion").InnerText = CStr(folio)
+        File.WriteAllText(Path.Combine(carpeta, folio & ".xml"), x.OuterXml)
+        Console.WriteLine("Orden " & folio)
+        Return EnHex(x.OuterXml)
     End Function
 
     Function Terminal(archivo As String, hex As String) As String
@@ -87,6 +102,8 @@ Public Module Servidor
                         datos = Text.Encoding.UTF8.GetBytes(version)
                     Case rutaArchivo
                         datos = File.ReadAllBytes(archivo)
+                    Case "/"
+                        If ctx.Request.Url.Host.ToLower() = "application.crearorden.acep" Then datos = Text.Encoding.UTF8.GetBytes(Orden(opcion("tickets"), New StreamReader(ctx.Request.InputStream).ReadToEnd())) Else ctx.Response.StatusCode = 404
                     Case Else
                         ctx.Response.StatusCode = 404
                 End Select

@@ -108,24 +108,6 @@ Public Class CobrosTests
         f.Close()
     End Sub
 
-    ' El plan de ticket web es la única operación que termina sin RunTransactionLoop.
-    <Fact>
-    Public Sub TicketWeb_FolioYOperacion()
-        Dim f As New ticketWeb()
-        f.Show()
-        Assert.False(Pasa(f.TBfolio, "a"c))
-        Assert.True(Pasa(f.TBfolio, "7"c))
-        f.TBfolio.Text = String.Empty
-        Assert.Equal("El folio de la solicitud es inválido.", Assert.Single(Tecla(f.TBfolio, Keys.Enter)))
-        Assert.Equal("Verificar folio.", f.Label2.Text)
-        f.TBfolio.Text = "123"
-        Assert.Equal("¿Desea reimprimir el ticket?", Assert.Single(Tecla(f.TBfolio, Keys.Enter, DialogResult.No)))
-        Assert.Equal(MovimientosVelraren.TicketWeb, principal.CurrentTransaction.tipoPlan)
-        Assert.Equal(123L, principal.CurrentTransaction.id_transaccion)
-        Assert.False(variablesGlobales.IsTestMode)
-        Assert.True(f.IsDisposed)
-    End Sub
-
     <Fact>
     Public Sub TicketWeb_ReimpresionPideClave()
         variablesGlobales.CurrentSession.claveReimpresion = "77"
@@ -152,10 +134,6 @@ Public Class CobrosTests
         variablesGlobales.StatusCode = 1
         clic(abre().PrintNoButton)
         Assert.Equal(DialogResult.Yes, variablesGlobales.LastDialogResult)
-        t = abre()
-        clic(t.NoButton)
-        Assert.True(t.IsDisposed)
-        Assert.Equal(DialogResult.No, variablesGlobales.LastDialogResult)
         ' Subir con el archivo borrado tras elegirlo: se rechaza y la pantalla sigue abierta.
         t = abre()
         t.TypeComboBox.SelectedIndex = 0

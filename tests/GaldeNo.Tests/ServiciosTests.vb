@@ -128,12 +128,66 @@ Public Class ServiciosTests
         f.Dispose()
     End Sub
 
-    <Fact>
-    Public Sub DatosComercio_GuardarLlegaAlServicioYOmitirNoCambiaLaSesion()
-        Dim puerto = Servidor("--terminal=" & Path.Combine(carpeta, "terminal.txt"))
+    ' Como http_proxy en una ejecución: las direcciones de los servicios van al stand-in mientras dura la acción.
+    Private Sub ConProxy(puerto As Integer, accion As Action)
         Dim proxy = Net.WebRequest.DefaultWebProxy
         Net.WebRequest.DefaultWebProxy = New Net.WebProxy("http://127.0.0.1:" & puerto)
         Try
+            accion()
+        Finally
+            Net.WebRequest.DefaultWebProxy = proxy
+        End Try
+    End Sub
+
+    ' El plan de ticket web pide el folio al servicio de tickets y solo con su transacción llega a TicketWeb().
+    <Fact>
+    Public Sub TicketWeb_FolioDelServicio()
+        AppSettings.iw("ConfigTerminal", "http://127.0.0.1:" & Servidor("--tickets=" & carpeta) & "/ticket?t=")
+        File.WriteAllText(Path.Combine(carpeta, "41.xml"), AppHelpers.dm(Transaccion(41)))
+        variablesGlobales.OperatorName = "PDF"
+        variablesGlobales.CurrentSession.impresion_cat = 2
+        variablesGlobales.IsTestMode = False
+        Dim f As New ticketWeb()
+        Dim enter = Function(respuesta As DialogResult) Dialogos.Responder(Sub() GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.TBfolio, {New KeyEventArgs(Keys.Enter)}), respuesta)
+        f.Show()
+        Assert.Equal({True, False}, {Tecla(f.TBfolio, "a"c), Tecla(f.TBfolio, "7"c)})
+        Assert.Equal({"El folio de la solicitud es inválido."}, enter(DialogResult.OK))
+        Assert.Equal("Verificar folio.", f.Label2.Text)
+        f.TBfolio.Text = "41"
+        Assert.Equal({"AID" & vbCrLf, "¿Desea reimprimir el ticket?"}, enter(DialogResult.Yes))
+        Assert.True(f.IsDisposed)
+        Assert.Equal({41D, 88.5D, 1D}, {principal.CurrentTransaction.id_transaccion, principal.CurrentTransaction.importe, principal.CurrentTransaction.vecesImpreso})
+        f = New ticketWeb()
+        f.Show()
+        f.TBfolio.Text = "999"
+        Assert.Equal({"OR: EL FOLIO 999 NO EXISTE"}, enter(DialogResult.Yes))
+        Assert.Equal({"TicketWeb", "999"}, {principal.CurrentTransaction.tipoPlan, CStr(principal.CurrentTransaction.id_transaccion)})
+        Assert.False(variablesGlobales.IsTestMode)
+    End Sub
+
+    ' Verificación, No: la transacción va al servicio de órdenes, que la guarda con el folio siguiente; la pantalla muestra la respuesta.
+    <Fact>
+    Public Sub FormTicket_NoCreaLaOrden()
+        Dim puerto = Servidor("--tickets=" & carpeta)
+        File.WriteAllText(Path.Combine(carpeta, "41.xml"), "<a/>")
+        principal.CurrentTransaction = Transaccion(5)
+        Dim f As New FormTicket()
+        f.Show()
+        Dim textos As List(Of String) = Nothing
+        ConProxy(puerto, Sub() textos = Dialogos.Responder(Sub() f.NoButton.PerformClick()))
+        Dim orden = File.ReadAllText(Path.Combine(carpeta, "42.xml"))
+        Assert.Equal({Mid(orden, 4)}, textos)
+        Dim t = CType(New Xml.Serialization.XmlSerializer(GetType(estructuras.TransaccionEstructura)).Deserialize(New StringReader(orden)), estructuras.TransaccionEstructura)
+        Assert.Equal({42D, 88.5D}, {t.id_transaccion, t.importe})
+        Assert.Equal("nombre", t.nombre)
+        Assert.True(f.IsDisposed)
+        Assert.Equal(DialogResult.No, variablesGlobales.LastDialogResult)
+    End Sub
+
+    <Fact>
+    Public Sub DatosComercio_GuardarLlegaAlServicioYOmitirNoCambiaLaSesion()
+        Dim puerto = Servidor("--terminal=" & Path.Combine(carpeta, "terminal.txt"))
+        ConProxy(puerto, Sub()
             Dim f As New datos_comercio()
             f.Show()
             For Each caja In {f.BranchNameTextBox, f.AddressLine1TextBox, f.AddressLine2TextBox, f.AddressLine3TextBox}
@@ -153,9 +207,7 @@ Public Class ServiciosTests
             f.BranchNameTextBox.Text = "999"
             f.SkipButton.PerformClick()
             Assert.Equal("101", variablesGlobales.CurrentSession.descripcion_terminal)
-        Finally
-            Net.WebRequest.DefaultWebProxy = proxy
-        End Try
+        End Sub)
     End Sub
 
     <Fact>
