@@ -89,11 +89,14 @@ Public Class principal
                 ServerGateway.pause(0.01)
                 Dim WebClient As New System.Net.WebClient
                 AddHandler WebClient.DownloadProgressChanged, AddressOf Me.WebClient_DownloadProgressChanged
-                WebClient.DownloadFileAsync(New Uri(archivo_xml.Drarodex_url), Application.StartupPath + "\Drarodex.exe")
-                While WebClient.IsBusy
+                Dim descarga = WebClient.DownloadFileTaskAsync(New Uri(archivo_xml.Drarodex_url), Application.StartupPath + "\Drarodex.tmp")
+                While Not descarga.IsCompleted
                     ServerGateway.pause(0.1)
                 End While
                 RemoveHandler WebClient.DownloadProgressChanged, AddressOf WebClient_DownloadProgressChanged
+                descarga.Wait() 'Si la descarga falló, lanza su error y el Drarodex.exe instalado queda intacto.
+                File.Copy(Application.StartupPath + "\Drarodex.tmp", Application.StartupPath + "\Drarodex.exe", True)
+                File.Delete(Application.StartupPath + "\Drarodex.tmp")
                 ServerGateway.pause(5)
             End If
 

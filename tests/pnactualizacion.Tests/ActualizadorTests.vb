@@ -15,7 +15,7 @@ Public Class ActualizadorTests
     End Function
 
     ' Publica Marcador.exe con la versión dada y corre el actualizador; devuelve el proceso del actualizador.
-    Private Function Correr(publicada As String, config As String, Optional err As String = "", Optional alCorrer As Action = Nothing) As Process
+    Private Function Correr(publicada As String, config As String, Optional err As String = "", Optional alCorrer As Action = Nothing, Optional publicado As String = "Marcador.exe") As Process
         Directory.CreateDirectory(carpeta)
         For Each f In Directory.GetFiles(bin, "System.*.dll").Concat({Path.Combine(bin, "pnactualizacion.exe")})
             File.Copy(f, Path.Combine(carpeta, Path.GetFileName(f)))
@@ -25,7 +25,7 @@ Public Class ActualizadorTests
         Dim puerto = CType(l.LocalEndpoint, Net.IPEndPoint).Port
         l.Stop()
         File.WriteAllText(Path.Combine(carpeta, "config.ini"), "ip_ws=127.0.0.1:" & puerto & vbLf & config)
-        Dim servidor = Iniciar(Path.Combine(bin, "ServidorPruebas.exe"), puerto & " " + Path.Combine(bin, "Marcador.exe") + " " + publicada + " " + err, True)
+        Dim servidor = Iniciar(Path.Combine(bin, "ServidorPruebas.exe"), puerto & " " + Path.Combine(bin, publicado) + " " + publicada + " " + err, True)
         Try
             servidor.StandardOutput.ReadLine()
             Dim p = Iniciar("pnactualizacion.exe", "")
@@ -72,20 +72,37 @@ Public Class ActualizadorTests
         Assert.True(Marcado())
     End Sub
 
+    ' Una descarga fallida (el servidor responde 500) se avisa y deja intacto el Drarodex.exe instalado, que arranca.
+    <Fact>
+    Public Sub DescargaFallida_AvisaYArrancaElInstalado()
+        Directory.CreateDirectory(carpeta)
+        File.Copy(Path.Combine(bin, "Marcador.exe"), drarodex)
+        Dim dialogo = ""
+        Correr("5", "version_drarodex_txt=2", alCorrer:=Sub() dialogo = Responder(), publicado:="NoExiste.exe")
+        Assert.NotEqual("", dialogo)
+        Assert.Equal(File.ReadAllBytes(Path.Combine(bin, "Marcador.exe")), File.ReadAllBytes(drarodex))
+        Assert.True(Marcado())
+    End Sub
+
     <Fact>
     Public Sub RespuestaERR_MuestraElTextoYTermina()
         Dim dialogo = ""
-        Correr("2", "", "ERRTerminal_bloqueada", Sub()
-                                                      For i = 1 To 100
-                                                          dialogo = Xdotool("search --onlyvisible --name ^pnactualizacion$")
-                                                          If dialogo <> "" Then Exit For
-                                                          Threading.Thread.Sleep(200)
-                                                      Next
-                                                      Xdotool("key --window " + dialogo.Split(CChar(vbLf))(0) + " Return")
-                                                  End Sub)
+        Correr("2", "", "ERRTerminal_bloqueada", Sub() dialogo = Responder())
         Assert.NotEqual("", dialogo)
         Assert.False(File.Exists(drarodex))
     End Sub
+
+    ' Espera el cuadro de mensaje del actualizador y lo acepta; devuelve su ventana.
+    Private Function Responder() As String
+        Dim dialogo = ""
+        For i = 1 To 100
+            dialogo = Xdotool("search --onlyvisible --name ^pnactualizacion$")
+            If dialogo <> "" Then Exit For
+            Threading.Thread.Sleep(200)
+        Next
+        If dialogo <> "" Then Xdotool("key --window " + dialogo.Split(CChar(vbLf))(0) + " Return")
+        Return dialogo
+    End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
         If Directory.Exists(carpeta) Then Directory.Delete(carpeta, True)
