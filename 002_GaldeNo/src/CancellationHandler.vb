@@ -102,14 +102,14 @@ Public NotInheritable Class CancellationHandler
             ' whole read return False.
             principal.CurrentTransaction.tokenES = Mid$(C51aux, InStr(C51aux, "ES", CompareMethod.Binary), 10 + 60)
 
-            If C51aux.Contains("EY") Then
+            If C51aux.Contains("EY") And Not C51aux.Contains("EYA") Then
                 principal.CurrentTransaction.tokenEY = "EY"
             ElseIf C51aux.Contains("EYA") Then
                 Dim idcx As Integer = Mid(C51aux, InStr(C51aux, "EYA", CompareMethod.Binary) + 4, 5)
                 principal.CurrentTransaction.tokenEY = Mid(C51aux, InStr(C51aux, "EYA", CompareMethod.Binary), idcx + 4 + 6)
             End If
 
-            If C51aux.Contains("EZ") Then
+            If C51aux.Contains("EZ") And Not C51aux.Contains("EZA") Then
                 principal.CurrentTransaction.tokenEZ = "EZ"
             ElseIf C51aux.Contains("EZA") Then
                 Dim idcx As Integer = Mid(C51aux, InStr(C51aux, "EZA", CompareMethod.Binary) + 4, 5)

@@ -1020,8 +1020,9 @@ Public NotInheritable Class CardPaymentFlow
                 End If
                 m.dm(3.0)
             Catch ex As Exception
-                ' An exception is logged and the loop tries again without increasing contador.
+                ' An exception is logged and, after the same wait, the loop tries again without increasing contador.
                 m.aot(String.Empty, respuestaISO & StringTable.ResolveString(18848990) & ex.ToString)
+                m.dm(3.0)
             End Try
         End While
     End Sub

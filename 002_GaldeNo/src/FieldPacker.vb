@@ -1091,7 +1091,7 @@ Public NotInheritable Class FieldPacker
         fieldNumber = 128
         If secondaryBits.Substring(fieldNumber - bitmapOffset - 1, 1) = StringTable.ResolveString(18811711) Then
             position = position + fieldLength
-            fieldLength = 4
+            fieldLength = 16
             fields(fieldNumber) = message.Substring(position, fieldLength)
         End If
 

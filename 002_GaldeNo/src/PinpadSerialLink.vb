@@ -48,9 +48,11 @@ Public NotInheritable Class PinpadSerialLink
         Try
             ' Requests and replies share one folio counter. The newest entry is always the one at
             ' CurrentFolio.
-            variablesGlobales.CurrentFolio = variablesGlobales.CurrentFolio + 1
-            variablesGlobales.FolioDescriptions.Add(variablesGlobales.CurrentFolio, StringTable.ResolveString(18839729) & accion)
-            ResponseBuffer.Clear()
+            SyncLock ResponseBuffer
+                variablesGlobales.CurrentFolio = variablesGlobales.CurrentFolio + 1
+                variablesGlobales.FolioDescriptions.Add(variablesGlobales.CurrentFolio, StringTable.ResolveString(18839729) & accion)
+                ResponseBuffer.Clear()
+            End SyncLock
             ' The request is held as hex text and is converted to characters before writing, using
             ' the port's Default encoding.
             variablesGlobales.PinPadPort.Write(AppHelpers.HexToAscii(accion))
@@ -93,13 +95,13 @@ Public NotInheritable Class PinpadSerialLink
         Dim respuesta As DateTime = DateTime.Now.AddSeconds(3)
         ' The loop watches only the newest folio entry. ReadIncomingBytes adds a new entry for
         ' each non-empty read, so any later write or read replaces what is compared here.
-        While variablesGlobales.FolioDescriptions(variablesGlobales.CurrentFolio) <> StringTable.ResolveString(18839742) And (DateTime.Now < respuesta)
+        While LatestFolioDescription() <> StringTable.ResolveString(18839742) And (DateTime.Now < respuesta)
             AppHelpers.Espera(0.02)
         End While
 
         ' Without the expected reply, the port is closed and reopened. The result is then whatever
         ' OpenPort returns, so a successful reopen counts as ready even though no reply came.
-        If variablesGlobales.FolioDescriptions(variablesGlobales.CurrentFolio) = StringTable.ResolveString(18839742) Then
+        If LatestFolioDescription() = StringTable.ResolveString(18839742) Then
             'ack del pinpad
             Return True
         End If
@@ -127,13 +129,13 @@ Public NotInheritable Class PinpadSerialLink
         Call WriteRequest(accion)
         ' This waits with no deadline until the buffer holds something other than empty or the
         ' acknowledgement string sent at the end.
-        While ResponseBuffer.ToString() = String.Empty Or ResponseBuffer.ToString() = StringTable.ResolveString(18830114)
+        While BufferedResponse() = String.Empty Or BufferedResponse() = StringTable.ResolveString(18830114)
             AppHelpers.Espera(0.05)
         End While
 
         ' The extra 0.1 s lets the rest of a frame arrive after its first bytes.
         AppHelpers.Espera(0.1)
-        cad = ResponseBuffer.ToString()
+        cad = BufferedResponse()
         ' One byte is two characters, so only replies longer than one byte get the
         ' acknowledgement.
         If cad.Length > 2 Then WriteRequest(StringTable.ResolveString(18830114))
@@ -154,11 +156,11 @@ Public NotInheritable Class PinpadSerialLink
 
         ' Request log entries start with the same text WriteRequest adds. The loop waits, with no
         ' deadline, until a reply entry follows the request.
-        While variablesGlobales.FolioDescriptions(variablesGlobales.CurrentFolio).StartsWith(StringTable.ResolveString(18839729))
+        While LatestFolioDescription().StartsWith(StringTable.ResolveString(18839729))
             AppHelpers.Espera(0.05)
         End While
 
-        If variablesGlobales.FolioDescriptions(variablesGlobales.CurrentFolio) <> StringTable.ResolveString(18839742) Then
+        If LatestFolioDescription() <> StringTable.ResolveString(18839742) Then
             Return False
         End If
 
@@ -170,11 +172,11 @@ Public NotInheritable Class PinpadSerialLink
         'enviamos a pinpad
         Call WriteRequest(res)
 
-        While variablesGlobales.FolioDescriptions(variablesGlobales.CurrentFolio).StartsWith(StringTable.ResolveString(18839729))
+        While LatestFolioDescription().StartsWith(StringTable.ResolveString(18839729))
             AppHelpers.Espera(0.05)
         End While
 
-        If variablesGlobales.FolioDescriptions(variablesGlobales.CurrentFolio) <> StringTable.ResolveString(18839742) Then
+        If LatestFolioDescription() <> StringTable.ResolveString(18839742) Then
             Return False
         End If
 
@@ -183,16 +185,34 @@ Public NotInheritable Class PinpadSerialLink
 
         Call WriteRequest(des)
 
-        While variablesGlobales.FolioDescriptions(variablesGlobales.CurrentFolio).StartsWith(StringTable.ResolveString(18839729))
+        While LatestFolioDescription().StartsWith(StringTable.ResolveString(18839729))
             AppHelpers.Espera(0.05)
         End While
 
-        If variablesGlobales.FolioDescriptions(variablesGlobales.CurrentFolio) <> StringTable.ResolveString(18839742) Then
+        If LatestFolioDescription() <> StringTable.ResolveString(18839742) Then
             Return False
         End If
 
         Return True
 
+    End Function
+
+    ''' <summary>
+    ''' lee la pila bajo el candado de ReadIncomingBytes
+    ''' </summary>
+    Private Shared Function BufferedResponse() As String
+        SyncLock ResponseBuffer
+            Return ResponseBuffer.ToString()
+        End SyncLock
+    End Function
+
+    ''' <summary>
+    ''' lee el registro del folio actual bajo el candado de ReadIncomingBytes
+    ''' </summary>
+    Private Shared Function LatestFolioDescription() As String
+        SyncLock ResponseBuffer
+            Return variablesGlobales.FolioDescriptions(variablesGlobales.CurrentFolio)
+        End SyncLock
     End Function
 
     ''' <summary>
@@ -219,22 +239,26 @@ Public NotInheritable Class PinpadSerialLink
 
             End While
 
-            'Añade a la pila la conversion de los bytes
-            ResponseBuffer.Append(temp)
+            ' This runs on the port's event thread: the buffer, the counter and the log change
+            ' under the same lock that WriteRequest and the waiting loops take.
+            SyncLock ResponseBuffer
+                'Añade a la pila la conversion de los bytes
+                ResponseBuffer.Append(temp)
 
-            ' Only a non-empty read creates a folio entry, so the waiting loops advance only when
-            ' data arrived.
-            If temp <> String.Empty Then
+                ' Only a non-empty read creates a folio entry, so the waiting loops advance only when
+                ' data arrived.
+                If temp <> String.Empty Then
 
-                variablesGlobales.CurrentFolio = variablesGlobales.CurrentFolio + 1
-                ' The first byte is dropped from the log entry only. ResponseBuffer keeps the full
-                ' read.
-                If temp.StartsWith(StringTable.ResolveString(18835282)) = True Then
-                    temp = Mid(temp, 3).ToString()
+                    variablesGlobales.CurrentFolio = variablesGlobales.CurrentFolio + 1
+                    ' The first byte is dropped from the log entry only. ResponseBuffer keeps the full
+                    ' read.
+                    If temp.StartsWith(StringTable.ResolveString(18835282)) = True Then
+                        temp = Mid(temp, 3).ToString()
+                    End If
+                    variablesGlobales.FolioDescriptions.Add(variablesGlobales.CurrentFolio, StringTable.ResolveString(18835200) & temp)
+
                 End If
-                variablesGlobales.FolioDescriptions.Add(variablesGlobales.CurrentFolio, StringTable.ResolveString(18835200) & temp)
-
-            End If
+            End SyncLock
 
 
         Catch ex As Exception
@@ -361,11 +385,11 @@ Public NotInheritable Class PinpadSerialLink
             Dim outTime As Date = DateTime.Now.AddSeconds(3)
             ' Polling every 0.2 s for up to 3 s gives about 15 checks. Either of two reply starts
             ' ends the wait.
-            While Not ResponseBuffer.ToString().StartsWith(StringTable.ResolveString(18834850)) And Not ResponseBuffer.ToString().StartsWith(StringTable.ResolveString(18834861)) And DateTime.Now < outTime
+            While Not BufferedResponse().StartsWith(StringTable.ResolveString(18834850)) And Not BufferedResponse().StartsWith(StringTable.ResolveString(18834861)) And DateTime.Now < outTime
                 AppHelpers.Espera(0.2)
             End While
             ' Determine whether the condv event was received
-            If ResponseBuffer.ToString().StartsWith(StringTable.ResolveString(18834850)) = True Or ResponseBuffer.ToString().StartsWith(StringTable.ResolveString(18834861)) Then
+            If BufferedResponse().StartsWith(StringTable.ResolveString(18834850)) = True Or BufferedResponse().StartsWith(StringTable.ResolveString(18834861)) Then
                 ' An acknowledgement is written only when a recognised reply arrived.
                 variablesGlobales.PinPadPort.Write(AppHelpers.HexToAscii(StringTable.ResolveString(18830114)))
 
@@ -378,11 +402,11 @@ Public NotInheritable Class PinpadSerialLink
             If variablesGlobales.PinPadPort.IsOpen = True Then variablesGlobales.PinPadPort.Close()
 
 
-            If ResponseBuffer.ToString().StartsWith(StringTable.ResolveString(18835282)) = True Then
-                Return Mid(ResponseBuffer.ToString(), 3).ToString()
+            If BufferedResponse().StartsWith(StringTable.ResolveString(18835282)) = True Then
+                Return Mid(BufferedResponse(), 3).ToString()
             End If
 
-            Return ResponseBuffer.ToString()
+            Return BufferedResponse()
 
         Catch ex As Exception
             AppHelpers.ErrorHandler(String.Empty, ex.ToString)
