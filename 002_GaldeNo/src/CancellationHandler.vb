@@ -49,6 +49,7 @@ Public NotInheritable Class CancellationHandler
 
             If Not (ProcessReversalResponse()) Then
                 AppHelpers.WriteLog(StringTable.ResolveString(18817852), String.Empty)
+                principal.CurrentTransaction.status = constante.Status.Concluida
                 Return False
             End If
 
@@ -394,7 +395,7 @@ Public NotInheritable Class CancellationHandler
             End If
 
             ' The response code is passed as both the code and its echo.
-            BuildEcrResponse(re5001(039), re5001(039), strAux)
+            If Not BuildEcrResponse(re5001(039), re5001(039), strAux) Then Return False
 
             Return True
         Catch ex As Exception
@@ -562,8 +563,7 @@ Public NotInheritable Class CancellationHandler
         principal.CurrentTransaction.transaccion_cerrada = False
 
         ' Repeats until the server reply starts with the closing prefix, pausing 8 seconds between
-        ' attempts. If an attempt throws, the Catch skips that pause and the next attempt starts
-        ' at once.
+        ' attempts, also after an attempt that throws.
         While Not principal.CurrentTransaction.transaccion_cerrada
             Try
                 ' The hash is recomputed on every attempt from the terminal and TerminalId.
@@ -579,7 +579,7 @@ Public NotInheritable Class CancellationHandler
                 If datos.StartsWith(StringTable.ResolveString(18823152)) Then
                     principal.CurrentTransaction.transaccion_cerrada = True
                     AppHelpers.ClearPendingTransaction()
-                    Return
+                    Exit While
                 End If
 
                 principal.CurrentTransaction.transaccion_cerrada = False
@@ -608,6 +608,7 @@ Public NotInheritable Class CancellationHandler
                 AppHelpers.Wait(8)
             Catch ex As Exception
                 AppHelpers.WriteLog(String.Empty, ex.ToString)
+                AppHelpers.Wait(8)
             End Try
         End While
 

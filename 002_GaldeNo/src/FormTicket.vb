@@ -144,7 +144,8 @@ Public Class FormTicket
                 Else
                     Delay.mostrar_error(Mid(xmlIso, 4), xmlIso)
                 End If
-
+                variablesGlobales.LastDialogResult = DialogResult.No
+                Me.Close()
                 Exit Sub
             End If
 
@@ -214,6 +215,9 @@ Public Class FormTicket
 
             If File.Exists(archivo) Then
                 File.Copy(archivo, StringCatalog.ResolveString(18820136) & nombreArchivo, True)
+            Else
+                Delay.mostrar_error(StringCatalog.ResolveString(18820495), String.Empty)
+                Exit Sub
             End If
 
             Dim contenido As Byte() = File.ReadAllBytes(StringCatalog.ResolveString(18820295) & nombreArchivo)
@@ -232,6 +236,8 @@ Public Class FormTicket
                 Delay.mostrar_error(StringCatalog.ResolveString(18820350), String.Empty)
                 variablesGlobales.IsTestMode = False
                 My.Forms.principal.Show()
+                variablesGlobales.LastDialogResult = DialogResult.No
+                Me.Close()
                 Exit Sub
             End If
 

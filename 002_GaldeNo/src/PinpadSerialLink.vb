@@ -28,7 +28,7 @@ Public NotInheritable Class PinpadSerialLink
             WaitForPinpadPort()
 
             'Habre puerto serial
-            ConfigurePort()
+            If ConfigurePort() = False Then Return False
 
             'Evento de lectura
             AddHandler variablesGlobales.PinPadPort.DataReceived, AddressOf ReadIncomingBytes
@@ -150,7 +150,7 @@ Public NotInheritable Class PinpadSerialLink
     ''' <param name="accion">datos a enviar</param>
     ''' <returns>bool o false</returns>
     Public Shared Function SendTransactionData(ByVal accion As String) As Boolean
-        If EnsurePortReady() = False Then Return StringTable.ResolveString(18835269)
+        If EnsurePortReady() = False Then Return False
 
         WriteRequest(ResourceStrings.QuaternaryText)
 
@@ -373,6 +373,7 @@ Public NotInheritable Class PinpadSerialLink
                 If variablesGlobales.PinPadPort.IsOpen = True Then
                     'Limpiamos buffer
                     ReadIncomingBytes()
+                    ResponseBuffer.Clear()
                 End If
 
             End If
@@ -441,7 +442,9 @@ Public NotInheritable Class PinpadSerialLink
             End With
             Return True
         Catch ex As Exception
-            ' Any failure here, such as a missing or busy port, returns False instead of throwing.
+            ' Any failure here, such as a missing or busy port, is logged and returns False instead
+            ' of throwing.
+            AppHelpers.ErrorHandler(String.Empty, ex.ToString)
             ConfigurePort = False
         End Try
     End Function

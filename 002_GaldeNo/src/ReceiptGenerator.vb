@@ -143,10 +143,10 @@ Public NotInheritable Class ReceiptGenerator
                 AppHelpers.ShowMessage(StringTable.ResolveString(18847055), String.Empty)
             End If
         Catch ex As Exception
+            AppHelpers.ShowMessage(String.Empty, ex.ToString)
         Finally
             ' Finally runs after every path, including a failed Open and any exception. An
-            ' exception is dropped by the empty Catch without a message, so the printer is still
-            ' released.
+            ' exception is logged by the Catch, and the printer is still released.
             PrintLine(StringTable.ResolveString(18847046))
 
             '------------------LIBERAMOS LA IMPRESORA-------------------------------

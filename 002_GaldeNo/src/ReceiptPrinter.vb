@@ -125,7 +125,7 @@ Public NotInheritable Class ReceiptPrinter
             End If
 
         Catch ex As Exception
-
+            AppHelpers.aot(StringTable.ResolveString(18836540), ex.ToString)
         End Try
     End Sub
 
@@ -216,6 +216,7 @@ Public NotInheritable Class ReceiptPrinter
         ' the resource size times RetryCount/100, truncated: 400×200 at RetryCount 75 gives
         ' 300×150. Both must come out at least 1, since Bitmap rejects a zero width or height with
         ' ArgumentException.
+        If Logo IsNot Nothing Then Logo.Dispose()
         Logo = ImageResources.ia()
         Dim nuevoWidht As Integer = CInt(Int(Logo.Width / 100 * variablesGlobales.RetryCount))
         Dim nuevoHeight As Integer = CInt(Int(Logo.Height / 100 * variablesGlobales.RetryCount))
@@ -235,6 +236,8 @@ Public NotInheritable Class ReceiptPrinter
         End Select
 
         imgfinal.DrawImage(Logo, 0, 0, nuevoWidht, nuevoHeight)
+        imgfinal.Dispose()
+        Logo.Dispose()
         Logo = bmp
     End Function
     Public Shared Function esImpresoraValida() As Boolean
@@ -257,6 +260,7 @@ Public NotInheritable Class ReceiptPrinter
             ' ReceiptType is read by PrintPageHandler and by the sale layouts, so it must be set
             ' before Print. An empty value falls through to the plan-based layouts.
             ReceiptType = tipoReporte
+            If CurrentFont IsNot Nothing Then CurrentFont.Dispose()
             CurrentFont = New Font(FontName, FontSize, FontStyle.Regular)
             Dim ImprimeDoc As New System.Drawing.Printing.PrintDocument
             ' OperatorName holds the printer name in this class, the same value esImpresoraValida
@@ -628,6 +632,7 @@ Public NotInheritable Class ReceiptPrinter
         ' The gap is scaled twice, here and again inside ponEspacio: espacioArriba 12 at
         ' RetryCount 80 gives 9.6, then a 7.68-point spacer font.
         ponEspacio(espacioArriba * variablesGlobales.RetryCount / 100)
+        If CurrentFont IsNot Nothing Then CurrentFont.Dispose()
         CurrentFont = New Font(FontName, tamanoFuente * Convert.ToInt64(variablesGlobales.RetryCount) / 100, estilo)
 
         If Linea.Length > maxCaracteres Then
@@ -716,6 +721,7 @@ Public NotInheritable Class ReceiptPrinter
         ' Same order rule as in imprimeLinea: the spacer call overwrites CurrentFont, so the text
         ' font is set afterwards.
         ponEspacio(espacioArriba * variablesGlobales.RetryCount / 100)
+        If CurrentFont IsNot Nothing Then CurrentFont.Dispose()
         CurrentFont = New Font(FontName, tamanoFuente * Convert.ToInt64(variablesGlobales.RetryCount) / 100, estilo)
 
         If Linea.Length > maxCaracteres Then
@@ -800,6 +806,7 @@ Public NotInheritable Class ReceiptPrinter
     Public Shared Sub ponEspacio(ByVal espacio As Object)
         If espacio > 0 Then
             CurrentLine = String.Empty
+            If CurrentFont IsNot Nothing Then CurrentFont.Dispose()
             CurrentFont = New Font(FontName, CSng(espacio * variablesGlobales.RetryCount / 100), FontStyle.Bold)
             Canvas.DrawString(CurrentLine, CurrentFont, TextBrush, LeftX, RevisaAvanceLinea(), New StringFormat())
             ponUnSaltoDeLinea(CInt(CurrentFont.GetHeight(Canvas) * variablesGlobales.RetryCount / 100))

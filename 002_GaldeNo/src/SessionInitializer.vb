@@ -107,6 +107,7 @@ Public NotInheritable Class SessionInitializer
             If Operativo.Contains(StringTable.ResolveString(18831379)) And IsNothing(caption) Then
                 Key = Registry.CurrentUser.CreateSubKey(StringTable.ResolveString(18831395))
                 Key.SetValue(StringTable.ResolveString(18831484), StringTable.ResolveString(18831420))
+                Key.Close()
             End If
             Return Operativo
         Catch ex As Exception

@@ -20,15 +20,15 @@ Public Class creditodebito
         ' Captura punto decimal de la configuración regional de Windows
         Dim decimalX As String = System.Windows.Forms.Application.CurrentCulture.NumberFormat.NumberDecimalSeparator
         ' tambien acepta el punto al ser pulsado
-        If (e.KeyChar.Equals(decimalX) Or e.KeyChar = ".") And (ImporteTextBox.Text.Contains(decimalX)) Then
+        If (e.KeyChar = decimalX Or e.KeyChar = ".") And (ImporteTextBox.Text.Contains(decimalX) Or ImporteTextBox.Text.Contains(".")) Then
             ' Handled = True drops the key, so a second decimal point never reaches the text once
-            ' the regional separator is present.
+            ' the regional separator or a point is present.
             e.Handled = True
             Return
         End If
 
         ' Digitos permitidos
-        If Char.IsDigit(e.KeyChar) Or e.KeyChar.Equals(decimalX) Or e.KeyChar = "." Then
+        If Char.IsDigit(e.KeyChar) Or e.KeyChar = decimalX Or e.KeyChar = "." Then
             ' Acepta Digitos
             e.Handled = False
         ElseIf Char.IsControl(e.KeyChar) Then

@@ -27,7 +27,7 @@ Public Class principal
                 ' Primero el folio pedido al servicio de tickets, como lo pide reimprimir_ticket.
                 Dim mensaje As String = AppHelpers.pedirTicket()
                 If mensaje.StartsWith("ERROR") Then
-                    AppHelpers.aot(Mid(mensaje, 4), mensaje)
+                    AppHelpers.aot(Mid(mensaje, 8), mensaje)
                 Else
                     CurrentTransaction = New Xml.Serialization.XmlSerializer(GetType(estructuras.TransaccionEstructura)).Deserialize(New IO.StringReader(mensaje))
                     ticketWeb.TicketWeb()

@@ -294,11 +294,11 @@ Public Class promociones
         'Verificar si es un punto decimal y si existe previamente un punto decimal que ya este en el textbox
         Dim pd As String = Application.CurrentCulture.NumberFormat.NumberDecimalSeparator
         ' A second decimal separator is refused once the text already holds one.
-        If (e.KeyChar.Equals(pd) Or e.KeyChar = ".") And AmountBox.Text.Contains(pd) Then
+        If (e.KeyChar = pd Or e.KeyChar = ".") And (AmountBox.Text.Contains(pd) Or AmountBox.Text.Contains(".")) Then
             e.Handled = True
             Exit Sub
 
-        ElseIf Char.IsDigit(e.KeyChar) Or e.KeyChar.Equals(pd) Or e.KeyChar = "." Then 'permite solo digitos, separador decimal y punto decimal
+        ElseIf Char.IsDigit(e.KeyChar) Or e.KeyChar = pd Or e.KeyChar = "." Then 'permite solo digitos, separador decimal y punto decimal
             e.Handled = False
         ElseIf Char.IsControl(e.KeyChar) Then
             e.Handled = False

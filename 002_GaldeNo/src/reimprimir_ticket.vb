@@ -52,9 +52,9 @@ Public Class reimprimir_ticket
         Dim mensaje As String = Delay.pedirTicket()
         If mensaje.StartsWith("ERROR") Then
             If mensaje = "ERROR: BONO NO EXISTE EN LA BASE DE DATOS" Then
-                Delay.aot(Mid(mensaje, 4) + " NO SE PUEDE CAPTURAR CUENTA", mensaje)
+                Delay.aot(Mid(mensaje, 8) + " NO SE PUEDE CAPTURAR CUENTA", mensaje)
             Else
-                Delay.aot(Mid(mensaje, 4), mensaje)
+                Delay.aot(Mid(mensaje, 8), mensaje)
             End If
             TBfolio.Text = String.Empty
             IsTestMode = False

@@ -31,6 +31,8 @@ Public Class respuesta
         Me.Location = New Point(X, Y)
 
         'Lo enseño poco a poco
+        Me.Visible = False 'Durante Load la ventana aún no se ve; así aparece antes de la animación.
+        Me.Visible = True
         For i As Integer = 1 To 100 Step +15
             ' i takes 1, 16, 31 ... 91: seven 50 ms steps. Refresh repaints because Sleep blocks
             ' the message loop.

@@ -49,7 +49,7 @@ Public Class ticketWeb
                 End If
             End If
             Try : DraroDex.Close() : Me.Finalize() : Me.Close() : Catch ex As Exception : End Try
-        Catch ex As Exception : End Try
+        Catch ex As Exception : msg(String.Empty, ex.ToString) : End Try
     End Function
 
     Private Sub TBfolio_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TBfolio.KeyDown

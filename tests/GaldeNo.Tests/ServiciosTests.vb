@@ -123,7 +123,7 @@ Public Class ServiciosTests
         f = New reimprimir_ticket()
         f.Show()
         f.TBfolio.Text = "999"
-        Assert.Equal({"OR: EL FOLIO 999 NO EXISTE"}, Dialogos.Responder(Sub() f.Bimprimir.PerformClick()))
+        Assert.Equal({"EL FOLIO 999 NO EXISTE"}, Dialogos.Responder(Sub() f.Bimprimir.PerformClick()))
         Assert.False(f.IsDisposed)
         f.Dispose()
     End Sub
@@ -160,7 +160,7 @@ Public Class ServiciosTests
         f = New ticketWeb()
         f.Show()
         f.TBfolio.Text = "999"
-        Assert.Equal({"OR: EL FOLIO 999 NO EXISTE"}, enter(DialogResult.Yes))
+        Assert.Equal({"EL FOLIO 999 NO EXISTE"}, enter(DialogResult.Yes))
         Assert.Equal({"TicketWeb", "999"}, {principal.CurrentTransaction.tipoPlan, CStr(principal.CurrentTransaction.id_transaccion)})
         Assert.False(variablesGlobales.IsTestMode)
     End Sub
