@@ -154,9 +154,10 @@ Public NotInheritable Class PinpadSerialLink
 
         WriteRequest(ResourceStrings.QuaternaryText)
 
-        ' Request log entries start with the same text WriteRequest adds. The loop waits, with no
-        ' deadline, until a reply entry follows the request.
-        While LatestFolioDescription().StartsWith(StringTable.ResolveString(18839729))
+        ' Request log entries start with the same text WriteRequest adds. Each loop waits up to
+        ' 3 s, as EnsurePortReady does, for a reply entry to follow the request.
+        Dim respuesta As DateTime = DateTime.Now.AddSeconds(3)
+        While LatestFolioDescription().StartsWith(StringTable.ResolveString(18839729)) And (DateTime.Now < respuesta)
             AppHelpers.Espera(0.05)
         End While
 
@@ -172,7 +173,8 @@ Public NotInheritable Class PinpadSerialLink
         'enviamos a pinpad
         Call WriteRequest(res)
 
-        While LatestFolioDescription().StartsWith(StringTable.ResolveString(18839729))
+        respuesta = DateTime.Now.AddSeconds(3)
+        While LatestFolioDescription().StartsWith(StringTable.ResolveString(18839729)) And (DateTime.Now < respuesta)
             AppHelpers.Espera(0.05)
         End While
 
@@ -185,7 +187,8 @@ Public NotInheritable Class PinpadSerialLink
 
         Call WriteRequest(des)
 
-        While LatestFolioDescription().StartsWith(StringTable.ResolveString(18839729))
+        respuesta = DateTime.Now.AddSeconds(3)
+        While LatestFolioDescription().StartsWith(StringTable.ResolveString(18839729)) And (DateTime.Now < respuesta)
             AppHelpers.Espera(0.05)
         End While
 

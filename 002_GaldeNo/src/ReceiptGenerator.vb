@@ -569,7 +569,7 @@ Public NotInheritable Class ReceiptGenerator
                 totalTrans = totalTrans + 1
                 ' A group's subtotal is printed at the last row, or when the next row's
                 ' description differs. The next row is compared even when the provider filter will
-                ' skip it.
+                ' skip it; a skipped row that ends the group prints the subtotal below.
                 If i = dtTrans.Rows.Count - 1 Then
                     PrintLine(String.Empty)
                     PrintLine(StringTable.ResolveString(18846528) & totalTrans & Spacer)
@@ -586,6 +586,12 @@ Public NotInheritable Class ReceiptGenerator
                         PrintLine(String.Empty)
                     End If
                 End If
+            ElseIf totalTrans > 0 And strDesc = dtTrans.Rows.Item(i)(StringTable.ResolveString(18819767)).ToString And (i = dtTrans.Rows.Count - 1 OrElse strDesc <> dtTrans.Rows.Item(i + 1)(StringTable.ResolveString(18819767)).ToString) Then
+                PrintLine(String.Empty)
+                PrintLine(StringTable.ResolveString(18846528) & totalTrans & Spacer)
+                PrintLine(StringTable.ResolveString(18836316) & String.Format(StringTable.ResolveString(18823195), totalImporte))
+                PrintLine(StringTable.ResolveString(18846562))
+                PrintLine(String.Empty)
             End If
         Next
 
@@ -625,21 +631,15 @@ Public NotInheritable Class ReceiptGenerator
         result = AppHelpers.CallService(StringTable.ResolveString(18823110) & parametros & StringTable.ResolveString(18836396) & strDesc, timeOut, StringTable.ResolveString(18846466))
         IDTerminal = AppHelpers.DecodeResponse(result)
         ' A response that starts with the 18821766 prefix is an error. The shared connection and
-        ' reader are closed first. For the one specific error text a message is shown. For any
-        ' other error a statement with zero totals and the footer is printed in place of a
-        ' message, since totalTrans and totalImporte are still 0 here.
+        ' reader are closed first. For the one specific error text a message is shown with its
+        ' suffix, for any other error the message alone, as in the other two statements.
         If IDTerminal.StartsWith(StringTable.ResolveString(18821766)) Then
             AppHelpers.conexion.Close()
             AppHelpers.lector.Close()
             If IDTerminal = StringTable.ResolveString(18821772) Then
                 AppHelpers.ShowMessage(Mid(IDTerminal, 4) & StringTable.ResolveString(18821791), IDTerminal)
             Else
-                PrintLine(StringTable.ResolveString(18846528) & totalTrans & Spacer)
-                PrintLine(StringTable.ResolveString(18836316) & String.Format(StringTable.ResolveString(18823195), totalImporte))
-                PrintLine(StringTable.ResolveString(18836339))
-                PrintLine(principal.CurrentTransaction.footerLinea4)
-                PrintLine(principal.CurrentTransaction.footerLinea5)
-                PrintLine(StringTable.ResolveString(18818659))
+                AppHelpers.ShowMessage(Mid(IDTerminal, 4), IDTerminal)
             End If
             Return
         End If

@@ -418,18 +418,20 @@ Public NotInheritable Class ReceiptPrinter
                 importe = importe + Convert.ToDecimal(dt.Rows(i)(StringTable.ResolveString(18823177)).ToString())
                 operaciones = operaciones + 1
 
-                ' Group totals print when the next row has a different group, so a row must exist
-                ' after i.
-                If grupoActual <> dt.Rows(i + 1)(StringTable.ResolveString(18819767)).ToString() Then
+                ' Group totals print at the last row or when the next row has a different group.
+                If i = dt.Rows.Count() - 1 OrElse grupoActual <> dt.Rows(i + 1)(StringTable.ResolveString(18819767)).ToString() Then
                     imprimeLineaCentrada(StringTable.ResolveString(18836290) & CStr(operaciones), 7, 10, FontStyle.Regular, 30)
                     imprimeLineaCentrada(StringTable.ResolveString(18836316) & String.Format(StringTable.ResolveString(18823195), importe), 2, 10, FontStyle.Regular, 30)
                 End If
 
-                ' After a matching second-to-last row the loop ends. The last row is only visited
-                ' when the second-to-last is filtered out.
-                If i = dt.Rows.Count() - 2 Then
+                ' The loop ends after the last row.
+                If i = dt.Rows.Count() - 1 Then
                     Exit For
                 End If
+            ElseIf operaciones > 0 And grupoActual = dt.Rows(i)(StringTable.ResolveString(18819767)).ToString() And (i = dt.Rows.Count() - 1 OrElse grupoActual <> dt.Rows(i + 1)(StringTable.ResolveString(18819767)).ToString()) Then
+                ' A filtered row that ends the current group prints that group's totals.
+                imprimeLineaCentrada(StringTable.ResolveString(18836290) & CStr(operaciones), 7, 10, FontStyle.Regular, 30)
+                imprimeLineaCentrada(StringTable.ResolveString(18836316) & String.Format(StringTable.ResolveString(18823195), importe), 2, 10, FontStyle.Regular, 30)
             End If
         Next
 

@@ -60,7 +60,7 @@ Public Class creditodebito
 
 
         'VALIDACIONES
-        If ImporteTextBox.Text = String.Empty Or ImporteTextBox.Text = "." Then
+        If ImporteTextBox.Text = String.Empty Or Not Decimal.TryParse(ImporteTextBox.Text, Nothing) Then
             AppHelpers.efMsgBoxIcono("Ingresa cantidad correcta", String.Empty)
             ImporteTextBox.Focus()
             variablesGlobales.IsTestMode = False

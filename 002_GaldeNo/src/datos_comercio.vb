@@ -63,8 +63,8 @@ Public Class datos_comercio
         Dim charsNoPermitidos As String = "+-.0123456789"
 
         ' InStr returns the 1-based position or 0, and a nonzero result counts as True. For "5" it
-        ' returns 9 and the key passes; for "a" it returns 0 and the key is dropped.
-        If InStr(charsNoPermitidos, e.KeyChar) Then
+        ' returns 9 and the key passes; letters and spaces pass too, and for "*" the key is dropped.
+        If InStr(charsNoPermitidos, e.KeyChar) Or Char.IsLetter(e.KeyChar) Or Char.IsSeparator(e.KeyChar) Then
             ' Si esta incluido en los permitidos lo dejaremos pasar
             e.Handled = False
         Else
@@ -90,7 +90,7 @@ Public Class datos_comercio
     Private Sub datos_comercio_keyPress3(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles AddressLine1TextBox.KeyPress ' Añadido desde la pagina
         Dim charsNoPermitidos As String = "+-.0123456789"
 
-        If InStr(charsNoPermitidos, e.KeyChar) Then
+        If InStr(charsNoPermitidos, e.KeyChar) Or Char.IsLetter(e.KeyChar) Or Char.IsSeparator(e.KeyChar) Then
             ' Si esta incluido en los permitidos lo dejaremos pasar
             e.Handled = False
         Else
@@ -113,7 +113,7 @@ Public Class datos_comercio
     Private Sub datos_comercio_keyPress4(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles AddressLine3TextBox.KeyPress ' Añadido desde la pagina
         Dim charsNoPermitidos As String = "+-.0123456789"
 
-        If InStr(charsNoPermitidos, e.KeyChar) Then
+        If InStr(charsNoPermitidos, e.KeyChar) Or Char.IsLetter(e.KeyChar) Or Char.IsSeparator(e.KeyChar) Then
             ' Si esta incluido en los permitidos lo dejaremos pasar
             e.Handled = False
         Else
@@ -132,7 +132,7 @@ Public Class datos_comercio
     Private Sub datos_comercio_keyPress5(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles AddressLine2TextBox.KeyPress ' Añadido desde la pagina
         Dim charsNoPermitidos As String = "+-.0123456789"
 
-        If InStr(charsNoPermitidos, e.KeyChar) Then
+        If InStr(charsNoPermitidos, e.KeyChar) Or Char.IsLetter(e.KeyChar) Or Char.IsSeparator(e.KeyChar) Then
             ' Si esta incluido en los permitidos lo dejaremos pasar
             e.Handled = False
         Else

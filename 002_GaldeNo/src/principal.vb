@@ -29,8 +29,12 @@ Public Class principal
                 If mensaje.StartsWith("ERROR") Then
                     AppHelpers.aot(Mid(mensaje, 8), mensaje)
                 Else
-                    CurrentTransaction = New Xml.Serialization.XmlSerializer(GetType(estructuras.TransaccionEstructura)).Deserialize(New IO.StringReader(mensaje))
-                    ticketWeb.TicketWeb()
+                    Try
+                        CurrentTransaction = New Xml.Serialization.XmlSerializer(GetType(estructuras.TransaccionEstructura)).Deserialize(New IO.StringReader(mensaje))
+                        ticketWeb.TicketWeb()
+                    Catch ex As Exception
+                        AppHelpers.mostrar_error(String.Empty, ex.ToString)
+                    End Try
                 End If
         End Select
         terminarOperacion()

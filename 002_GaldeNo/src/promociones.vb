@@ -19,7 +19,7 @@ Public Class promociones
         ' and Enter presses do nothing, so every early exit below must set it back to False.
         If variablesGlobales.IsTestMode Then Exit Sub
         variablesGlobales.IsTestMode = True
-        If AmountBox.Text = String.Empty Or AmountBox.Text = "." Then
+        If AmountBox.Text = String.Empty Or Not Decimal.TryParse(AmountBox.Text, Nothing) Then
             Delay.MostrarMensaje("Debe Capturar un Importe ", String.Empty)
             AmountBox.Focus()
             variablesGlobales.IsTestMode = False

@@ -34,12 +34,13 @@ Public Class reimprimir_ticket
     End Sub
 
     ''' <summary>
-    ''' Returns True only after a receipt was fetched and printed. Returns False on a server error,
-    ''' and Nothing, which callers read as False, while a request is in progress.
+    ''' Returns True only after a receipt was fetched and printed. Returns False on a server error
+    ''' or a reply that is not a transaction, and Nothing, which callers read as False, while a
+    ''' request is in progress.
     ''' </summary>
     Public Function solicitarT()
-        ' IsTestMode acts as a busy flag here. It is set before the request and cleared on both
-        ' return paths, so a repeated Enter or click does not send a second request.
+        ' IsTestMode acts as a busy flag here. It is set before the request and cleared on every
+        ' return path, so a repeated Enter or click does not send a second request.
         If IsTestMode Then
             Exit Function
         End If
@@ -63,8 +64,14 @@ Public Class reimprimir_ticket
             A = New XmlSerializer(GetType(estructuras.TransaccionEstructura))
             R = New StringReader(mensaje)
             ' The server reply replaces the whole session, so importe and the later fields come
-            ' from it.
-            principal.CurrentTransaction = A.Deserialize(R)
+            ' from it. A reply that is not a transaction is shown as an error and clears the flag.
+            Try
+                principal.CurrentTransaction = A.Deserialize(R)
+            Catch ex As Exception
+                Delay.mostrar_error(String.Empty, ex.ToString)
+                IsTestMode = False
+                Return False
+            End Try
             Ticket_exitoso.Show()
             Ticket_exitoso.obtMonto.Text = String.Format("TOTAL: ${0:n2}", principal.CurrentTransaction.importe) + " "
             Ticket_exitoso.LcantidadsG.Text = "DISPUESTOS"

@@ -29,8 +29,8 @@ Public Class servicios
             Exit Sub
         End If
 
-        ' Only an amount exactly equal to zero is stopped here.
-        If Convert.ToDecimal(AmountTextBox.Text) = 0 Then
+        ' An amount of zero or less is stopped here.
+        If Convert.ToDecimal(AmountTextBox.Text) <= 0 Then
             Delay.NoVaciar("0", "importe")
             AmountTextBox.Focus()
             Exit Sub

@@ -40,6 +40,16 @@ Public Class CobrosTests
         f.ImporteTextBox.Text = "1234"
         Evento(f.ImporteTextBox, "KeyUp", New KeyEventArgs(Keys.D4))
         Assert.Equal("12.34", f.ImporteTextBox.Text)
+        Dim cultura = Application.CurrentCulture
+        Application.CurrentCulture = New Globalization.CultureInfo("es-ES")
+        Try
+            f.ImporteTextBox.Text = "12"
+            Assert.True(Pasa(f.ImporteTextBox, ","c))
+            f.ImporteTextBox.Text = "1,2"
+            Assert.False(Pasa(f.ImporteTextBox, ","c))
+        Finally
+            Application.CurrentCulture = cultura
+        End Try
         Dim cajas = {f.NameTextBox, f.ConceptTextBox, f.ReferenceTextBox, f.EmailTextBox}
         Dim teclas = {Keys.F6, Keys.F7, Keys.F11, Keys.F12}
         For i = 0 To 3
@@ -61,6 +71,7 @@ Public Class CobrosTests
                     End Function
         Assert.Equal("Ingresa cantidad correcta", cobra(""))
         Assert.Equal("Ingresa cantidad correcta", cobra("."))
+        Assert.Equal("Ingresa cantidad correcta", cobra(" "))
         Assert.Equal("Disculpe, el importe no puede ser 0", cobra("0.00"))
         ConAjuste("wb_parametro", "http://127.0.0.1:9/", Sub() Assert.Equal("Debes actualizar el sistema para continuar.", cobra("12.34")))
         Assert.NotEqual("400", principal.CurrentTransaction.tipoPlan)
@@ -94,6 +105,7 @@ Public Class CobrosTests
                        Return Assert.Single(Tecla(f, Keys.Return))
                    End Function
         Assert.Equal("Debe Capturar un Importe ", paga(""))
+        Assert.Equal("Debe Capturar un Importe ", paga(" "))
         Assert.Equal("El Importe Debe Ser Mayor a 0 ", paga("0.00"))
         Assert.Equal("DEBE SELCCIONAR UNA PROMOCION ", paga("500.00"))
         f.PromotionCombo.SelectedItem = "12MSIVM"

@@ -78,10 +78,11 @@ Public Class ServiciosTests
                 For Each caso In {({"", "5"}, "Debe de ingresar un valor en el campo de referencia para continuar"),
                                  ({"R1", ""}, "Debe ingresar un valor en el campo de importe antes de continuar"),
                                  ({"R1", "5x"}, "Debe ingresar un importe valido antes de continuar"),
-                                 ({"R1", "0.00"}, "0")}
+                                 ({"R1", "0.00"}, "0"),
+                                 ({"R1", "-5"}, "0")}
                     f.ReferenceTextBox2.Text = caso.Item1(0)
                     f.AmountTextBox.Text = caso.Item1(1)
-                    Assert.Equal({caso.Item2}, Dialogos.Responder(Sub() f.ChargeButton.PerformClick()))
+                    Assert.Equal({caso.Item2}, Dialogos.Responder(Sub() f.ChargeButton.PerformClick(), alAbrir:=Sub(d) principal.CurrentTransaction.transaccion_cerrada = True))
                 Next
                 f.AmountTextBox.Text = "12.50"
                 variablesGlobales.OperatorName = "PDF"
@@ -125,6 +126,11 @@ Public Class ServiciosTests
         f.TBfolio.Text = "999"
         Assert.Equal({"EL FOLIO 999 NO EXISTE"}, Dialogos.Responder(Sub() f.Bimprimir.PerformClick()))
         Assert.False(f.IsDisposed)
+        ' Sin servicio de tickets la respuesta no es una transacción: el error se anota y se puede volver a pedir.
+        AppSettings.iw("ConfigTerminal", "http://127.0.0.1:9/ticket?t=")
+        f.TBfolio.Text = "41"
+        Assert.Empty(Dialogos.Responder(Sub() f.Bimprimir.PerformClick()))
+        Assert.False(variablesGlobales.IsTestMode)
         f.Dispose()
     End Sub
 
@@ -163,6 +169,12 @@ Public Class ServiciosTests
         Assert.Equal({"EL FOLIO 999 NO EXISTE"}, enter(DialogResult.Yes))
         Assert.Equal({"TicketWeb", "999"}, {principal.CurrentTransaction.tipoPlan, CStr(principal.CurrentTransaction.id_transaccion)})
         Assert.False(variablesGlobales.IsTestMode)
+        AppSettings.iw("ConfigTerminal", "http://127.0.0.1:9/ticket?t=")
+        f = New ticketWeb()
+        f.Show()
+        f.TBfolio.Text = "41"
+        Assert.Empty(enter(DialogResult.Yes))
+        Assert.False(variablesGlobales.IsTestMode)
     End Sub
 
     ' Verificación, No: la transacción va al servicio de órdenes, que la guarda con el folio siguiente; la pantalla muestra la respuesta.
@@ -191,22 +203,22 @@ Public Class ServiciosTests
             Dim f As New datos_comercio()
             f.Show()
             For Each caja In {f.BranchNameTextBox, f.AddressLine1TextBox, f.AddressLine2TextBox, f.AddressLine3TextBox}
-                Assert.Equal({False, False, False, True}, {Tecla(caja, "5"c), Tecla(caja, "-"c), Tecla(caja, ChrW(8)), Tecla(caja, "a"c)})
+                Assert.Equal({False, False, False, False, False, True}, {Tecla(caja, "5"c), Tecla(caja, "-"c), Tecla(caja, ChrW(8)), Tecla(caja, "a"c), Tecla(caja, " "c), Tecla(caja, "*"c)})
                 Clipboard.SetText("pegar")
                 GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(caja, {New KeyEventArgs(Keys.V Or Keys.Control)})
                 Assert.False(Clipboard.ContainsText())
             Next
-            f.BranchNameTextBox.Text = "101"
-            f.AddressLine1TextBox.Text = "1-2"
+            f.BranchNameTextBox.Text = "Centro 101"
+            f.AddressLine1TextBox.Text = "Av Juarez 1-2"
             f.AddressLine2TextBox.Text = "3.4"
             f.AddressLine3TextBox.Text = "+56"
             f.SaveButton.PerformClick()
-            Assert.Equal("101" & vbLf & "1-2" & vbLf & "3.4" & vbLf & "+56", File.ReadAllText(Path.Combine(carpeta, "terminal.txt")))
+            Assert.Equal("Centro 101" & vbLf & "Av Juarez 1-2" & vbLf & "3.4" & vbLf & "+56", File.ReadAllText(Path.Combine(carpeta, "terminal.txt")))
             f = New datos_comercio()
             f.Show()
             f.BranchNameTextBox.Text = "999"
             f.SkipButton.PerformClick()
-            Assert.Equal("101", variablesGlobales.CurrentSession.descripcion_terminal)
+            Assert.Equal("Centro 101", variablesGlobales.CurrentSession.descripcion_terminal)
         End Sub)
     End Sub
 
