@@ -423,11 +423,6 @@ Public NotInheritable Class ReceiptPrinter
                     imprimeLineaCentrada(StringTable.ResolveString(18836290) & CStr(operaciones), 7, 10, FontStyle.Regular, 30)
                     imprimeLineaCentrada(StringTable.ResolveString(18836316) & String.Format(StringTable.ResolveString(18823195), importe), 2, 10, FontStyle.Regular, 30)
                 End If
-
-                ' The loop ends after the last row.
-                If i = dt.Rows.Count() - 1 Then
-                    Exit For
-                End If
             ElseIf operaciones > 0 And grupoActual = dt.Rows(i)(StringTable.ResolveString(18819767)).ToString() And (i = dt.Rows.Count() - 1 OrElse grupoActual <> dt.Rows(i + 1)(StringTable.ResolveString(18819767)).ToString()) Then
                 ' A filtered row that ends the current group prints that group's totals.
                 imprimeLineaCentrada(StringTable.ResolveString(18836290) & CStr(operaciones), 7, 10, FontStyle.Regular, 30)
