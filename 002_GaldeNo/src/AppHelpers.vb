@@ -1,4 +1,4 @@
-' Módulo de ayuda (también m y Delay): mensajes, pausas, codificación, servicios web, base de datos y transacción.
+' Módulo de ayuda: mensajes, pausas, codificación, servicios web, base de datos y transacción.
 Public Module AppHelpers
     Public conexion As New Data.Odbc.OdbcConnection()
     Public lector As Data.Odbc.OdbcDataReader
@@ -8,20 +8,8 @@ Public Module AppHelpers
         WriteLog(texto, detalle)
         If texto <> String.Empty Then MsgBox(texto, icono)
     End Sub
-    Public Sub aot(texto As String, detalle As String)
-        Aviso(texto, detalle, MsgBoxStyle.OkOnly)
-    End Sub
     Public Sub ShowMessage(texto As String, detalle As String)
-        aot(texto, detalle)
-    End Sub
-    Public Sub MostrarMensaje(texto As String, detalle As String)
-        aot(texto, detalle)
-    End Sub
-    Public Sub msg(texto As String, detalle As String)
-        aot(texto, detalle)
-    End Sub
-    Public Sub NoVaciar(texto As String, detalle As String)
-        aot(texto, detalle)
+        Aviso(texto, detalle, MsgBoxStyle.OkOnly)
     End Sub
     Public Sub efMsgBoxIcono(texto As String, detalle As String)
         Aviso(texto, detalle, MsgBoxStyle.Exclamation)
@@ -29,30 +17,18 @@ Public Module AppHelpers
     Public Sub ShowError(texto As String, detalle As String)
         Aviso(texto, detalle, MsgBoxStyle.Critical)
     End Sub
-    Public Sub mostrar_error(texto As String, detalle As String)
-        ShowError(texto, detalle)
-    End Sub
-    Public Sub ErrorHandler(texto As String, detalle As String)
-        ShowError(texto, detalle)
-    End Sub
 
     Public Sub WriteLog(texto As String, detalle As String)
         IO.File.AppendAllText(IO.Path.Combine(Application.StartupPath, "Drarodex.log"), Now.ToString("yyyy-MM-dd HH:mm:ss") & " " & texto & " " & detalle & vbCrLf)
     End Sub
 
-    Public Function aos(titulo As String, texto As String) As DialogResult
+    Public Function AskQuestion(titulo As String, texto As String) As DialogResult
         LastDialogResult = CType(MsgBox(texto, MsgBoxStyle.YesNo Or MsgBoxStyle.Question, titulo), DialogResult)
         Return LastDialogResult
     End Function
-    Public Function AskQuestion(titulo As String, texto As String) As DialogResult
-        Return aos(titulo, texto)
-    End Function
-    Public Function msgFijo(titulo As String, texto As String) As DialogResult
-        Return aos(titulo, texto)
-    End Function
 
     ' Pide la contraseña en un Ssr nuevo (el de siempre puede estar a la vista como aviso) y la compara con la esperada.
-    Public Function aou(clave As String) As Boolean
+    Public Function AskPassword(clave As String) As Boolean
         Using f As New Ssr()
             f.Ltitulo.Text = "Contraseña"
             f.Lmensaje.Text = String.Empty
@@ -60,118 +36,52 @@ Public Module AppHelpers
             Return LastDialogResult = DialogResult.OK AndAlso f.TBnip.Text = clave
         End Using
     End Function
-    Public Function claveRP(clave As String) As Boolean
-        Return aou(clave)
-    End Function
 
     '--- Pausa que deja pintar los formularios
-    Public Sub dm(segundos As Double)
+    Public Sub Wait(segundos As Double)
         Dim fin As Date = Now.AddSeconds(segundos)
         Do
             Application.DoEvents()
             Threading.Thread.Sleep(5)
         Loop While Now < fin
     End Sub
-    Public Sub Espera(segundos As Double)
-        dm(segundos)
-    End Sub
-    Public Sub Wait(segundos As Double)
-        dm(segundos)
-    End Sub
-    Public Sub Esperar(segundos As Double)
-        dm(segundos)
-    End Sub
-    Public Sub SpeedWrite(segundos As Double)
-        dm(segundos)
-    End Sub
 
     '--- XML, hex, MD5
-    Public Function dm(objeto As Object) As String
+    Public Function SerializeObject(objeto As Object) As String
         Dim escritor As New IO.StringWriter()
         Dim xs As New System.Xml.Serialization.XmlSerializer(objeto.GetType())
         xs.Serialize(escritor, objeto)
         Return escritor.ToString()
     End Function
-    Public Function SerializeObject(objeto As Object) As String
-        Return dm(objeto)
-    End Function
-    Public Function SerializeTransaction(objeto As Object) As String
-        Return dm(objeto)
-    End Function
-    Public Function serializar(objeto As Object) As String
-        Return dm(objeto)
-    End Function
-    Public Function serializarObjeto(objeto As Object) As String
-        Return dm(objeto)
-    End Function
 
-    Public Function dp(texto As String) As String
+    Public Function AsciiToHex(texto As String) As String
         Dim sb As New Text.StringBuilder()
         For Each b As Byte In Text.Encoding.UTF8.GetBytes(If(texto, String.Empty))
             sb.Append(b.ToString("X2"))
         Next
         Return sb.ToString()
     End Function
-    Public Function AsciiToHex(texto As String) As String
-        Return dp(texto)
-    End Function
-    Public Function EncodeText(texto As String) As String
-        Return dp(texto)
-    End Function
-    Public Function EncodeParameter(texto As String) As String
-        Return dp(texto)
-    End Function
-    Public Function Encriptar(texto As String) As String
-        Return dp(texto)
-    End Function
-    Public Function cadenaEnBase64ToUrl(texto As String) As String
-        Return dp(texto)
-    End Function
 
-    Public Function dn(hex As String) As String
+    Public Function HexToAscii(hex As String) As String
         Dim bytes(Len(hex) \ 2 - 1) As Byte
         For i As Integer = 0 To bytes.Length - 1
             bytes(i) = Convert.ToByte(hex.Substring(i * 2, 2), 16)
         Next
         Return Text.Encoding.UTF8.GetString(bytes)
     End Function
-    Public Function HexToAscii(hex As String) As String
-        Return dn(hex)
-    End Function
-    Public Function DecodeText(hex As String) As String
-        Return dn(hex)
-    End Function
-    Public Function DecodeResponse(hex As String) As String
-        Return dn(hex)
-    End Function
-    Public Function xmlADecodificar(hex As String) As String
-        Return dn(hex)
-    End Function
-    Public Function post_se_webservice(hex As String) As String
-        Return dn(hex)
-    End Function
 
-    Public Function dm(hex As String) As Long
+    Public Function HexToNumber(hex As String) As Long
         Return Convert.ToInt64(hex, 16)
     End Function
-    Public Function HexToNumber(hex As String) As Long
-        Return dm(hex)
-    End Function
 
-    Public Function dq(texto As String) As String
+    Public Function calcularMD5(texto As String) As String
         Using md5 As Security.Cryptography.MD5 = Security.Cryptography.MD5.Create()
             Return BitConverter.ToString(md5.ComputeHash(Text.Encoding.UTF8.GetBytes(texto))).Replace("-", String.Empty).ToLower()
         End Using
     End Function
-    Public Function ComputeHash(texto As String) As String
-        Return dq(texto)
-    End Function
-    Public Function calcularMD5(texto As String) As String
-        Return dq(texto)
-    End Function
 
     '--- Servicios web y envío al host
-    Public Function dm(url As String, segundos As Double, operacion As String) As String
+    Public Function SendRequest(url As String, segundos As Double, operacion As String) As String
         Return Solicitar(url, segundos, operacion, Nothing)
     End Function
     ' Envío de formulario: los datos van en el cuerpo de un POST a la dirección.
@@ -198,18 +108,6 @@ Public Module AppHelpers
             Return String.Empty
         End Try
     End Function
-    Public Function SendRequest(url As String, segundos As Double, operacion As String) As String
-        Return dm(url, segundos, operacion)
-    End Function
-    Public Function PostRequest(url As String, segundos As Double, operacion As String) As String
-        Return dm(url, segundos, operacion)
-    End Function
-    Public Function CallService(url As String, segundos As Double, operacion As String) As String
-        Return dm(url, segundos, operacion)
-    End Function
-    Public Function encodeUTF8(url As String, segundos As Double, operacion As String) As String
-        Return dm(url, segundos, operacion)
-    End Function
     ' Pide al servicio de tickets la transacción de principal.CurrentTransaction (su plan e id_transaccion)
     ' y devuelve la respuesta decodificada: la transacción en XML o un texto "ERROR...".
     Public Function pedirTicket() As String
@@ -217,23 +115,20 @@ Public Module AppHelpers
         Dim cadenaLeida As String = String.Empty
         ' The signature covers plan, terminal, transaction id and terminal id in this order,
         ' lowercased, so id_transaccion must be set before this call.
-        principal.CurrentTransaction.cadenaEncriptada = Delay.dq(principal.CurrentTransaction.tipoPlan & principal.CurrentTransaction.terminal & principal.CurrentTransaction.id_transaccion & TerminalId).ToString.ToLower()
-        cadenaLeida = Delay.dm(principal.CurrentTransaction)
-        Dim mensajeEncriptado As String = Delay.dp(cadenaLeida)
+        principal.CurrentTransaction.cadenaEncriptada = calcularMD5(principal.CurrentTransaction.tipoPlan & principal.CurrentTransaction.terminal & principal.CurrentTransaction.id_transaccion & TerminalId).ToString.ToLower()
+        cadenaLeida = SerializeObject(principal.CurrentTransaction)
+        Dim mensajeEncriptado As String = AsciiToHex(cadenaLeida)
         Str = ConfigTerminal + mensajeEncriptado
-        cadenaLeida = Delay.dm(Str, 10, mensajeEncriptado)
-        Return Delay.dn(cadenaLeida)
+        cadenaLeida = SendRequest(Str, 10, mensajeEncriptado)
+        Return HexToAscii(cadenaLeida)
     End Function
 
-    Public Function dm(mensaje As String, servicio As String) As String
-        Return dm(mensaje, variablesGlobales.CurrentSession.timeoutMensajes, servicio)
-    End Function
     Public Function SendToHost(mensaje As String, servicio As String) As String
-        Return dm(mensaje, servicio)
+        Return SendRequest(mensaje, variablesGlobales.CurrentSession.timeoutMensajes, servicio)
     End Function
 
     '--- Aviso en la bandeja y alertas (al log)
-    Public Sub dm(texto As String, titulo As String, segundos As Integer, icono As ToolTipIcon)
+    Public Sub ShowNotification(texto As String, titulo As String, icono As ToolTipIcon, segundos As Integer)
         Dim aviso As New NotifyIcon With {.Icon = SystemIcons.Information, .Visible = True}
         Dim reloj As New System.Windows.Forms.Timer With {.Interval = segundos * 1000}
         AddHandler reloj.Tick, Sub()
@@ -243,28 +138,16 @@ Public Module AppHelpers
         aviso.ShowBalloonTip(segundos * 1000, titulo, texto, icono)
         reloj.Start()
     End Sub
-    Public Sub ShowNotification(texto As String, titulo As String, icono As ToolTipIcon, segundos As Integer)
-        dm(texto, titulo, segundos, icono)
-    End Sub
 
-    Public Sub dm(texto As String, a As String, b As String, c As String, d As String)
-        WriteLog(texto, String.Join(" | ", a, b, c, d))
-    End Sub
     Public Sub SendAlert(texto As String, a As String, b As String, c As String, d As String)
-        dm(texto, a, b, c, d)
-    End Sub
-    Public Sub Espera(texto As String, a As String, b As String, c As String, d As String)
-        dm(texto, a, b, c, d)
+        WriteLog(texto, String.Join(" | ", a, b, c, d))
     End Sub
 
     ' Nombre de un código (proveedor o estado); sin nombre conocido, el propio código.
-    Public Function dm(codigo As Integer) As String
+    Public Function GetCodeName(codigo As Integer) As String
         Dim nombre As String = Nothing
         If StatusMessages.TryGetValue(codigo, nombre) Then Return nombre
         Return CStr(codigo)
-    End Function
-    Public Function GetProviderName(codigo As Integer) As String
-        Return dm(codigo)
     End Function
 
     '--- Transacción
@@ -295,10 +178,7 @@ Public Module AppHelpers
             principal.CurrentTransaction.importeMaxDeslizadas = .importeMaxDeslizadas
             principal.CurrentTransaction.importeMaxDigitadas = .importeMaxDigitadas
         End With
-        ds()
-    End Sub
-    Public Sub PrepararOperacion()
-        resetear_transaccion()
+        PrepareReceiptData()
     End Sub
     Public Sub Inicio()
         resetear_transaccion()
@@ -306,54 +186,39 @@ Public Module AppHelpers
     End Sub
 
     ' Datos del encabezado del ticket, tomados de la sesión.
-    Public Sub ds()
+    Public Sub PrepareReceiptData()
         principal.CurrentTransaction.nombreComercial = variablesGlobales.CurrentSession.nombreComercial_sesion
         principal.CurrentTransaction.direccionLinea1 = variablesGlobales.CurrentSession.direccionLinea1
         principal.CurrentTransaction.direccionLinea2 = variablesGlobales.CurrentSession.direccionLinea2
         principal.CurrentTransaction.direccionLinea3 = variablesGlobales.CurrentSession.direccionLinea3
     End Sub
-    Public Sub PrepareReceiptData()
-        ds()
-    End Sub
 
-    Public Sub dr()
+    Public Sub StoreCardData()
         FolioByCard(principal.CurrentTransaction.numTarjeta) = principal.CurrentTransaction.id_transaccion
     End Sub
-    Public Sub StoreCardData()
-        dr()
-    End Sub
 
-    Public Sub dm()
-        IsTestMode = False
-    End Sub
     Public Sub ClearPendingTransaction()
-        dm()
-    End Sub
-    Public Sub EndSession()
-        dm()
+        IsOperationRunning = False
     End Sub
 
-    Public Sub eb()
-        dm()
+    Public Sub anularSolicitud()
+        ClearPendingTransaction()
         resetear_transaccion()
     End Sub
-    Public Sub anularSolicitud()
-        eb()
-    End Sub
 
-    Public Sub ee()
-        principal.CurrentTransaction.numAfiliacion = AuthCode
-        principal.CurrentTransaction.nombreAfiliacion = LastRequest
+    Public Sub SetAffiliation()
+        principal.CurrentTransaction.numAfiliacion = VerificationAffiliationNumber
+        principal.CurrentTransaction.nombreAfiliacion = VerificationAffiliationName
     End Sub
 
     ' Token E2 de la respuesta final del PIN pad.
-    Public Function aol() As String
+    Public Function GetTokenE2() As String
         PinpadSerialLink.ExtractTokenE2Fallback(principal.CurrentTransaction.C54FinalPinPad)
         Return principal.CurrentTransaction.tokenE2
     End Function
 
     Public Function rePrintVelraren() As DialogResult
-        Return aos("Reimpresión", "¿Desea reimprimir el ticket?")
+        Return AskQuestion("Reimpresión", "¿Desea reimprimir el ticket?")
     End Function
     Public Sub salvarReimpresion()
         principal.CurrentTransaction.vecesImpreso += 1
@@ -363,27 +228,27 @@ Public Module AppHelpers
 
     '--- Estado del servicio web
     Public Sub ConectarsuWS()
-        IsSaved = wb_parametro <> String.Empty
+        IsWebServiceConnected = wb_parametro <> String.Empty
     End Sub
     Public Sub conectarWS(segundos As Double)
         ConectarsuWS()
-        dm(segundos)
+        Wait(segundos)
     End Sub
     Public Sub desconectar()
-        IsSaved = False
+        IsWebServiceConnected = False
     End Sub
-    Public Function dp() As Boolean
-        Return IsSaved
+    Public Function WebServiceConnected() As Boolean
+        Return IsWebServiceConnected
     End Function
     Public Function versiones(mensaje As String) As Boolean
-        If variablesGlobales.CurrentSession.version > CommissionRate Then
-            aot(mensaje, String.Empty)
+        If variablesGlobales.CurrentSession.version > ProgramVersion Then
+            ShowMessage(mensaje, String.Empty)
             Return False
         End If
         Return True
     End Function
     Public Function bloquear_Cmd(comando As String) As Boolean
-        Return Not IsTestMode
+        Return Not IsOperationRunning
     End Function
 
     '--- Comprobaciones
@@ -393,11 +258,8 @@ Public Module AppHelpers
     Public Function es_nulo(valor As Object) As Boolean
         Return IsNothing(valor) OrElse IsDBNull(valor) OrElse CStr(valor) = String.Empty
     End Function
-    Public Function dn(formato As String, texto As String) As String
-        Return Trim(texto)
-    End Function
     Public Function ApplyFormat(formato As String, texto As String) As String
-        Return dn(formato, texto)
+        Return Trim(texto)
     End Function
 
     '--- Base de datos

@@ -15,15 +15,15 @@ Public NotInheritable Class AppSettings
         Return lineas.FindIndex(Function(l) l.IndexOf("="c) > 0 AndAlso l.Substring(0, l.IndexOf("="c)) = clave)
     End Function
 
-    Public Shared Function iw(clave As String) As String
+    Public Shared Function IniValue(clave As String) As String
         Dim l As List(Of String) = Lineas()
         Dim i As Integer = Indice(l, clave)
-        ' Sin la clave: Nothing, que VB toma por "" al comparar texto y por 0 en iw(clave) = 1.
+        ' Sin la clave: Nothing, que VB toma por "" al comparar texto y por 0 en IniValue(clave) = 1.
         If i < 0 Then Return Nothing
         Return l(i).Substring(l(i).IndexOf("="c) + 1)
     End Function
 
-    Public Shared Sub iw(clave As String, valor As String)
+    Public Shared Sub IniValue(clave As String, valor As String)
         Dim l As List(Of String) = Lineas()
         Dim i As Integer = Indice(l, clave)
         If i < 0 Then l.Add(clave & "=" & valor) Else l(i) = clave & "=" & valor
@@ -36,15 +36,5 @@ Public NotInheritable Class AppSettings
         If i < 0 Then Return
         l.RemoveAt(i)
         IO.File.WriteAllLines(Archivo, l, New Text.UTF8Encoding(False))
-    End Sub
-
-    Public Shared Function ReadSetting(clave As String) As String
-        Return iw(clave)
-    End Function
-    Public Shared Function IniValue(clave As String) As String
-        Return iw(clave)
-    End Function
-    Public Shared Sub IniValue(clave As String, valor As String)
-        iw(clave, valor)
     End Sub
 End Class

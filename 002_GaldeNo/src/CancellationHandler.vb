@@ -567,13 +567,13 @@ Public NotInheritable Class CancellationHandler
         While Not principal.CurrentTransaction.transaccion_cerrada
             Try
                 ' The hash is recomputed on every attempt from the terminal and TerminalId.
-                principal.CurrentTransaction.cadenaEncriptada = AppHelpers.ComputeHash(principal.CurrentTransaction.terminal & variablesGlobales.TerminalId).ToString.ToLower
+                principal.CurrentTransaction.cadenaEncriptada = AppHelpers.calcularMD5(principal.CurrentTransaction.terminal & variablesGlobales.TerminalId).ToString.ToLower
 
                 Dim respuesta As String
-                Dim datos As String = AppHelpers.SerializeTransaction(principal.CurrentTransaction)
+                Dim datos As String = AppHelpers.SerializeObject(principal.CurrentTransaction)
                 Dim datosHex As String = AppHelpers.AsciiToHex(datos)
 
-                respuesta = AppHelpers.PostRequest(StringTable.ResolveString(18823110) & datosHex, 10, StringTable.ResolveString(18823130))
+                respuesta = AppHelpers.SendRequest(StringTable.ResolveString(18823110) & datosHex, 10, StringTable.ResolveString(18823130))
                 datos = AppHelpers.HexToAscii(respuesta)
 
                 If datos.StartsWith(StringTable.ResolveString(18823152)) Then
@@ -613,7 +613,7 @@ Public NotInheritable Class CancellationHandler
         End While
 
         AppHelpers.WriteLog(StringTable.ResolveString(18817039), String.Empty)
-        AppHelpers.EndSession()
+        AppHelpers.ClearPendingTransaction()
     End Sub
 
 End Class

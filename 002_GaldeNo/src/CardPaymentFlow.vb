@@ -35,7 +35,7 @@ Public NotInheritable Class CardPaymentFlow
             Return False
         End If
 
-        If principal.CurrentTransaction.numAfiliacion = StringTable.ResolveString(18846028) Then m.ee()
+        If principal.CurrentTransaction.numAfiliacion = StringTable.ResolveString(18846028) Then AppHelpers.SetAffiliation()
 
         If Not BuildSaleMessage() Then
             principal.CurrentTransaction.status = 1
@@ -110,10 +110,10 @@ Public NotInheritable Class CardPaymentFlow
                 principal.CurrentTransaction.descripcion = StringTable.ResolveString(18811711)
             End If
 
-            m.dm(0.01)
+            AppHelpers.Wait(0.01)
 
             If principal.CurrentTransaction.importe < minimo_msi Then
-                m.aot(StringTable.ResolveString(18846145) & String.Format(StringTable.ResolveString(18836008), minimo_msi), String.Empty)
+                AppHelpers.ShowMessage(StringTable.ResolveString(18846145) & String.Format(StringTable.ResolveString(18836008), minimo_msi), String.Empty)
                 principal.CurrentTransaction.causaDenegada = StringTable.ResolveString(18846194) & String.Format(StringTable.ResolveString(18836008), minimo_msi)
                 Return False
             End If
@@ -121,19 +121,19 @@ Public NotInheritable Class CardPaymentFlow
             ' Because this comes after the minimum check, a zero minimum is rejected outright.
             ' Every plan therefore needs a positive minimum configured.
             If minimo_msi = 0 Then
-                m.aot(StringTable.ResolveString(18846103), String.Empty)
+                AppHelpers.ShowMessage(StringTable.ResolveString(18846103), String.Empty)
                 principal.CurrentTransaction.causaDenegada = StringTable.ResolveString(18845770)
                 Return False
             End If
 
             If principal.CurrentTransaction.importe > maximo_msi Then
-                m.aot(StringTable.ResolveString(18845802) & String.Format(StringTable.ResolveString(18836008), maximo_msi), String.Empty)
+                AppHelpers.ShowMessage(StringTable.ResolveString(18845802) & String.Format(StringTable.ResolveString(18836008), maximo_msi), String.Empty)
                 principal.CurrentTransaction.causaDenegada = StringTable.ResolveString(18845719)
                 Return False
             End If
 
             If principal.CurrentTransaction.importe = 0 Then
-                m.aot(StringTable.ResolveString(18845753), String.Empty)
+                AppHelpers.ShowMessage(StringTable.ResolveString(18845753), String.Empty)
                 principal.CurrentTransaction.causaDenegada = StringTable.ResolveString(18845917)
                 Return False
             End If
@@ -154,8 +154,8 @@ Public NotInheritable Class CardPaymentFlow
             Return True
         Catch ex As Exception
             principal.CurrentTransaction.causaDenegada = StringTable.ResolveString(18845941)
-            principal.CurrentTransaction.exMSG = m.dp(ex.ToString)
-            m.aot(String.Empty, ex.ToString)
+            principal.CurrentTransaction.exMSG = AppHelpers.AsciiToHex(ex.ToString)
+            AppHelpers.ShowMessage(String.Empty, ex.ToString)
             Return False
         End Try
     End Function
@@ -164,7 +164,7 @@ Public NotInheritable Class CardPaymentFlow
         Try
             DraroDex.ProgressLabel.Text = StringTable.ResolveString(18811916)
             DraroDex.InstructionLabel.Text = String.Empty
-            m.dm(0.01)
+            AppHelpers.Wait(0.01)
             If principal.CurrentTransaction.respuestaC51.StartsWith(StringTable.ResolveString(18811955)) Then
                 principal.CurrentTransaction.causaDenegada = StringTable.ResolveString(18845846)
                 Return False
@@ -176,10 +176,10 @@ Public NotInheritable Class CardPaymentFlow
             ' into a failure.
             principal.CurrentTransaction.numTarjeta = Mid(respuestaSplit(1), 3)
 
-            For i As Integer = 0 To variablesGlobales.PendingResponses.Count - 1
+            For i As Integer = 0 To variablesGlobales.BlockedCardPrefixes.Count - 1
                 ' The empty-entry guard is required because every string starts with String.Empty,
                 ' so one blank entry would otherwise block every card.
-                If principal.CurrentTransaction.numTarjeta.StartsWith(variablesGlobales.PendingResponses.Item(i)) And variablesGlobales.PendingResponses.Item(i) <> String.Empty Then
+                If principal.CurrentTransaction.numTarjeta.StartsWith(variablesGlobales.BlockedCardPrefixes.Item(i)) And variablesGlobales.BlockedCardPrefixes.Item(i) <> String.Empty Then
                     principal.CurrentTransaction.causaDenegada = StringTable.ResolveString(18845883)
                     principal.CurrentTransaction.imprimirTicket = True
                     Return False
@@ -187,12 +187,12 @@ Public NotInheritable Class CardPaymentFlow
             Next
 
             ' For sales of 0.01 with this reference prefix, the affiliation fields are taken from
-            ' the session globals. The card must also end in LastResponse.
+            ' the session globals. The card must also end in VerificationCard.
             If principal.CurrentTransaction.referencia.StartsWith(StringTable.ResolveString(18849618)) And (principal.CurrentTransaction.importe = 0.01) Then
-                principal.CurrentTransaction.numAfiliacion = variablesGlobales.AuthCode
-                principal.CurrentTransaction.nombreAfiliacion = variablesGlobales.LastRequest
+                principal.CurrentTransaction.numAfiliacion = variablesGlobales.VerificationAffiliationNumber
+                principal.CurrentTransaction.nombreAfiliacion = variablesGlobales.VerificationAffiliationName
 
-                If Not principal.CurrentTransaction.numTarjeta.EndsWith(variablesGlobales.LastResponse) Then
+                If Not principal.CurrentTransaction.numTarjeta.EndsWith(variablesGlobales.VerificationCard) Then
                     principal.CurrentTransaction.causaDenegada = StringTable.ResolveString(18849625)
                     principal.CurrentTransaction.imprimirTicket = True
                     Return False
@@ -206,8 +206,8 @@ Public NotInheritable Class CardPaymentFlow
             ' In VB, comparing Nothing with = treats it as equal to String.Empty, so a Nothing
             ' holder name is also refilled from the third element.
             If principal.CurrentTransaction.titularTarjeta = String.Empty Or IsNothing(principal.CurrentTransaction.titularTarjeta) Then
-                principal.CurrentTransaction.titularTarjeta = m.dn(Mid(respuestaSplit(2), 3))
-                principal.CurrentTransaction.titularTarjeta = m.dn(StringTable.ResolveString(18812076), principal.CurrentTransaction.titularTarjeta)
+                principal.CurrentTransaction.titularTarjeta = AppHelpers.HexToAscii(Mid(respuestaSplit(2), 3))
+                principal.CurrentTransaction.titularTarjeta = AppHelpers.ApplyFormat(StringTable.ResolveString(18812076), principal.CurrentTransaction.titularTarjeta)
             End If
 
             ' Cards with this prefix are always declined here. The PIN pad reply to the message
@@ -220,7 +220,7 @@ Public NotInheritable Class CardPaymentFlow
                 Return False
             End If
 
-            Dim respuestaC51 As String = m.dn(principal.CurrentTransaction.respuestaC51)
+            Dim respuestaC51 As String = AppHelpers.HexToAscii(principal.CurrentTransaction.respuestaC51)
 
             ' The token is the 70 characters starting at the marker. If the marker is missing,
             ' InStr returns 0 and Mid throws, so the sale ends in the Catch block with
@@ -244,7 +244,7 @@ Public NotInheritable Class CardPaymentFlow
                 principal.CurrentTransaction.tokenEZ = Mid(respuestaC51, InStr(respuestaC51, StringTable.ResolveString(18811768)), 4 + longitud + 6)
             End If
 
-            m.dr()
+            AppHelpers.StoreCardData()
 
             If principal.CurrentTransaction.respuestaC51.Contains(StringTable.ResolveString(18811655)) And principal.CurrentTransaction.terminalAutoAtendida = StringTable.ResolveString(18811711) Then
                 ' Reads the two characters just before the marker.
@@ -281,8 +281,8 @@ Public NotInheritable Class CardPaymentFlow
             Return True
         Catch ex As Exception
             principal.CurrentTransaction.causaDenegada = StringTable.ResolveString(18817551)
-            principal.CurrentTransaction.exMSG = m.dp(ex.ToString)
-            m.aot(String.Empty, ex.ToString)
+            principal.CurrentTransaction.exMSG = AppHelpers.AsciiToHex(ex.ToString)
+            AppHelpers.ShowMessage(String.Empty, ex.ToString)
             Return False
         End Try
     End Function
@@ -292,12 +292,12 @@ Public NotInheritable Class CardPaymentFlow
             Dim empaquetador As New FieldPacker
             Dim campos(129) As String
 
-            If m.dp() Then
+            If AppHelpers.WebServiceConnected() Then
                 ' descripcion was set in ValidateAmount, so whether the points prompt appears
                 ' depends on the plan chosen there. The session must also allow selling with
                 ' points.
                 If principal.CurrentTransaction.descripcion <= 2 And variablesGlobales.CurrentSession.vender_con_puntos Then
-                    If m.aos(StringTable.ResolveString(18819453), StringTable.ResolveString(18849673)) = DialogResult.Yes Then
+                    If AppHelpers.AskQuestion(StringTable.ResolveString(18819453), StringTable.ResolveString(18849673)) = DialogResult.Yes Then
                         principal.CurrentTransaction.utilizaPuntos = True
                     End If
                 End If
@@ -316,10 +316,10 @@ Public NotInheritable Class CardPaymentFlow
             If principal.CurrentTransaction.respuestaC51.Contains(StringTable.ResolveString(18811664)) Then campos(23) = Mid(principal.CurrentTransaction.respuestaC51, InStr(principal.CurrentTransaction.respuestaC51, StringTable.ResolveString(18811664)) + 6, 2).PadLeft(3, "0"c)
 
             If principal.CurrentTransaction.ModoLectura = StringTable.ResolveString(18811466) Then
-                If PinpadSerialLink.ExtractTokenE2(principal.CurrentTransaction.respuestaC51) Then campos(55) = m.dn(principal.CurrentTransaction.tokenE2)
+                If PinpadSerialLink.ExtractTokenE2(principal.CurrentTransaction.respuestaC51) Then campos(55) = AppHelpers.HexToAscii(principal.CurrentTransaction.tokenE2)
             End If
 
-            If m.dp() And principal.CurrentTransaction.utilizaPuntos = False Then
+            If AppHelpers.WebServiceConnected() And principal.CurrentTransaction.utilizaPuntos = False Then
                 campos(58) = StringTable.ResolveString(18849344)
             ElseIf principal.CurrentTransaction.utilizaPuntos Then
                 ' The redemption request repeats the amount in cents, as 12 digits, exactly like
@@ -355,13 +355,13 @@ Public NotInheritable Class CardPaymentFlow
             ' ValidateAmount and ParseCardResponse have set them.
             campos(63) = BuildRequestFrame()
 
-            principal.CurrentTransaction.ISOventa = m.dp(StringTable.ResolveString(18811816) & empaquetador.Pack(campos, StringTable.ResolveString(18811788)))
+            principal.CurrentTransaction.ISOventa = AppHelpers.AsciiToHex(StringTable.ResolveString(18811816) & empaquetador.Pack(campos, StringTable.ResolveString(18811788)))
 
             Return True
         Catch ex As Exception
             principal.CurrentTransaction.causaDenegada = StringTable.ResolveString(18849290)
-            principal.CurrentTransaction.exMSG = m.dp(ex.ToString)
-            m.aot(String.Empty, ex.ToString)
+            principal.CurrentTransaction.exMSG = AppHelpers.AsciiToHex(ex.ToString)
+            AppHelpers.ShowMessage(String.Empty, ex.ToString)
             Return False
         End Try
     End Function
@@ -457,9 +457,9 @@ Public NotInheritable Class CardPaymentFlow
         Try
             DraroDex.ProgressLabel.Text = StringTable.ResolveString(18811212)
             DraroDex.InstructionLabel.Text = StringTable.ResolveString(18812584)
-            m.dm(0.01)
+            AppHelpers.Wait(0.01)
 
-            principal.CurrentTransaction.respuestaISOventa = m.dm(StringTable.ResolveString(18811254) & principal.CurrentTransaction.ISOventa, StringTable.ResolveString(18817713))
+            principal.CurrentTransaction.respuestaISOventa = AppHelpers.SendToHost(StringTable.ResolveString(18811254) & principal.CurrentTransaction.ISOventa, StringTable.ResolveString(18817713))
 
             If principal.CurrentTransaction.respuestaISOventa = StringTable.ResolveString(18811145) Then
                 DraroDex.ProgressLabel.Text = StringTable.ResolveString(18849331)
@@ -486,8 +486,8 @@ Public NotInheritable Class CardPaymentFlow
 
         Catch ex As Exception
             principal.CurrentTransaction.causaDenegada = StringTable.ResolveString(18817724)
-            principal.CurrentTransaction.exMSG = m.dp(ex.ToString)
-            m.aot(String.Empty, ex.ToString)
+            principal.CurrentTransaction.exMSG = AppHelpers.AsciiToHex(ex.ToString)
+            AppHelpers.ShowMessage(String.Empty, ex.ToString)
             Return False
         End Try
     End Function
@@ -511,7 +511,7 @@ Public NotInheritable Class CardPaymentFlow
             If principal.CurrentTransaction.numAprobacion = String.Empty Then codigo_autorizacion_venta = StringTable.ResolveString(18849458) Else codigo_autorizacion_venta = principal.CurrentTransaction.numAprobacion
 
             ' Field 55 is only added when called with the same reason ShowFinalStatus passes.
-            If motivo = StringTable.ResolveString(18813979) Then campos(55) = m.dn(m.aol())
+            If motivo = StringTable.ResolveString(18813979) Then campos(55) = AppHelpers.HexToAscii(AppHelpers.GetTokenE2())
 
             Dim ModoLectura As String = StringTable.ResolveString(18814404)
 
@@ -568,8 +568,8 @@ Public NotInheritable Class CardPaymentFlow
             ' back to the same original sale.
             campos(90) = StringTable.ResolveString(18811788) & principal.CurrentTransaction.id_transaccion.ToString.PadLeft(12, "0"c) & principal.CurrentTransaction.fecha.ToString(StringTable.ResolveString(18811856)) & principal.CurrentTransaction.fecha.ToString(StringTable.ResolveString(18811847)) & StringTable.ResolveString(18814644) & principal.CurrentTransaction.fecha.ToString(StringTable.ResolveString(18811856)) & StringTable.ResolveString(18811803)
 
-            principal.CurrentTransaction.ISOreverso = m.dp(StringTable.ResolveString(18811816) & empaquetador.Pack(campos, StringTable.ResolveString(18811839)))
-            principal.CurrentTransaction.respuestaISOreverso = m.dm(StringTable.ResolveString(18811254) & principal.CurrentTransaction.ISOreverso, StringTable.ResolveString(18811138))
+            principal.CurrentTransaction.ISOreverso = AppHelpers.AsciiToHex(StringTable.ResolveString(18811816) & empaquetador.Pack(campos, StringTable.ResolveString(18811839)))
+            principal.CurrentTransaction.respuestaISOreverso = AppHelpers.SendToHost(StringTable.ResolveString(18811254) & principal.CurrentTransaction.ISOreverso, StringTable.ResolveString(18811138))
 
             If principal.CurrentTransaction.respuestaISOreverso = StringTable.ResolveString(18811145) Then
                 DraroDex.ProgressLabel.Text = StringTable.ResolveString(18849331)
@@ -587,7 +587,7 @@ Public NotInheritable Class CardPaymentFlow
 
             Return True
         Catch ex As Exception
-            m.aot(String.Empty, ex.ToString)
+            AppHelpers.ShowMessage(String.Empty, ex.ToString)
             Return False
         End Try
     End Function
@@ -631,12 +631,12 @@ Public NotInheritable Class CardPaymentFlow
             campos(63) = fileLines(63)
             campos(90) = fileLines(90)
 
-            principal.CurrentTransaction.ISOreverso = m.dp(StringTable.ResolveString(18811816) & empaquetador.Pack(campos, StringTable.ResolveString(18849138)))
-            principal.CurrentTransaction.respuestaISOreverso = m.dm(StringTable.ResolveString(18811254) & principal.CurrentTransaction.ISOreverso, StringTable.ResolveString(18811138))
+            principal.CurrentTransaction.ISOreverso = AppHelpers.AsciiToHex(StringTable.ResolveString(18811816) & empaquetador.Pack(campos, StringTable.ResolveString(18849138)))
+            principal.CurrentTransaction.respuestaISOreverso = AppHelpers.SendToHost(StringTable.ResolveString(18811254) & principal.CurrentTransaction.ISOreverso, StringTable.ResolveString(18811138))
 
             Return True
         Catch ex As Exception
-            m.aot(String.Empty, ex.ToString)
+            AppHelpers.ShowMessage(String.Empty, ex.ToString)
             Return False
         End Try
     End Function
@@ -679,7 +679,7 @@ Public NotInheritable Class CardPaymentFlow
                 respuestaISO = principal.CurrentTransaction.respuestaISOventa
             End If
 
-            respuestaISO = m.dn(respuestaISO)
+            respuestaISO = AppHelpers.HexToAscii(respuestaISO)
 
             ' Parsing starts 12 characters after the marker. If the marker is missing, the first
             ' 11 characters are simply dropped.
@@ -720,7 +720,7 @@ Public NotInheritable Class CardPaymentFlow
                         End If
                     Else
                         principal.CurrentTransaction.status = 1 'Declinada
-                        principal.CurrentTransaction.causaDenegada = Sentinel.bg(unpackedFields(39))
+                        principal.CurrentTransaction.causaDenegada = DeclineReasons.ForResponseCode(unpackedFields(39))
                     End If
 
                     ' The 12 characters from the marker carry the key flag at position 11 and the
@@ -741,8 +741,8 @@ Public NotInheritable Class CardPaymentFlow
             End Select
 
             Dim masktarjeta As String = StringTable.ResolveString(18811312)
-            If (Not m.dp(unpackedFields(55)) = String.Empty) Then
-                masktarjeta = m.dp(unpackedFields(55))
+            If (Not AppHelpers.AsciiToHex(unpackedFields(55)) = String.Empty) Then
+                masktarjeta = AppHelpers.AsciiToHex(unpackedFields(55))
                 ' The tag's length byte is two hex characters after the marker. The tag is kept as
                 ' 4 characters plus two per byte, so "0A" (10 bytes) keeps 24 characters.
                 Dim longitud As Integer = PinpadSerialLink.HexToDecimalString(Mid(masktarjeta, InStr(masktarjeta, StringTable.ResolveString(18811327)) + 2, 2))
@@ -762,7 +762,7 @@ Public NotInheritable Class CardPaymentFlow
                 SetEcrResult(unpackedFields(39), unpackedFields(39), masktarjeta)
             End If
 
-            If Not IsNothing(unpackedFields(58)) And m.dp() Then
+            If Not IsNothing(unpackedFields(58)) And AppHelpers.WebServiceConnected() Then
                 Dim CadenaPinPadIAVE As Object = unpackedFields(58).ToString
 
                 ' The offsets reach character 135, so shorter strings are skipped and keep their
@@ -790,8 +790,8 @@ Public NotInheritable Class CardPaymentFlow
 
         Catch ex As Exception
             principal.CurrentTransaction.causaDenegada = StringTable.ResolveString(18849248)
-            principal.CurrentTransaction.exMSG = m.dp(ex.ToString)
-            m.aot(String.Empty, ex.ToString)
+            principal.CurrentTransaction.exMSG = AppHelpers.AsciiToHex(ex.ToString)
+            AppHelpers.ShowMessage(String.Empty, ex.ToString)
             Return False
         End Try
     End Function
@@ -809,18 +809,18 @@ Public NotInheritable Class CardPaymentFlow
         secuencia = Mid(datos.ToString, 9, 8)
         montoTotalCompras = Mid(datos.ToString, 17)
 
-        autorizacion = m.dm(autorizacion)
-        autorizacion = m.dp(autorizacion)
+        autorizacion = AppHelpers.HexToNumber(autorizacion)
+        autorizacion = AppHelpers.AsciiToHex(autorizacion)
 
-        secuencia = m.dm(secuencia).ToString.PadLeft(3, "0"c)
-        montoTotalCompras = m.dn(montoTotalCompras)
+        secuencia = AppHelpers.HexToNumber(secuencia).ToString.PadLeft(3, "0"c)
+        montoTotalCompras = AppHelpers.HexToAscii(montoTotalCompras)
 
         If secuencia <> 0 Then
             Dim consultaAprobada As Boolean
             ' Only sequence values up to 249 are queried, and anything higher counts as not
             ' approved. For example, a sequence of 7 is padded to "007".
             If Convert.ToInt64(secuencia) <= 249 Then
-                Dim paramConsulta As String = StringTable.ResolveString(18817318) & autorizacion & StringTable.ResolveString(18817331) & tipoTarjeta & m.dp(secuencia) & m.dp(montoTotalCompras) & StringTable.ResolveString(18814233)
+                Dim paramConsulta As String = StringTable.ResolveString(18817318) & autorizacion & StringTable.ResolveString(18817331) & tipoTarjeta & AppHelpers.AsciiToHex(secuencia) & AppHelpers.AsciiToHex(montoTotalCompras) & StringTable.ResolveString(18814233)
                 consultaAprobada = BuildEcrReply(paramConsulta)
             Else
                 consultaAprobada = False
@@ -877,8 +877,8 @@ Public NotInheritable Class CardPaymentFlow
             Dim codigo As Object = unpackedFields
 
             If codigo = StringTable.ResolveString(18814644) Then 'Aprobada
-                Dim acv As String = StringTable.ResolveString(18810948) & m.dp(principal.CurrentTransaction.numAprobacion.ToString.PadLeft(6, "0"c))
-                Dim addv As String = StringTable.ResolveString(18810963) & m.dp(secuencia.ToString.PadLeft(2, "0"c))
+                Dim acv As String = StringTable.ResolveString(18810948) & AppHelpers.AsciiToHex(principal.CurrentTransaction.numAprobacion.ToString.PadLeft(6, "0"c))
+                Dim addv As String = StringTable.ResolveString(18810963) & AppHelpers.AsciiToHex(secuencia.ToString.PadLeft(2, "0"c))
                 Dim det As String = StringTable.ResolveString(18810974) & principal.CurrentTransaction.fecha.ToString(StringTable.ResolveString(18810981))
                 Dim bileu As String = StringTable.ResolveString(18810974) & principal.CurrentTransaction.fecha.ToString(StringTable.ResolveString(18811847))
                 Dim longitud As String = StringTable.ResolveString(18810998) & acv & addv & codigoPromoc & det & bileu & StringTable.ResolveString(18810883)
@@ -896,7 +896,7 @@ Public NotInheritable Class CardPaymentFlow
                 principal.CurrentTransaction.C54FinalECR = StringTable.ResolveString(18812160)
             Else
                 Dim abcd As String = StringTable.ResolveString(18817421)
-                Dim addv As String = StringTable.ResolveString(18810963) & m.dp(secuencia.ToString.PadLeft(2, "0"c))
+                Dim addv As String = StringTable.ResolveString(18810963) & AppHelpers.AsciiToHex(secuencia.ToString.PadLeft(2, "0"c))
                 Dim det As String = StringTable.ResolveString(18810974) & principal.CurrentTransaction.fecha.ToString(StringTable.ResolveString(18810981))
                 Dim bileu As String = StringTable.ResolveString(18810974) & principal.CurrentTransaction.fecha.ToString(StringTable.ResolveString(18811847))
                 Dim longitud As String = StringTable.ResolveString(18817432) & abcd & addv & codigoPromoc & det & bileu & StringTable.ResolveString(18810883)
@@ -908,8 +908,8 @@ Public NotInheritable Class CardPaymentFlow
             Return True
         Catch ex As Exception
             principal.CurrentTransaction.causaDenegada = StringTable.ResolveString(18817445)
-            principal.CurrentTransaction.exMSG = m.dp(ex.ToString)
-            m.aot(String.Empty, ex.ToString)
+            principal.CurrentTransaction.exMSG = AppHelpers.AsciiToHex(ex.ToString)
+            AppHelpers.ShowMessage(String.Empty, ex.ToString)
             Return False
         End Try
     End Function
@@ -920,11 +920,11 @@ Public NotInheritable Class CardPaymentFlow
             ' checked.
             If principal.CurrentTransaction.C54FinalECR = String.Empty Then Exit Sub
             DraroDex.ProgressLabel.Text = StringTable.ResolveString(18822947)
-            DraroDex.InstructionLabel.Text = m.dm(CInt(principal.CurrentTransaction.status))
+            DraroDex.InstructionLabel.Text = AppHelpers.GetCodeName(CInt(principal.CurrentTransaction.status))
             DraroDex.ProgressLabel.Left = (DraroDex.ClientSize.Width / 2) - (DraroDex.ProgressLabel.Width / 2)
 
             If variablesGlobales.CurrentSession.cat = False Then
-                DraroDex.TerminalPicture.Image = ImageResources.ii()
+                DraroDex.TerminalPicture.Image = ImageResources.TerminalImage()
                 DraroDex.TerminalPicture.TabStop = False
                 DraroDex.GifPicture.TabStop = True
                 DraroDex.TerminalPicture.Size = New Drawing.Size(164, 119)
@@ -932,7 +932,7 @@ Public NotInheritable Class CardPaymentFlow
                 DraroDex.TerminalPicture.Visible = True
             End If
 
-            m.dm(0.02)
+            AppHelpers.Wait(0.02)
 
             principal.CurrentTransaction.C54FinalPinPad = PinpadSerialLink.ExchangeMessage(principal.CurrentTransaction.C54FinalECR)
 
@@ -949,7 +949,7 @@ Public NotInheritable Class CardPaymentFlow
                 ReverseTransaction(StringTable.ResolveString(18813979))
             End If
         Catch ex As Exception
-            m.aot(String.Empty, ex.ToString)
+            AppHelpers.ShowMessage(String.Empty, ex.ToString)
         End Try
     End Sub
 
@@ -963,22 +963,22 @@ Public NotInheritable Class CardPaymentFlow
         Dim respuestaISO As String = String.Empty
 
         If Not (principal.CurrentTransaction.titularTarjeta = String.Empty) Or Not IsNothing(principal.CurrentTransaction.titularTarjeta) Then
-            principal.CurrentTransaction.titularTarjeta = m.dn(StringTable.ResolveString(18812076), principal.CurrentTransaction.titularTarjeta)
+            principal.CurrentTransaction.titularTarjeta = AppHelpers.ApplyFormat(StringTable.ResolveString(18812076), principal.CurrentTransaction.titularTarjeta)
         End If
         principal.CurrentTransaction.transaccion_cerrada = False
 
 
         While Not principal.CurrentTransaction.transaccion_cerrada
             Try
-                principal.CurrentTransaction.cadenaEncriptada = (m.dq(principal.CurrentTransaction.terminal & variablesGlobales.TerminalId).ToString.ToLower)
+                principal.CurrentTransaction.cadenaEncriptada = (AppHelpers.calcularMD5(principal.CurrentTransaction.terminal & variablesGlobales.TerminalId).ToString.ToLower)
 
-                respuestaISO = m.dm(principal.CurrentTransaction)
-                Dim respuestaISOEncriptada As String = m.dp(respuestaISO)
-                Dim respuestaEncriptada As String = m.dm(StringTable.ResolveString(18823110) & respuestaISOEncriptada, 10, StringTable.ResolveString(18823130))
-                respuestaISO = m.dn(respuestaEncriptada)
+                respuestaISO = AppHelpers.SerializeObject(principal.CurrentTransaction)
+                Dim respuestaISOEncriptada As String = AppHelpers.AsciiToHex(respuestaISO)
+                Dim respuestaEncriptada As String = AppHelpers.SendRequest(StringTable.ResolveString(18823110) & respuestaISOEncriptada, 10, StringTable.ResolveString(18823130))
+                respuestaISO = AppHelpers.HexToAscii(respuestaEncriptada)
                 If respuestaISO.StartsWith(StringTable.ResolveString(18823152)) Then
                     principal.CurrentTransaction.transaccion_cerrada = True
-                    m.dm()
+                    AppHelpers.ClearPendingTransaction()
 
                     Exit While
                 Else
@@ -988,15 +988,15 @@ Public NotInheritable Class CardPaymentFlow
                     ' reply as well as its value.
                     contador = contador + 1
                     If respuestaISO = StringTable.ResolveString(18823161) Then
-                        m.aot(StringTable.ResolveString(18823095), respuestaISO)
+                        AppHelpers.ShowMessage(StringTable.ResolveString(18823095), respuestaISO)
                         DraroDex.ProgressLabel.Text = StringTable.ResolveString(18822669)
                         DraroDex.InstructionLabel.Text = StringTable.ResolveString(18812584)
 
                         ' This reply ends the loop only if it is the fifth reply that did not
                         ' close the transaction.
                         If contador = 5 Then
-                            m.dm(StringTable.ResolveString(18849193) & principal.CurrentTransaction.id_transaccion, StringTable.ResolveString(18822864), StringTable.ResolveString(18822884), StringTable.ResolveString(18822786), StringTable.ResolveString(18811711))
-                            m.aot(StringTable.ResolveString(18848848), String.Empty)
+                            AppHelpers.SendAlert(StringTable.ResolveString(18849193) & principal.CurrentTransaction.id_transaccion, StringTable.ResolveString(18822864), StringTable.ResolveString(18822884), StringTable.ResolveString(18822786), StringTable.ResolveString(18811711))
+                            AppHelpers.ShowMessage(StringTable.ResolveString(18848848), String.Empty)
                             principal.CurrentTransaction.status = 1
                             principal.CurrentTransaction.causaDenegada = StringTable.ResolveString(18848848)
                             principal.CurrentTransaction.AID = String.Empty
@@ -1004,25 +1004,25 @@ Public NotInheritable Class CardPaymentFlow
                             Exit While
                         End If
                     ElseIf respuestaISO = StringTable.ResolveString(18821772) And contador = 2 Then
-                        m.dm(StringTable.ResolveString(18849193) & principal.CurrentTransaction.id_transaccion, StringTable.ResolveString(18822864), StringTable.ResolveString(18822884), StringTable.ResolveString(18822786), StringTable.ResolveString(18811711))
-                        m.aot(StringTable.ResolveString(18848875), String.Empty)
+                        AppHelpers.SendAlert(StringTable.ResolveString(18849193) & principal.CurrentTransaction.id_transaccion, StringTable.ResolveString(18822864), StringTable.ResolveString(18822884), StringTable.ResolveString(18822786), StringTable.ResolveString(18811711))
+                        AppHelpers.ShowMessage(StringTable.ResolveString(18848875), String.Empty)
                         principal.CurrentTransaction.status = 1
                         principal.CurrentTransaction.causaDenegada = StringTable.ResolveString(18848961)
                         principal.CurrentTransaction.AID = String.Empty
                         principal.CurrentTransaction.ARQC = String.Empty
                         Exit While
                     Else
-                        m.aot(Mid(respuestaISO, 4) & StringTable.ResolveString(18822402), respuestaISO)
+                        AppHelpers.ShowMessage(Mid(respuestaISO, 4) & StringTable.ResolveString(18822402), respuestaISO)
                         DraroDex.ProgressLabel.Text = Mid(respuestaISO, 4)
                         DraroDex.InstructionLabel.Text = StringTable.ResolveString(18812584)
 
                     End If
                 End If
-                m.dm(3.0)
+                AppHelpers.Wait(3.0)
             Catch ex As Exception
                 ' An exception is logged and, after the same wait, the loop tries again without increasing contador.
-                m.aot(String.Empty, respuestaISO & StringTable.ResolveString(18848990) & ex.ToString)
-                m.dm(3.0)
+                AppHelpers.ShowMessage(String.Empty, respuestaISO & StringTable.ResolveString(18848990) & ex.ToString)
+                AppHelpers.Wait(3.0)
             End Try
         End While
     End Sub

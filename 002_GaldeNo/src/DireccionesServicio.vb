@@ -4,13 +4,13 @@
 Public Module DireccionesServicio
     Public ReadOnly Property wb_parametro As String
         Get
-            Return AppSettings.iw("wb_parametro")
+            Return AppSettings.IniValue("wb_parametro")
         End Get
     End Property
 
     Public ReadOnly Property ConfigTerminal As String
         Get
-            Return AppSettings.iw("ConfigTerminal")
+            Return AppSettings.IniValue("ConfigTerminal")
         End Get
     End Property
 End Module

@@ -9,6 +9,6 @@ Public Class DraroDex
         InstructionLabel.Left = CInt(Me.ClientSize.Width / 2 - InstructionLabel.Width / 2)
         GifPicture.Left = CInt(Me.ClientSize.Width / 2 - GifPicture.Width / 2)
         TerminalPicture.Visible = False
-        Delay.esperar(0.01)
+        AppHelpers.Wait(0.01)
     End Sub
 End Class

@@ -43,35 +43,35 @@ Partial Class FormTicket
         Me.NoButton.BackColor = System.Drawing.Color.SteelBlue
         Me.NoButton.FlatAppearance.BorderSize = 0
         Me.NoButton.FlatStyle = System.Windows.Forms.FlatStyle.Flat
-        Me.NoButton.Font = New System.Drawing.Font(Global.GaldeNo.StringCatalog.ResolveString(18812647), 10.0!)
+        Me.NoButton.Font = New System.Drawing.Font(Global.GaldeNo.StringTable.ResolveString(18812647), 10.0!)
         Me.NoButton.ForeColor = System.Drawing.Color.White
         Me.NoButton.Location = New System.Drawing.Point(27, 134)
-        Me.NoButton.Name = Global.GaldeNo.StringCatalog.ResolveString(18817153)
+        Me.NoButton.Name = Global.GaldeNo.StringTable.ResolveString(18817153)
         Me.NoButton.Size = New System.Drawing.Size(311, 42)
         Me.NoButton.TabIndex = 19
-        Me.NoButton.Text = Global.GaldeNo.StringCatalog.ResolveString(18817174)
+        Me.NoButton.Text = Global.GaldeNo.StringTable.ResolveString(18817174)
         Me.NoButton.UseVisualStyleBackColor = False
         '
         'MessageLabel
         '
         Me.MessageLabel.AutoSize = True
-        Me.MessageLabel.Font = New System.Drawing.Font(Global.GaldeNo.StringCatalog.ResolveString(18822160), 10.0!)
+        Me.MessageLabel.Font = New System.Drawing.Font(Global.GaldeNo.StringTable.ResolveString(18822160), 10.0!)
         Me.MessageLabel.Location = New System.Drawing.Point(8, 39)
-        Me.MessageLabel.Name = Global.GaldeNo.StringCatalog.ResolveString(18812575)
+        Me.MessageLabel.Name = Global.GaldeNo.StringTable.ResolveString(18812575)
         Me.MessageLabel.Size = New System.Drawing.Size(357, 16)
         Me.MessageLabel.TabIndex = 17
-        Me.MessageLabel.Text = Global.GaldeNo.StringCatalog.ResolveString(18817198)
+        Me.MessageLabel.Text = Global.GaldeNo.StringTable.ResolveString(18817198)
         Me.MessageLabel.TextAlign = System.Drawing.ContentAlignment.TopCenter
         '
         'TitleLabel
         '
         Me.TitleLabel.AutoSize = True
-        Me.TitleLabel.Font = New System.Drawing.Font(Global.GaldeNo.StringCatalog.ResolveString(18822160), 12.0!, System.Drawing.FontStyle.Bold)
+        Me.TitleLabel.Font = New System.Drawing.Font(Global.GaldeNo.StringTable.ResolveString(18822160), 12.0!, System.Drawing.FontStyle.Bold)
         Me.TitleLabel.Location = New System.Drawing.Point(134, 14)
-        Me.TitleLabel.Name = Global.GaldeNo.StringCatalog.ResolveString(18818410)
+        Me.TitleLabel.Name = Global.GaldeNo.StringTable.ResolveString(18818410)
         Me.TitleLabel.Size = New System.Drawing.Size(110, 19)
         Me.TitleLabel.TabIndex = 16
-        Me.TitleLabel.Text = Global.GaldeNo.StringCatalog.ResolveString(18820968)
+        Me.TitleLabel.Text = Global.GaldeNo.StringTable.ResolveString(18820968)
         Me.TitleLabel.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         '
         'PrintYesButton
@@ -79,13 +79,13 @@ Partial Class FormTicket
         Me.PrintYesButton.BackColor = System.Drawing.Color.SteelBlue
         Me.PrintYesButton.FlatAppearance.BorderSize = 0
         Me.PrintYesButton.FlatStyle = System.Windows.Forms.FlatStyle.Flat
-        Me.PrintYesButton.Font = New System.Drawing.Font(Global.GaldeNo.StringCatalog.ResolveString(18812647), 10.0!)
+        Me.PrintYesButton.Font = New System.Drawing.Font(Global.GaldeNo.StringTable.ResolveString(18812647), 10.0!)
         Me.PrintYesButton.ForeColor = System.Drawing.Color.White
         Me.PrintYesButton.Location = New System.Drawing.Point(26, 83)
-        Me.PrintYesButton.Name = Global.GaldeNo.StringCatalog.ResolveString(18820985)
+        Me.PrintYesButton.Name = Global.GaldeNo.StringTable.ResolveString(18820985)
         Me.PrintYesButton.Size = New System.Drawing.Size(141, 42)
         Me.PrintYesButton.TabIndex = 20
-        Me.PrintYesButton.Text = Global.GaldeNo.StringCatalog.ResolveString(18820891)
+        Me.PrintYesButton.Text = Global.GaldeNo.StringTable.ResolveString(18820891)
         Me.PrintYesButton.UseVisualStyleBackColor = False
         '
         'UploadButton
@@ -93,28 +93,28 @@ Partial Class FormTicket
         Me.UploadButton.BackColor = System.Drawing.Color.Navy
         Me.UploadButton.FlatAppearance.BorderSize = 0
         Me.UploadButton.FlatStyle = System.Windows.Forms.FlatStyle.Flat
-        Me.UploadButton.Font = New System.Drawing.Font(Global.GaldeNo.StringCatalog.ResolveString(18812647), 9.0!)
+        Me.UploadButton.Font = New System.Drawing.Font(Global.GaldeNo.StringTable.ResolveString(18812647), 9.0!)
         Me.UploadButton.ForeColor = System.Drawing.Color.White
         Me.UploadButton.Location = New System.Drawing.Point(212, 17)
-        Me.UploadButton.Name = Global.GaldeNo.StringCatalog.ResolveString(18820918)
+        Me.UploadButton.Name = Global.GaldeNo.StringTable.ResolveString(18820918)
         Me.UploadButton.Size = New System.Drawing.Size(109, 27)
         Me.UploadButton.TabIndex = 21
-        Me.UploadButton.Text = Global.GaldeNo.StringCatalog.ResolveString(18821059)
+        Me.UploadButton.Text = Global.GaldeNo.StringTable.ResolveString(18821059)
         Me.UploadButton.UseVisualStyleBackColor = False
         '
         'FileDialog
         '
-        Me.FileDialog.FileName = Global.GaldeNo.StringCatalog.ResolveString(18821079)
+        Me.FileDialog.FileName = Global.GaldeNo.StringTable.ResolveString(18821079)
         '
         'TypeComboBox
         '
         Me.TypeComboBox.BackColor = System.Drawing.SystemColors.ActiveCaption
         Me.TypeComboBox.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.TypeComboBox.Font = New System.Drawing.Font(Global.GaldeNo.StringCatalog.ResolveString(18812647), 9.0!)
+        Me.TypeComboBox.Font = New System.Drawing.Font(Global.GaldeNo.StringTable.ResolveString(18812647), 9.0!)
         Me.TypeComboBox.FormattingEnabled = True
-        Me.TypeComboBox.Items.AddRange(New Object() {Global.GaldeNo.StringCatalog.ResolveString(18821097), Global.GaldeNo.StringCatalog.ResolveString(18821114), Global.GaldeNo.StringCatalog.ResolveString(18821007)})
+        Me.TypeComboBox.Items.AddRange(New Object() {Global.GaldeNo.StringTable.ResolveString(18821097), Global.GaldeNo.StringTable.ResolveString(18821114), Global.GaldeNo.StringTable.ResolveString(18821007)})
         Me.TypeComboBox.Location = New System.Drawing.Point(13, 21)
-        Me.TypeComboBox.Name = Global.GaldeNo.StringCatalog.ResolveString(18821017)
+        Me.TypeComboBox.Name = Global.GaldeNo.StringTable.ResolveString(18821017)
         Me.TypeComboBox.Size = New System.Drawing.Size(181, 23)
         Me.TypeComboBox.TabIndex = 22
         '
@@ -125,17 +125,17 @@ Partial Class FormTicket
         Me.FileGroup.Controls.Add(Me.ExamineButton)
         Me.FileGroup.Controls.Add(Me.TypeComboBox)
         Me.FileGroup.Location = New System.Drawing.Point(14, 184)
-        Me.FileGroup.Name = Global.GaldeNo.StringCatalog.ResolveString(18822200)
+        Me.FileGroup.Name = Global.GaldeNo.StringTable.ResolveString(18822200)
         Me.FileGroup.Size = New System.Drawing.Size(348, 90)
         Me.FileGroup.TabIndex = 24
         Me.FileGroup.TabStop = False
-        Me.FileGroup.Text = Global.GaldeNo.StringCatalog.ResolveString(18821034)
+        Me.FileGroup.Text = Global.GaldeNo.StringTable.ResolveString(18821034)
         '
         'FileTextBox
         '
         Me.FileTextBox.BackColor = System.Drawing.SystemColors.ControlLight
         Me.FileTextBox.Location = New System.Drawing.Point(13, 57)
-        Me.FileTextBox.Name = Global.GaldeNo.StringCatalog.ResolveString(18820707)
+        Me.FileTextBox.Name = Global.GaldeNo.StringTable.ResolveString(18820707)
         Me.FileTextBox.ReadOnly = True
         Me.FileTextBox.Size = New System.Drawing.Size(181, 20)
         Me.FileTextBox.TabIndex = 25
@@ -145,24 +145,24 @@ Partial Class FormTicket
         Me.ExamineButton.BackColor = System.Drawing.Color.SteelBlue
         Me.ExamineButton.FlatAppearance.BorderSize = 0
         Me.ExamineButton.FlatStyle = System.Windows.Forms.FlatStyle.Flat
-        Me.ExamineButton.Font = New System.Drawing.Font(Global.GaldeNo.StringCatalog.ResolveString(18812647), 9.0!)
+        Me.ExamineButton.Font = New System.Drawing.Font(Global.GaldeNo.StringTable.ResolveString(18812647), 9.0!)
         Me.ExamineButton.ForeColor = System.Drawing.Color.White
         Me.ExamineButton.Location = New System.Drawing.Point(212, 50)
-        Me.ExamineButton.Name = Global.GaldeNo.StringCatalog.ResolveString(18820723)
+        Me.ExamineButton.Name = Global.GaldeNo.StringTable.ResolveString(18820723)
         Me.ExamineButton.Size = New System.Drawing.Size(109, 27)
         Me.ExamineButton.TabIndex = 23
-        Me.ExamineButton.Text = Global.GaldeNo.StringCatalog.ResolveString(18820611)
+        Me.ExamineButton.Text = Global.GaldeNo.StringTable.ResolveString(18820611)
         Me.ExamineButton.UseVisualStyleBackColor = False
         '
         'FolioLabel
         '
         Me.FolioLabel.AutoSize = True
-        Me.FolioLabel.Font = New System.Drawing.Font(Global.GaldeNo.StringCatalog.ResolveString(18822160), 10.0!)
+        Me.FolioLabel.Font = New System.Drawing.Font(Global.GaldeNo.StringTable.ResolveString(18822160), 10.0!)
         Me.FolioLabel.Location = New System.Drawing.Point(122, 57)
-        Me.FolioLabel.Name = Global.GaldeNo.StringCatalog.ResolveString(18820625)
+        Me.FolioLabel.Name = Global.GaldeNo.StringTable.ResolveString(18820625)
         Me.FolioLabel.Size = New System.Drawing.Size(136, 16)
         Me.FolioLabel.TabIndex = 26
-        Me.FolioLabel.Text = Global.GaldeNo.StringCatalog.ResolveString(18820642)
+        Me.FolioLabel.Text = Global.GaldeNo.StringTable.ResolveString(18820642)
         Me.FolioLabel.TextAlign = System.Drawing.ContentAlignment.TopCenter
         '
         'PrintNoButton
@@ -170,13 +170,13 @@ Partial Class FormTicket
         Me.PrintNoButton.BackColor = System.Drawing.Color.SteelBlue
         Me.PrintNoButton.FlatAppearance.BorderSize = 0
         Me.PrintNoButton.FlatStyle = System.Windows.Forms.FlatStyle.Flat
-        Me.PrintNoButton.Font = New System.Drawing.Font(Global.GaldeNo.StringCatalog.ResolveString(18812647), 10.0!)
+        Me.PrintNoButton.Font = New System.Drawing.Font(Global.GaldeNo.StringTable.ResolveString(18812647), 10.0!)
         Me.PrintNoButton.ForeColor = System.Drawing.Color.White
         Me.PrintNoButton.Location = New System.Drawing.Point(196, 83)
-        Me.PrintNoButton.Name = Global.GaldeNo.StringCatalog.ResolveString(18820670)
+        Me.PrintNoButton.Name = Global.GaldeNo.StringTable.ResolveString(18820670)
         Me.PrintNoButton.Size = New System.Drawing.Size(141, 42)
         Me.PrintNoButton.TabIndex = 27
-        Me.PrintNoButton.Text = Global.GaldeNo.StringCatalog.ResolveString(18820818)
+        Me.PrintNoButton.Text = Global.GaldeNo.StringTable.ResolveString(18820818)
         Me.PrintNoButton.UseVisualStyleBackColor = False
         '
         'FormTicket
@@ -193,11 +193,11 @@ Partial Class FormTicket
         Me.Controls.Add(Me.MessageLabel)
         Me.Controls.Add(Me.TitleLabel)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
-        Me.Icon = CType(resources.GetObject(Global.GaldeNo.StringCatalog.ResolveString(18812227)), System.Drawing.Icon)
+        Me.Icon = CType(resources.GetObject(Global.GaldeNo.StringTable.ResolveString(18812227)), System.Drawing.Icon)
         Me.KeyPreview = True
-        Me.Name = Global.GaldeNo.StringCatalog.ResolveString(18820829)
+        Me.Name = Global.GaldeNo.StringTable.ResolveString(18820829)
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
-        Me.Text = Global.GaldeNo.StringCatalog.ResolveString(18820850)
+        Me.Text = Global.GaldeNo.StringTable.ResolveString(18820850)
         Me.FileGroup.ResumeLayout(False)
         Me.FileGroup.PerformLayout()
         Me.ResumeLayout(False)

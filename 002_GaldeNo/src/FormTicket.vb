@@ -27,7 +27,7 @@ Public Class FormTicket
             'Deseleccionar Items
             If Me.TypeComboBox.SelectedIndex > -1 Then Me.TypeComboBox.SelectedIndex = -1
         Catch ex As Exception
-            Delay.mostrar_error(String.Empty, ex.ToString)
+            AppHelpers.ShowError(String.Empty, ex.ToString)
             Exit Sub
         End Try
 
@@ -39,18 +39,18 @@ Public Class FormTicket
         Try
             'Construir cadena para enviar
 
-            Dim xmlSerialized = Delay.serializar(principal.CurrentTransaction)
-            Dim cadenaEncriptada = Delay.cadenaEnBase64ToUrl(xmlSerialized)
+            Dim xmlSerialized = AppHelpers.SerializeObject(principal.CurrentTransaction)
+            Dim cadenaEncriptada = AppHelpers.AsciiToHex(xmlSerialized)
 
-            Dim xmlRecibido = Delay.enviar("edc=" + cadenaEncriptada, 10, "http://Application.CrearOrden.acep")
+            Dim xmlRecibido = AppHelpers.enviar("edc=" + cadenaEncriptada, 10, "http://Application.CrearOrden.acep")
 
-            Dim xmlIso = Delay.xmlADecodificar(xmlRecibido)
+            Dim xmlIso = AppHelpers.HexToAscii(xmlRecibido)
 
-            If xmlIso.StartsWith(StringCatalog.ResolveString(18821766)) Then
-                If xmlIso = StringCatalog.ResolveString(18821772) Then
-                    Delay.mostrar_error(Mid(xmlIso, 4) + StringCatalog.ResolveString(18821791), xmlIso)
+            If xmlIso.StartsWith(StringTable.ResolveString(18821766)) Then
+                If xmlIso = StringTable.ResolveString(18821772) Then
+                    AppHelpers.ShowError(Mid(xmlIso, 4) + StringTable.ResolveString(18821791), xmlIso)
                 Else
-                    Delay.mostrar_error(Mid(xmlIso, 4), xmlIso)
+                    AppHelpers.ShowError(Mid(xmlIso, 4), xmlIso)
                 End If
 
                 variablesGlobales.LastDialogResult = DialogResult.No
@@ -59,12 +59,12 @@ Public Class FormTicket
                 Exit Sub
             End If
 
-            Delay.mostrar_error(Mid(xmlIso, 4), String.Empty)
+            AppHelpers.ShowError(Mid(xmlIso, 4), String.Empty)
             variablesGlobales.LastDialogResult = DialogResult.No
             Me.Close()
 
         Catch ex As Exception
-            Delay.mostrar_error(String.Empty, ex.ToString)
+            AppHelpers.ShowError(String.Empty, ex.ToString)
             Exit Sub
         End Try
     End Sub
@@ -76,9 +76,9 @@ Public Class FormTicket
         Try
 
             'limpiamos variables globales
-            variablesGlobales.LastResponse = String.Empty
-            variablesGlobales.LastRequest = String.Empty
-            variablesGlobales.AuthCode = String.Empty
+            variablesGlobales.VerificationCard = String.Empty
+            variablesGlobales.VerificationAffiliationName = String.Empty
+            variablesGlobales.VerificationAffiliationNumber = String.Empty
 
             'desactivamos los objetos usados en
             'esta pantalla
@@ -87,16 +87,16 @@ Public Class FormTicket
             Dim concepto = principal.CurrentTransaction.concepto
             Dim referencia = "IPHD EMV ORDEN FOLIO " + principal.CurrentTransaction.id_transaccion.ToString() + " MANUAL " + principal.CurrentTransaction.referencia
 
-            variablesGlobales.LastResponse = principal.CurrentTransaction.numTarjeta
+            variablesGlobales.VerificationCard = principal.CurrentTransaction.numTarjeta
             Dim nombre = principal.CurrentTransaction.nombre
             Dim correo = principal.CurrentTransaction.correo
             Dim idTrans = principal.CurrentTransaction.id_transaccion
 
-            variablesGlobales.AuthCode = principal.CurrentTransaction.numAfiliacion
-            variablesGlobales.LastRequest = principal.CurrentTransaction.nombreAfiliacion
+            variablesGlobales.VerificationAffiliationNumber = principal.CurrentTransaction.numAfiliacion
+            variablesGlobales.VerificationAffiliationName = principal.CurrentTransaction.nombreAfiliacion
 
             'actualizamos la transaccion
-            Delay.resetear_transaccion()
+            AppHelpers.resetear_transaccion()
 
             'cargar datos
             'Precio a operar
@@ -114,7 +114,7 @@ Public Class FormTicket
 
             'verificamos los estatus de la trasaccioN
             If (principal.CurrentTransaction.status = 1) Then
-                Delay.mostrar_error(principal.CurrentTransaction.causaDenegada + StringCatalog.ResolveString(18820418), String.Empty)
+                AppHelpers.ShowError(principal.CurrentTransaction.causaDenegada + StringTable.ResolveString(18820418), String.Empty)
                 variablesGlobales.LastDialogResult = DialogResult.No
                 Me.Close()
                 Exit Sub
@@ -125,24 +125,24 @@ Public Class FormTicket
             'AL TERMINAR las operaciones si se proceso 
 
             'actualizamos la transaccion inicial
-            Delay.resetear_transaccion()
+            AppHelpers.resetear_transaccion()
             principal.CurrentTransaction.id_transaccion = idTrans
-            principal.CurrentTransaction.cadenaEncriptada = Delay.calcularMD5(principal.CurrentTransaction.terminal & principal.CurrentTransaction.id_transaccion & variablesGlobales.TerminalId).ToString.ToLower()
+            principal.CurrentTransaction.cadenaEncriptada = AppHelpers.calcularMD5(principal.CurrentTransaction.terminal & principal.CurrentTransaction.id_transaccion & variablesGlobales.TerminalId).ToString.ToLower()
 
             'Construir cadena para enviar
-            Dim xmlSerialized = Delay.serializar(principal.CurrentTransaction)
-            Dim cadenaEncriptada = Delay.cadenaEnBase64ToUrl(xmlSerialized)
+            Dim xmlSerialized = AppHelpers.SerializeObject(principal.CurrentTransaction)
+            Dim cadenaEncriptada = AppHelpers.AsciiToHex(xmlSerialized)
 
-            Dim xmlRecibido = Delay.enviar("edc=" + cadenaEncriptada, 10, "http://Application.CrearOrden.acep")
+            Dim xmlRecibido = AppHelpers.enviar("edc=" + cadenaEncriptada, 10, "http://Application.CrearOrden.acep")
 
             'Procesamos el resultado de la transaccion
-            Dim xmlIso = Delay.xmlADecodificar(xmlRecibido)
+            Dim xmlIso = AppHelpers.HexToAscii(xmlRecibido)
 
-            If xmlIso.StartsWith(StringCatalog.ResolveString(18821766)) Then
-                If xmlIso = StringCatalog.ResolveString(18821772) Then
-                    Delay.mostrar_error(Mid(xmlIso, 4) + StringCatalog.ResolveString(18821791), xmlIso)
+            If xmlIso.StartsWith(StringTable.ResolveString(18821766)) Then
+                If xmlIso = StringTable.ResolveString(18821772) Then
+                    AppHelpers.ShowError(Mid(xmlIso, 4) + StringTable.ResolveString(18821791), xmlIso)
                 Else
-                    Delay.mostrar_error(Mid(xmlIso, 4), xmlIso)
+                    AppHelpers.ShowError(Mid(xmlIso, 4), xmlIso)
                 End If
                 variablesGlobales.LastDialogResult = DialogResult.No
                 Me.Close()
@@ -155,10 +155,10 @@ Public Class FormTicket
             principal.CurrentTransaction = DirectCast(serializador.Deserialize(leer_texto_pantalla), estructuras.TransaccionEstructura)
 
             'calcular md5
-            principal.CurrentTransaction.cadenaEncriptada = Delay.calcularMD5(principal.CurrentTransaction.id_transaccion & variablesGlobales.TerminalId).ToString.ToLower()
+            principal.CurrentTransaction.cadenaEncriptada = AppHelpers.calcularMD5(principal.CurrentTransaction.id_transaccion & variablesGlobales.TerminalId).ToString.ToLower()
 
-            Dim enviarResultado = StringCatalog.ResolveString(18820362) & Delay.cadenaEnBase64ToUrl(CStr(principal.CurrentTransaction.id_transaccion)) & "&idc=" & Delay.cadenaEnBase64ToUrl(CStr(variablesGlobales.CurrentSession.id_terminal)) & "&em=" & principal.CurrentTransaction.cadenaEncriptada
-            Delay.enviar(enviarResultado, 10, "http://Application.EnviarResultado.acep")
+            Dim enviarResultado = StringTable.ResolveString(18820362) & AppHelpers.AsciiToHex(CStr(principal.CurrentTransaction.id_transaccion)) & "&idc=" & AppHelpers.AsciiToHex(CStr(variablesGlobales.CurrentSession.id_terminal)) & "&em=" & principal.CurrentTransaction.cadenaEncriptada
+            AppHelpers.enviar(enviarResultado, 10, "http://Application.EnviarResultado.acep")
 
             'le asignamos el valor OK a la variable de cancelo
 
@@ -166,7 +166,7 @@ Public Class FormTicket
             Me.Close()
 
         Catch ex As Exception
-            Delay.mostrar_error(String.Empty, ex.ToString)
+            AppHelpers.ShowError(String.Empty, ex.ToString)
             variablesGlobales.LastDialogResult = DialogResult.No
             Me.Close()
             Exit Sub
@@ -185,72 +185,72 @@ Public Class FormTicket
             'tipo de documento
             Dim tipo As String = Me.TypeComboBox.Text
             If tipo = String.Empty Or IsNothing(tipo) Then
-                Delay.mostrar_error(StringCatalog.ResolveString(18820586), String.Empty)
+                AppHelpers.ShowError(StringTable.ResolveString(18820586), String.Empty)
                 Exit Sub
             End If
 
             'ruta del archivo
             Dim archivo As String = Me.FileTextBox.Text
             If archivo = String.Empty Or IsNothing(archivo) Then
-                Delay.mostrar_error(StringCatalog.ResolveString(18820495), String.Empty)
+                AppHelpers.ShowError(StringTable.ResolveString(18820495), String.Empty)
                 Exit Sub
             End If
 
             'validamos la extension
-            If Not archivo.EndsWith(StringCatalog.ResolveString(18820520)) And Not archivo.EndsWith(StringCatalog.ResolveString(18820535)) And Not archivo.EndsWith(StringCatalog.ResolveString(18820162)) And Not archivo.EndsWith(StringCatalog.ResolveString(18820174)) Then
+            If Not archivo.EndsWith(StringTable.ResolveString(18820520)) And Not archivo.EndsWith(StringTable.ResolveString(18820535)) And Not archivo.EndsWith(StringTable.ResolveString(18820162)) And Not archivo.EndsWith(StringTable.ResolveString(18820174)) Then
                 Me.FileTextBox.Text = String.Empty
                 Me.UploadButton.Visible = False
-                Delay.mostrar_error(StringCatalog.ResolveString(18820181), String.Empty)
+                AppHelpers.ShowError(StringTable.ResolveString(18820181), String.Empty)
                 Exit Sub
             End If
 
-            If Not Directory.Exists(StringCatalog.ResolveString(18820097)) Then
-                Directory.CreateDirectory(StringCatalog.ResolveString(18820097))
+            If Not Directory.Exists(StringTable.ResolveString(18820097)) Then
+                Directory.CreateDirectory(StringTable.ResolveString(18820097))
             End If
 
             'armamos el nombre del archivo
             Dim extension As String = Path.GetExtension(archivo)
-            Dim nombreBase As String = tipo & StringCatalog.ResolveString(18820794) & principal.CurrentTransaction.id_transaccion & StringCatalog.ResolveString(18820794) & DateTime.Now.ToString(StringCatalog.ResolveString(18820127)) & StringCatalog.ResolveString(18820794) & DateTime.Now.ToString(StringCatalog.ResolveString(18811847))
+            Dim nombreBase As String = tipo & StringTable.ResolveString(18820794) & principal.CurrentTransaction.id_transaccion & StringTable.ResolveString(18820794) & DateTime.Now.ToString(StringTable.ResolveString(18820127)) & StringTable.ResolveString(18820794) & DateTime.Now.ToString(StringTable.ResolveString(18811847))
             Dim nombreArchivo As String = nombreBase & extension
 
             If File.Exists(archivo) Then
-                File.Copy(archivo, StringCatalog.ResolveString(18820136) & nombreArchivo, True)
+                File.Copy(archivo, StringTable.ResolveString(18820136) & nombreArchivo, True)
             Else
-                Delay.mostrar_error(StringCatalog.ResolveString(18820495), String.Empty)
+                AppHelpers.ShowError(StringTable.ResolveString(18820495), String.Empty)
                 Exit Sub
             End If
 
-            Dim contenido As Byte() = File.ReadAllBytes(StringCatalog.ResolveString(18820295) & nombreArchivo)
-            Dim carpeta As String = StringCatalog.ResolveString(18820322) & variablesGlobales.CurrentSession.id_terminal
-            Dim firma As String = Delay.calcularMD5(variablesGlobales.CurrentSession.id_terminal & nombreArchivo & variablesGlobales.CurrentSession.clave).ToString.ToLower()
+            Dim contenido As Byte() = File.ReadAllBytes(StringTable.ResolveString(18820295) & nombreArchivo)
+            Dim carpeta As String = StringTable.ResolveString(18820322) & variablesGlobales.CurrentSession.id_terminal
+            Dim firma As String = AppHelpers.calcularMD5(variablesGlobales.CurrentSession.id_terminal & nombreArchivo & variablesGlobales.CurrentSession.clave).ToString.ToLower()
 
             'enviamos el documento al servicio
             Dim servicio As New mx_velraren.ws_documentos()
-            Dim guardado As Boolean = servicio.guardar(nombreArchivo, contenido.ToArray(), StringCatalog.ResolveString(18812028), tipo, principal.CurrentTransaction.id_transaccion, carpeta, variablesGlobales.CurrentSession.id_terminal, firma)
+            Dim guardado As Boolean = servicio.guardar(nombreArchivo, contenido.ToArray(), StringTable.ResolveString(18812028), tipo, principal.CurrentTransaction.id_transaccion, carpeta, variablesGlobales.CurrentSession.id_terminal, firma)
 
-            If File.Exists(StringCatalog.ResolveString(18820136) & nombreArchivo) Then
-                File.Delete(StringCatalog.ResolveString(18820136) & nombreArchivo)
+            If File.Exists(StringTable.ResolveString(18820136) & nombreArchivo) Then
+                File.Delete(StringTable.ResolveString(18820136) & nombreArchivo)
             End If
 
             If Not guardado Then
-                Delay.mostrar_error(StringCatalog.ResolveString(18820350), String.Empty)
-                variablesGlobales.IsTestMode = False
+                AppHelpers.ShowError(StringTable.ResolveString(18820350), String.Empty)
+                variablesGlobales.IsOperationRunning = False
                 My.Forms.principal.Show()
                 variablesGlobales.LastDialogResult = DialogResult.No
                 Me.Close()
                 Exit Sub
             End If
 
-            Delay.mostrar_error(StringCatalog.ResolveString(18819922) & tipo.ToUpper() & StringCatalog.ResolveString(18819958) & principal.CurrentTransaction.id_transaccion, String.Empty)
+            AppHelpers.ShowError(StringTable.ResolveString(18819922) & tipo.ToUpper() & StringTable.ResolveString(18819958) & principal.CurrentTransaction.id_transaccion, String.Empty)
 
-            Delay.enviar(StringCatalog.ResolveString(18819845) & principal.CurrentTransaction.id_transaccion & StringCatalog.ResolveString(18820381) & principal.CurrentTransaction.terminal & StringCatalog.ResolveString(18819876) & tipo, 20, StringCatalog.ResolveString(18819889))
+            AppHelpers.enviar(StringTable.ResolveString(18819845) & principal.CurrentTransaction.id_transaccion & StringTable.ResolveString(18820381) & principal.CurrentTransaction.terminal & StringTable.ResolveString(18819876) & tipo, 20, StringTable.ResolveString(18819889))
 
             variablesGlobales.LastDialogResult = DialogResult.No
             Me.Close()
 
         Catch ex As Exception
             variablesGlobales.LastDialogResult = DialogResult.No
-            Delay.mostrar_error(String.Empty, ex.ToString)
+            AppHelpers.ShowError(String.Empty, ex.ToString)
             Me.Close()
         End Try
     End Sub
@@ -309,7 +309,7 @@ Public Class FormTicket
             Dim hay_ticket = True
 
             'Si la clave no existe no hay
-            If Delay.es_nulo(variablesGlobales.CurrentSession.clave_ticket_web) Then
+            If AppHelpers.es_nulo(variablesGlobales.CurrentSession.clave_ticket_web) Then
                 hay_ticket = False
             End If
 
@@ -321,16 +321,16 @@ Public Class FormTicket
 
             Me.Visible = True
             'ACTUALIZAR LA ENCRIPTACION DE LA TRANSACCION
-            principal.CurrentTransaction.cadenaEncriptada = Delay.calcularMD5(principal.CurrentTransaction.id_transaccion & variablesGlobales.TerminalId).ToString.ToLower()
+            principal.CurrentTransaction.cadenaEncriptada = AppHelpers.calcularMD5(principal.CurrentTransaction.id_transaccion & variablesGlobales.TerminalId).ToString.ToLower()
 
-            Dim enviarResultado = StringCatalog.ResolveString(18820362) & Delay.cadenaEnBase64ToUrl(CStr(principal.CurrentTransaction.id_transaccion)) & "&idc=" & Delay.cadenaEnBase64ToUrl(CStr(variablesGlobales.CurrentSession.id_terminal)) & "&em=" & principal.CurrentTransaction.cadenaEncriptada
-            Delay.enviar(enviarResultado, 10, "http://Application.EnviarResultado.acep")
+            Dim enviarResultado = StringTable.ResolveString(18820362) & AppHelpers.AsciiToHex(CStr(principal.CurrentTransaction.id_transaccion)) & "&idc=" & AppHelpers.AsciiToHex(CStr(variablesGlobales.CurrentSession.id_terminal)) & "&em=" & principal.CurrentTransaction.cadenaEncriptada
+            AppHelpers.enviar(enviarResultado, 10, "http://Application.EnviarResultado.acep")
 
             variablesGlobales.LastDialogResult = DialogResult.Yes
             Me.Close()
 
         Catch ex As Exception
-            Delay.mostrar_error(String.Empty, ex.ToString)
+            AppHelpers.ShowError(String.Empty, ex.ToString)
             variablesGlobales.LastDialogResult = DialogResult.No
             Me.Close()
             Exit Sub

@@ -35,7 +35,7 @@ Public NotInheritable Class PinpadSerialLink
 
             Return True
         Catch ex As Exception
-            AppHelpers.ErrorHandler(String.Empty, ex.ToString)
+            AppHelpers.ShowError(String.Empty, ex.ToString)
             Return False
         End Try
     End Function
@@ -58,7 +58,7 @@ Public NotInheritable Class PinpadSerialLink
             variablesGlobales.PinPadPort.Write(AppHelpers.HexToAscii(accion))
             Return True
         Catch ex As Exception
-            AppHelpers.ErrorHandler(String.Empty, ex.ToString)
+            AppHelpers.ShowError(String.Empty, ex.ToString)
             Return False
         End Try
     End Function
@@ -80,7 +80,7 @@ Public NotInheritable Class PinpadSerialLink
 
             Return True
         Catch ex As Exception
-            AppHelpers.ErrorHandler(String.Empty, ex.ToString)
+            AppHelpers.ShowError(String.Empty, ex.ToString)
             Return False
         End Try
     End Function
@@ -96,7 +96,7 @@ Public NotInheritable Class PinpadSerialLink
         ' The loop watches only the newest folio entry. ReadIncomingBytes adds a new entry for
         ' each non-empty read, so any later write or read replaces what is compared here.
         While LatestFolioDescription() <> StringTable.ResolveString(18839742) And (DateTime.Now < respuesta)
-            AppHelpers.Espera(0.02)
+            AppHelpers.Wait(0.02)
         End While
 
         ' Without the expected reply, the port is closed and reopened. The result is then whatever
@@ -130,11 +130,11 @@ Public NotInheritable Class PinpadSerialLink
         ' This waits with no deadline until the buffer holds something other than empty or the
         ' acknowledgement string sent at the end.
         While BufferedResponse() = String.Empty Or BufferedResponse() = StringTable.ResolveString(18830114)
-            AppHelpers.Espera(0.05)
+            AppHelpers.Wait(0.05)
         End While
 
         ' The extra 0.1 s lets the rest of a frame arrive after its first bytes.
-        AppHelpers.Espera(0.1)
+        AppHelpers.Wait(0.1)
         cad = BufferedResponse()
         ' One byte is two characters, so only replies longer than one byte get the
         ' acknowledgement.
@@ -158,7 +158,7 @@ Public NotInheritable Class PinpadSerialLink
         ' 3 s, as EnsurePortReady does, for a reply entry to follow the request.
         Dim respuesta As DateTime = DateTime.Now.AddSeconds(3)
         While LatestFolioDescription().StartsWith(StringTable.ResolveString(18839729)) And (DateTime.Now < respuesta)
-            AppHelpers.Espera(0.05)
+            AppHelpers.Wait(0.05)
         End While
 
         If LatestFolioDescription() <> StringTable.ResolveString(18839742) Then
@@ -175,7 +175,7 @@ Public NotInheritable Class PinpadSerialLink
 
         respuesta = DateTime.Now.AddSeconds(3)
         While LatestFolioDescription().StartsWith(StringTable.ResolveString(18839729)) And (DateTime.Now < respuesta)
-            AppHelpers.Espera(0.05)
+            AppHelpers.Wait(0.05)
         End While
 
         If LatestFolioDescription() <> StringTable.ResolveString(18839742) Then
@@ -189,7 +189,7 @@ Public NotInheritable Class PinpadSerialLink
 
         respuesta = DateTime.Now.AddSeconds(3)
         While LatestFolioDescription().StartsWith(StringTable.ResolveString(18839729)) And (DateTime.Now < respuesta)
-            AppHelpers.Espera(0.05)
+            AppHelpers.Wait(0.05)
         End While
 
         If LatestFolioDescription() <> StringTable.ResolveString(18839742) Then
@@ -265,7 +265,7 @@ Public NotInheritable Class PinpadSerialLink
 
 
         Catch ex As Exception
-            AppHelpers.ErrorHandler(StringTable.ResolveString(18835209), (StringTable.ResolveString(18835252) & ex.ToString))
+            AppHelpers.ShowError(StringTable.ResolveString(18835209), (StringTable.ResolveString(18835252) & ex.ToString))
         End Try
     End Sub
 
@@ -279,7 +279,7 @@ Public NotInheritable Class PinpadSerialLink
         ' This has no retry limit. Each failed scan is logged and counted, and the loop does not
         ' return until a port answers.
         While FindPinpadPort() = False
-            AppHelpers.ErrorHandler(StringTable.ResolveString(18825253), String.Empty)
+            AppHelpers.ShowError(StringTable.ResolveString(18825253), String.Empty)
             PortScanAttempts = PortScanAttempts + 1
         End While
         Return True
@@ -300,7 +300,7 @@ Public NotInheritable Class PinpadSerialLink
             Dim datos As String = String.Empty
             If cad.StartsWith(StringTable.ResolveString(18835444)) = True Then
                 If cad.StartsWith(StringTable.ResolveString(18835351)) = True Then
-                    AppHelpers.Espera(1)
+                    AppHelpers.Wait(1)
                 End If
 
                 datos = AppHelpers.HexToAscii(cad)
@@ -316,33 +316,33 @@ Public NotInheritable Class PinpadSerialLink
 
                             ' Mid(datos, 43, 11) and Mid(datos, 44, 10) both end at position 53.
                             ' They differ only in where the shown serial starts.
-                            AppHelpers.Espera(StringTable.ResolveString(18835017) & Mid(datos, 43, 11) & StringTable.ResolveString(18835061) & variablesGlobales.CurrentSession.serie_pinpad, StringTable.ResolveString(18822864), StringTable.ResolveString(18822884), StringTable.ResolveString(18818222), StringTable.ResolveString(18811711))
+                            AppHelpers.SendAlert(StringTable.ResolveString(18835017) & Mid(datos, 43, 11) & StringTable.ResolveString(18835061) & variablesGlobales.CurrentSession.serie_pinpad, StringTable.ResolveString(18822864), StringTable.ResolveString(18822884), StringTable.ResolveString(18818222), StringTable.ResolveString(18811711))
                         ElseIf datos.Contains(StringTable.ResolveString(18835200)) = True Then
 
-                            AppHelpers.Espera(StringTable.ResolveString(18835017) & Mid(datos, 44, 10) & StringTable.ResolveString(18835061) & variablesGlobales.CurrentSession.serie_pinpad, StringTable.ResolveString(18822864), StringTable.ResolveString(18822884), StringTable.ResolveString(18818222), StringTable.ResolveString(18811711))
+                            AppHelpers.SendAlert(StringTable.ResolveString(18835017) & Mid(datos, 44, 10) & StringTable.ResolveString(18835061) & variablesGlobales.CurrentSession.serie_pinpad, StringTable.ResolveString(18822864), StringTable.ResolveString(18822884), StringTable.ResolveString(18818222), StringTable.ResolveString(18811711))
 
                         Else
-                            AppHelpers.Espera(StringTable.ResolveString(18835017) & datos & StringTable.ResolveString(18835061) & variablesGlobales.CurrentSession.serie_pinpad, StringTable.ResolveString(18822864), StringTable.ResolveString(18822884), StringTable.ResolveString(18818222), StringTable.ResolveString(18811711))
+                            AppHelpers.SendAlert(StringTable.ResolveString(18835017) & datos & StringTable.ResolveString(18835061) & variablesGlobales.CurrentSession.serie_pinpad, StringTable.ResolveString(18822864), StringTable.ResolveString(18822884), StringTable.ResolveString(18818222), StringTable.ResolveString(18811711))
 
 
                         End If
-                        AppHelpers.ErrorHandler(StringTable.ResolveString(18834960), String.Empty)
+                        AppHelpers.ShowError(StringTable.ResolveString(18834960), String.Empty)
 
                         Application.Exit()
                     Else
                         If datos.Contains(StringTable.ResolveString(18835008)) = True Then
 
-                            AppHelpers.Espera(StringTable.ResolveString(18834761) & Mid(datos, 43, 11) & StringTable.ResolveString(18835061) & variablesGlobales.CurrentSession.serie_pinpad, StringTable.ResolveString(18822864), StringTable.ResolveString(18818204), StringTable.ResolveString(18818222), StringTable.ResolveString(18811711))
+                            AppHelpers.SendAlert(StringTable.ResolveString(18834761) & Mid(datos, 43, 11) & StringTable.ResolveString(18835061) & variablesGlobales.CurrentSession.serie_pinpad, StringTable.ResolveString(18822864), StringTable.ResolveString(18818204), StringTable.ResolveString(18818222), StringTable.ResolveString(18811711))
                         ElseIf datos.Contains(StringTable.ResolveString(18835200)) = True Then
 
-                            AppHelpers.Espera(StringTable.ResolveString(18834761) & Mid(datos, 44, 10) & StringTable.ResolveString(18835061) & variablesGlobales.CurrentSession.serie_pinpad, StringTable.ResolveString(18822864), StringTable.ResolveString(18818204), StringTable.ResolveString(18818222), StringTable.ResolveString(18811711))
+                            AppHelpers.SendAlert(StringTable.ResolveString(18834761) & Mid(datos, 44, 10) & StringTable.ResolveString(18835061) & variablesGlobales.CurrentSession.serie_pinpad, StringTable.ResolveString(18822864), StringTable.ResolveString(18818204), StringTable.ResolveString(18818222), StringTable.ResolveString(18811711))
 
                         Else
-                            AppHelpers.Espera(StringTable.ResolveString(18834761) & datos & StringTable.ResolveString(18835061) & variablesGlobales.CurrentSession.serie_pinpad, StringTable.ResolveString(18822864), StringTable.ResolveString(18818204), StringTable.ResolveString(18818222), StringTable.ResolveString(18811711))
+                            AppHelpers.SendAlert(StringTable.ResolveString(18834761) & datos & StringTable.ResolveString(18835061) & variablesGlobales.CurrentSession.serie_pinpad, StringTable.ResolveString(18822864), StringTable.ResolveString(18818204), StringTable.ResolveString(18818222), StringTable.ResolveString(18811711))
 
 
                         End If
-                        AppHelpers.ErrorHandler(StringTable.ResolveString(18834703), String.Empty)
+                        AppHelpers.ShowError(StringTable.ResolveString(18834703), String.Empty)
 
                     End If
                 End If
@@ -390,7 +390,7 @@ Public NotInheritable Class PinpadSerialLink
             ' Polling every 0.2 s for up to 3 s gives about 15 checks. Either of two reply starts
             ' ends the wait.
             While Not BufferedResponse().StartsWith(StringTable.ResolveString(18834850)) And Not BufferedResponse().StartsWith(StringTable.ResolveString(18834861)) And DateTime.Now < outTime
-                AppHelpers.Espera(0.2)
+                AppHelpers.Wait(0.2)
             End While
             ' Determine whether the condv event was received
             If BufferedResponse().StartsWith(StringTable.ResolveString(18834850)) = True Or BufferedResponse().StartsWith(StringTable.ResolveString(18834861)) Then
@@ -413,7 +413,7 @@ Public NotInheritable Class PinpadSerialLink
             Return BufferedResponse()
 
         Catch ex As Exception
-            AppHelpers.ErrorHandler(String.Empty, ex.ToString)
+            AppHelpers.ShowError(String.Empty, ex.ToString)
             Return String.Empty
         End Try
 
@@ -447,7 +447,7 @@ Public NotInheritable Class PinpadSerialLink
         Catch ex As Exception
             ' Any failure here, such as a missing or busy port, is logged and returns False instead
             ' of throwing.
-            AppHelpers.ErrorHandler(String.Empty, ex.ToString)
+            AppHelpers.ShowError(String.Empty, ex.ToString)
             ConfigurePort = False
         End Try
     End Function
@@ -510,7 +510,7 @@ Public NotInheritable Class PinpadSerialLink
             My.Forms.DraroDex.TerminalPicture.Visible = True
         End If
 
-        AppHelpers.Espera(0.02)
+        AppHelpers.Wait(0.02)
 
         Dim espares As String = StringTable.ResolveString(18834539)
         Dim dia As String = StringTable.ResolveString(18810974) & principal.CurrentTransaction.fecha.ToString(StringTable.ResolveString(18810981))
@@ -532,7 +532,7 @@ Public NotInheritable Class PinpadSerialLink
             Case StringTable.ResolveString(18811871)
                 tipo_pago &= StringTable.ResolveString(18814052)
             Case Else
-                AppHelpers.ErrorHandler(StringTable.ResolveString(18834446), String.Empty)
+                AppHelpers.ShowError(StringTable.ResolveString(18834446), String.Empty)
 
         End Select
 
@@ -650,7 +650,7 @@ Public NotInheritable Class PinpadSerialLink
                 Case StringTable.ResolveString(18813970)
                     principal.CurrentTransaction.causaDenegada = StringTable.ResolveString(18834103)
                     My.Forms.DraroDex.InstructionLabel.Text = StringTable.ResolveString(18833736)
-                    AppHelpers.ErrorHandler(StringTable.ResolveString(18833736), String.Empty)
+                    AppHelpers.ShowError(StringTable.ResolveString(18833736), String.Empty)
 
                 Case StringTable.ResolveString(18813731)
                     principal.CurrentTransaction.causaDenegada = StringTable.ResolveString(18833768)
@@ -686,7 +686,7 @@ Public NotInheritable Class PinpadSerialLink
 
                 Case StringTable.ResolveString(18813487)
                     principal.CurrentTransaction.causaDenegada = StringTable.ResolveString(18833533)
-                    AppHelpers.ErrorHandler(StringTable.ResolveString(18833459), String.Empty)
+                    AppHelpers.ShowError(StringTable.ResolveString(18833459), String.Empty)
                     Return False
 
                 Case StringTable.ResolveString(18833630)

@@ -35,8 +35,8 @@ Public NotInheritable Class ReceiptGenerator
     Public Sub LoadTextParts()
 
         ' Settings are read by name through the string table, so a missing key surfaces inside
-        ' ReadSetting rather than here.
-        Dim caracteres As Array = Split(AppSettings.ReadSetting(StringTable.ResolveString(18824135)), StringTable.ResolveString(18847422))
+        ' IniValue rather than here.
+        Dim caracteres As Array = Split(AppSettings.IniValue(StringTable.ResolveString(18824135)), StringTable.ResolveString(18847422))
         Spacer = String.Empty
         For i As Integer = 0 To caracteres.Length - 1
             If caracteres(i) <> String.Empty Then
@@ -44,7 +44,7 @@ Public NotInheritable Class ReceiptGenerator
             End If
         Next
 
-        caracteres = Split(AppSettings.ReadSetting(StringTable.ResolveString(18824153)), StringTable.ResolveString(18847422))
+        caracteres = Split(AppSettings.IniValue(StringTable.ResolveString(18824153)), StringTable.ResolveString(18847422))
         CurrencySuffix = String.Empty
         For i As Integer = 0 To caracteres.Length - 1
             If caracteres(i) <> String.Empty Then
@@ -52,7 +52,7 @@ Public NotInheritable Class ReceiptGenerator
             End If
         Next
 
-        caracteres = Split(AppSettings.ReadSetting(StringTable.ResolveString(18824179)), StringTable.ResolveString(18847422))
+        caracteres = Split(AppSettings.IniValue(StringTable.ResolveString(18824179)), StringTable.ResolveString(18847422))
         LineEnd = String.Empty
         For i As Integer = 0 To caracteres.Length - 1
             If caracteres(i) <> String.Empty Then
@@ -60,7 +60,7 @@ Public NotInheritable Class ReceiptGenerator
             End If
         Next
 
-        caracteres = Split(AppSettings.ReadSetting(StringTable.ResolveString(18824074)), StringTable.ResolveString(18847422))
+        caracteres = Split(AppSettings.IniValue(StringTable.ResolveString(18824074)), StringTable.ResolveString(18847422))
         Footer = String.Empty
         For i As Integer = 0 To caracteres.Length - 1
             If caracteres(i) <> String.Empty Then
@@ -68,7 +68,7 @@ Public NotInheritable Class ReceiptGenerator
             End If
         Next
 
-        caracteres = Split(AppSettings.ReadSetting(StringTable.ResolveString(18824095)), StringTable.ResolveString(18847422))
+        caracteres = Split(AppSettings.IniValue(StringTable.ResolveString(18824095)), StringTable.ResolveString(18847422))
         Trailer = String.Empty
         For i As Integer = 0 To caracteres.Length - 1
             If caracteres(i) <> String.Empty Then
@@ -104,7 +104,7 @@ Public NotInheritable Class ReceiptGenerator
                         ' message so the first copy can be taken before the second starts. With 1,
                         ' the Footer goes between and after the copies. Any other number prints
                         ' neither the pause nor the footers.
-                        If AppSettings.ReadSetting(StringTable.ResolveString(18823957)) = 0 Then
+                        If AppSettings.IniValue(StringTable.ResolveString(18823957)) = 0 Then
                             PrintLine(StringTable.ResolveString(18847046))
                             Printer.Close()
                             AppHelpers.ShowMessage(StringTable.ResolveString(18836564), String.Empty)
@@ -114,12 +114,12 @@ Public NotInheritable Class ReceiptGenerator
                             PrintLine(Footer)
                         End If
                         PrintByOperation(StringTable.ResolveString(18836606))
-                        If AppSettings.ReadSetting(StringTable.ResolveString(18823957)) = 1 Then
+                        If AppSettings.IniValue(StringTable.ResolveString(18823957)) = 1 Then
                             PrintLine(Footer)
                         End If
                     Else
                         PrintByOperation(StringTable.ResolveString(18836606))
-                        If AppSettings.ReadSetting(StringTable.ResolveString(18823957)) = 1 Then
+                        If AppSettings.IniValue(StringTable.ResolveString(18823957)) = 1 Then
                             PrintLine(Footer)
                         End If
                     End If
@@ -209,10 +209,10 @@ Public NotInheritable Class ReceiptGenerator
         PrintLine(StringTable.ResolveString(18847100) & Spacer)
         PrintLine(StringTable.ResolveString(18847734) & variablesGlobales.CurrentSession.nombreComercial_sesion & LineEnd)
         PrintLine(StringTable.ResolveString(18847623) & variablesGlobales.CurrentSession.id_terminal & LineEnd)
-        PrintLine(StringTable.ResolveString(18847647) & AppSettings.ReadSetting(StringTable.ResolveString(18835430)) & LineEnd)
+        PrintLine(StringTable.ResolveString(18847647) & AppSettings.IniValue(StringTable.ResolveString(18835430)) & LineEnd)
         PrintLine(StringTable.ResolveString(18847662))
-        PrintLine(StringTable.ResolveString(18847002) & variablesGlobales.CommissionRate & LineEnd)
-        PrintLine(StringTable.ResolveString(18847307) & variablesGlobales.OperatorName)
+        PrintLine(StringTable.ResolveString(18847002) & variablesGlobales.ProgramVersion & LineEnd)
+        PrintLine(StringTable.ResolveString(18847307) & variablesGlobales.PrinterName)
         PrintLine(StringTable.ResolveString(18823757))
         PrintLine(StringTable.ResolveString(18847018) & Spacer)
         PrintLine(StringTable.ResolveString(18847168))
@@ -501,7 +501,7 @@ Public NotInheritable Class ReceiptGenerator
 
         Const timeOut As Int32 = 30
         Dim IDTerminal As String = AppHelpers.SerializeObject(principal.CurrentTransaction)
-        Dim parametros As String = AppHelpers.EncodeParameter(IDTerminal)
+        Dim parametros As String = AppHelpers.AsciiToHex(IDTerminal)
         Dim nombreProveedor As String
         Dim nombreServicio As String
         Dim msgFecha As String
@@ -509,8 +509,8 @@ Public NotInheritable Class ReceiptGenerator
 
         ' The transaction is serialized, encoded and sent to the 18836638 operation with a
         ' 30-second timeout. The decoded reply is either an error text or XML.
-        result = AppHelpers.CallService(StringTable.ResolveString(18823110) & parametros, timeOut, StringTable.ResolveString(18836638))
-        IDTerminal = AppHelpers.DecodeResponse(result)
+        result = AppHelpers.SendRequest(StringTable.ResolveString(18823110) & parametros, timeOut, StringTable.ResolveString(18836638))
+        IDTerminal = AppHelpers.HexToAscii(result)
         If IDTerminal.StartsWith(StringTable.ResolveString(18821766)) Then
             AppHelpers.conexion.Close()
             AppHelpers.lector.Close()
@@ -536,7 +536,7 @@ Public NotInheritable Class ReceiptGenerator
         For i As Integer = 0 To dtTrans.Rows.Count - 1
             ' CInt on the provider column throws when the value is not numeric. Rows from other
             ' providers are skipped and count in neither the totals nor the subtotals.
-            nombreProveedor = AppHelpers.GetProviderName(CInt(dtTrans.Rows.Item(i)(StringTable.ResolveString(18821489)).ToString))
+            nombreProveedor = AppHelpers.GetCodeName(CInt(dtTrans.Rows.Item(i)(StringTable.ResolveString(18821489)).ToString))
 
             If nombreProveedor = StringTable.ResolveString(18830435) Or nombreProveedor = StringTable.ResolveString(18830448) Or nombreProveedor = StringTable.ResolveString(18830336) Or nombreProveedor = StringTable.ResolveString(18836237) _
                 Or nombreProveedor = StringTable.ResolveString(18830487) Or nombreProveedor = StringTable.ResolveString(18836257) Then
@@ -623,13 +623,13 @@ Public NotInheritable Class ReceiptGenerator
 
         Const timeOut As Int32 = 30
         Dim IDTerminal As String = AppHelpers.SerializeObject(principal.CurrentTransaction)
-        Dim parametros As String = AppHelpers.EncodeParameter(IDTerminal)
+        Dim parametros As String = AppHelpers.AsciiToHex(IDTerminal)
         Dim nombreProveedor As String
         Dim nombreServicio As String
         Dim formatoFecha As DateTime
 
-        result = AppHelpers.CallService(StringTable.ResolveString(18823110) & parametros & StringTable.ResolveString(18836396) & strDesc, timeOut, StringTable.ResolveString(18846466))
-        IDTerminal = AppHelpers.DecodeResponse(result)
+        result = AppHelpers.SendRequest(StringTable.ResolveString(18823110) & parametros & StringTable.ResolveString(18836396) & strDesc, timeOut, StringTable.ResolveString(18846466))
+        IDTerminal = AppHelpers.HexToAscii(result)
         ' A response that starts with the 18821766 prefix is an error. The shared connection and
         ' reader are closed first. For the one specific error text a message is shown with its
         ' suffix, for any other error the message alone, as in the other two statements.
@@ -660,7 +660,7 @@ Public NotInheritable Class ReceiptGenerator
         End If
 
         For i As Integer = 0 To dtTrans.Rows.Count - 1
-            nombreProveedor = AppHelpers.GetProviderName(CInt(dtTrans.Rows.Item(i)(StringTable.ResolveString(18821489)).ToString))
+            nombreProveedor = AppHelpers.GetCodeName(CInt(dtTrans.Rows.Item(i)(StringTable.ResolveString(18821489)).ToString))
 
             ' Only these three providers are counted. The totals below cover matching rows only,
             ' and they are 0 when none match.
@@ -703,14 +703,14 @@ Public NotInheritable Class ReceiptGenerator
 
         Const timeOut As Int32 = 30
         Dim IDTerminal As String = AppHelpers.SerializeObject(principal.CurrentTransaction)
-        Dim parametros As String = AppHelpers.EncodeParameter(IDTerminal)
+        Dim parametros As String = AppHelpers.AsciiToHex(IDTerminal)
         Dim nombreProveedor As String
         Dim nombreServicio As String
         Dim formatoFecha As DateTime
 
         ' This statement calls the 18836761 operation and sends no extra query value.
-        result = AppHelpers.CallService(StringTable.ResolveString(18823110) & parametros, timeOut, StringTable.ResolveString(18836761))
-        IDTerminal = AppHelpers.DecodeResponse(result)
+        result = AppHelpers.SendRequest(StringTable.ResolveString(18823110) & parametros, timeOut, StringTable.ResolveString(18836761))
+        IDTerminal = AppHelpers.HexToAscii(result)
         If IDTerminal.StartsWith(StringTable.ResolveString(18821766)) Then
             AppHelpers.conexion.Close()
             AppHelpers.lector.Close()
@@ -739,7 +739,7 @@ Public NotInheritable Class ReceiptGenerator
         End If
 
         For i As Integer = 0 To dtTrans.Rows.Count - 1
-            nombreProveedor = AppHelpers.GetProviderName(CInt(dtTrans.Rows.Item(i)(StringTable.ResolveString(18821489)).ToString))
+            nombreProveedor = AppHelpers.GetCodeName(CInt(dtTrans.Rows.Item(i)(StringTable.ResolveString(18821489)).ToString))
 
             ' The third accepted provider differs from the one PrintCutStatement accepts.
             If nombreProveedor = StringTable.ResolveString(18830435) Or nombreProveedor = StringTable.ResolveString(18830448) Or nombreProveedor = StringTable.ResolveString(18836052) Then
@@ -773,7 +773,7 @@ Public NotInheritable Class ReceiptGenerator
 
         ' Every line gets the 18846501 terminator, so callers pass text without one. The operator
         ' name goes with each line to the printer.
-        Printer.PrintText(variablesGlobales.OperatorName, linea & StringTable.ResolveString(18846501))
+        Printer.PrintText(variablesGlobales.PrinterName, linea & StringTable.ResolveString(18846501))
 
     End Sub
 

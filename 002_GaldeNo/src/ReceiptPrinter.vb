@@ -3,7 +3,7 @@ Imports System.IO
 
 ''' <summary>
 ''' Draws receipts into the Graphics of a PrintPage event through shared fields. Sizes are scaled by
-''' variablesGlobales.RetryCount as a percentage (100 = unscaled), and every line moves YOffset
+''' variablesGlobales.FontPercent as a percentage (100 = unscaled), and every line moves YOffset
 ''' down, so helpers must be called in print order within one page.
 ''' </summary>
 Public NotInheritable Class ReceiptPrinter
@@ -13,7 +13,7 @@ Public NotInheritable Class ReceiptPrinter
     ''' <summary>
     ''' Loaded when the class is first used; redimensionaLogo replaces it with a scaled copy.
     ''' </summary>
-    Public Shared Logo As Image = ImageResources.ia()
+    Public Shared Logo As Image = ImageResources.ReceiptLogo()
     Public Shared HeaderHeight As Integer = 0
     Public Shared LeftX As Single = 0
     Public Shared TopY As Single = 1
@@ -31,22 +31,22 @@ Public NotInheritable Class ReceiptPrinter
 
         Try
 
-            ' Blocks until the printer named in OperatorName is installed. Each pass shows a
+            ' Blocks until the printer named in PrinterName is installed. Each pass shows a
             ' message and, when the installer-key check passes, the setup dialog.
             While Not esImpresoraValida()
 
-                AppHelpers.aot(StringTable.ResolveString(18837131), String.Empty)
+                AppHelpers.ShowMessage(StringTable.ResolveString(18837131), String.Empty)
 
-                If AppHelpers.aou(variablesGlobales.CurrentSession.claveInstalador) Then
+                If AppHelpers.AskPassword(variablesGlobales.CurrentSession.claveInstalador) Then
                     configImpresora.ShowDialog()
                 Else
-                    AppHelpers.aot(StringTable.ResolveString(18830286), String.Empty)
+                    AppHelpers.ShowMessage(StringTable.ResolveString(18830286), String.Empty)
                 End If
             End While
 
             ' When this setting matches, ReceiptGenerator prints instead and none of the paths
             ' below run.
-            If AppSettings.iw(StringTable.ResolveString(18823983)) = StringTable.ResolveString(18811711) Then
+            If AppSettings.IniValue(StringTable.ResolveString(18823983)) = StringTable.ResolveString(18811711) Then
                 Dim generador As ReceiptGenerator = New ReceiptGenerator()
                 generador.PrintReceipt()
                 Exit Sub
@@ -55,17 +55,17 @@ Public NotInheritable Class ReceiptPrinter
             If (principal.CurrentTransaction.tipoPlan = StringTable.ResolveString(18823207)) Then
                 ' The helper's reply goes through CLng, so a non-numeric reply throws. The Catch
                 ' below then ends the routine without printing.
-                variablesGlobales.OrderNumber = CLng(AppHelpers.dm(StringTable.ResolveString(18820381) & CStr(principal.CurrentTransaction.terminal) & StringTable.ResolveString(18836852) & CStr(principal.CurrentTransaction.id_corte), 10, StringTable.ResolveString(18836761)))
+                variablesGlobales.OrderNumber = CLng(AppHelpers.SendRequest(StringTable.ResolveString(18820381) & CStr(principal.CurrentTransaction.terminal) & StringTable.ResolveString(18836852) & CStr(principal.CurrentTransaction.id_corte), 10, StringTable.ResolveString(18836761)))
             End If
 
             If (principal.CurrentTransaction.tipoPlan = StringTable.ResolveString(18838869) And variablesGlobales.IsOnline) Then
 
-                variablesGlobales.OrderNumber = CLng(AppHelpers.dm(StringTable.ResolveString(18820381) & CStr(principal.CurrentTransaction.terminal) & StringTable.ResolveString(18836789) & principal.CurrentTransaction.fecha.ToString(StringTable.ResolveString(18836951)), 10, StringTable.ResolveString(18836964)))
+                variablesGlobales.OrderNumber = CLng(AppHelpers.SendRequest(StringTable.ResolveString(18820381) & CStr(principal.CurrentTransaction.terminal) & StringTable.ResolveString(18836789) & principal.CurrentTransaction.fecha.ToString(StringTable.ResolveString(18836951)), 10, StringTable.ResolveString(18836964)))
 
                 ' A zero order number shows a message with LastTicket and prints nothing.
                 If variablesGlobales.OrderNumber = 0 Then
 
-                    AppHelpers.aos(StringTable.ResolveString(18823152), StringTable.ResolveString(18836874) & variablesGlobales.LastTicket & StringTable.ResolveString(18836919))
+                    AppHelpers.AskQuestion(StringTable.ResolveString(18823152), StringTable.ResolveString(18836874) & variablesGlobales.LastTicket & StringTable.ResolveString(18836919))
 
                     Exit Sub
 
@@ -91,9 +91,9 @@ Public NotInheritable Class ReceiptPrinter
 
                     imprimeCierre(String.Empty)
 
-                    If AppSettings.iw(StringTable.ResolveString(18823957)) = 0 Then
+                    If AppSettings.IniValue(StringTable.ResolveString(18823957)) = 0 Then
 
-                        AppHelpers.aot(StringTable.ResolveString(18836564), String.Empty)
+                        AppHelpers.ShowMessage(StringTable.ResolveString(18836564), String.Empty)
 
                     End If
                     imprimeCierre(StringTable.ResolveString(18836606))
@@ -114,7 +114,7 @@ Public NotInheritable Class ReceiptPrinter
 
                     Case 3
 
-                        AppHelpers.aos(StringTable.ResolveString(18819453), StringTable.ResolveString(18836498))
+                        AppHelpers.AskQuestion(StringTable.ResolveString(18819453), StringTable.ResolveString(18836498))
                         If variablesGlobales.LastDialogResult = DialogResult.Yes Then
 
                             imprimeCierre(StringTable.ResolveString(18836606))
@@ -125,7 +125,7 @@ Public NotInheritable Class ReceiptPrinter
             End If
 
         Catch ex As Exception
-            AppHelpers.aot(StringTable.ResolveString(18836540), ex.ToString)
+            AppHelpers.ShowMessage(StringTable.ResolveString(18836540), ex.ToString)
         End Try
     End Sub
 
@@ -139,10 +139,10 @@ Public NotInheritable Class ReceiptPrinter
         Dim espacio As String = String.Empty
 
         ' The left padding count is the paper width in characters
-        ' (anchoPapelMimimetros×100/RetryCount) minus the text length. Width 30 at RetryCount 100
+        ' (anchoPapelMimimetros×100/FontPercent) minus the text length. Width 30 at FontPercent 100
         ' with a 10-character line gives 20 copies of the padding string. A negative count means
         ' no padding.
-        Dim espacioBlanco As Integer = CInt(((anchoPapelMimimetros * 100) / variablesGlobales.RetryCount) - Line.Length)
+        Dim espacioBlanco As Integer = CInt(((anchoPapelMimimetros * 100) / variablesGlobales.FontPercent) - Line.Length)
 
         For j As Integer = 0 To espacioBlanco - 1
 
@@ -154,18 +154,18 @@ Public NotInheritable Class ReceiptPrinter
     Public Shared Function ponUnSaltoDeLinea(ByVal Linea As Integer) As Boolean
         ' Moves the pen down by the current font's height plus the scaled LineSpacing.
         ' GetHeight(Canvas) is in the page unit (millimetres): a 3.5 mm font with LineSpacing 1 at
-        ' RetryCount 100 moves YOffset by 4.5 mm.
-        YOffset = YOffset + (CurrentFont.GetHeight(Canvas) + ((LineSpacing * variablesGlobales.RetryCount) / 100))
+        ' FontPercent 100 moves YOffset by 4.5 mm.
+        YOffset = YOffset + (CurrentFont.GetHeight(Canvas) + ((LineSpacing * variablesGlobales.FontPercent) / 100))
 
         Return True
     End Function
     Public Shared Function centrarTextoPorCompleto(ByVal Line As String, ByVal anchoPapelMimimetros As Integer) As String
         Dim espacio As String = String.Empty
 
-        ' Half of the spare count goes on each side. Width 30 at RetryCount 100 with a
+        ' Half of the spare count goes on each side. Width 30 at FontPercent 100 with a
         ' 10-character line gives 10 copies before and 10 after. The half is a floating-point
         ' value, so an odd count is rounded to Integer as the For bound.
-        Dim espacioBlanco As Integer = CInt(((anchoPapelMimimetros * 100) / variablesGlobales.RetryCount) - Line.Length)
+        Dim espacioBlanco As Integer = CInt(((anchoPapelMimimetros * 100) / variablesGlobales.FontPercent) - Line.Length)
 
         For j As Integer = 0 To espacioBlanco / 2 - 1
 
@@ -198,11 +198,11 @@ Public NotInheritable Class ReceiptPrinter
                 Dim imagen As Image = Logo
                 Dim punto As Point = New Point(CInt(LeftX), CInt(TopY + HeaderHeight))
                 grafico.DrawImage(imagen, punto)
-                ' Header height below the logo in millimetres is RetryCount/14 rounded, plus 3:
-                ' RetryCount 100 gives 7.14, so 7 + 3 = 10. YOffset is reset so text starts under
+                ' Header height below the logo in millimetres is FontPercent/14 rounded, plus 3:
+                ' FontPercent 100 gives 7.14, so 7 + 3 = 10. YOffset is reset so text starts under
                 ' the logo. If drawing throws, HeaderHeight stays 0 and YOffset keeps its old
                 ' value.
-                escala = 0.07142857142857142 * variablesGlobales.RetryCount
+                escala = 0.07142857142857142 * variablesGlobales.FontPercent
                 HeaderHeight = CInt(Math.Round(escala)) + 3
                 YOffset = 0
             Catch ex As Exception
@@ -213,13 +213,13 @@ Public NotInheritable Class ReceiptPrinter
 
     Public Shared Function redimensionaLogo(ByVal calidad As Integer) As Object
         ' Reloaded from resources on each call so repeated scaling does not compound. Sizes are
-        ' the resource size times RetryCount/100, truncated: 400×200 at RetryCount 75 gives
+        ' the resource size times FontPercent/100, truncated: 400×200 at FontPercent 75 gives
         ' 300×150. Both must come out at least 1, since Bitmap rejects a zero width or height with
         ' ArgumentException.
         If Logo IsNot Nothing Then Logo.Dispose()
-        Logo = ImageResources.ia()
-        Dim nuevoWidht As Integer = CInt(Int(Logo.Width / 100 * variablesGlobales.RetryCount))
-        Dim nuevoHeight As Integer = CInt(Int(Logo.Height / 100 * variablesGlobales.RetryCount))
+        Logo = ImageResources.ReceiptLogo()
+        Dim nuevoWidht As Integer = CInt(Int(Logo.Width / 100 * variablesGlobales.FontPercent))
+        Dim nuevoHeight As Integer = CInt(Int(Logo.Height / 100 * variablesGlobales.FontPercent))
         Dim bmp As Bitmap = New Bitmap(nuevoWidht, nuevoHeight)
         Dim imgfinal As Graphics = Graphics.FromImage(bmp)
 
@@ -247,7 +247,7 @@ Public NotInheritable Class ReceiptPrinter
         For Each Impresora In Printing.PrinterSettings.InstalledPrinters
             ' Matches the configured name against installed printer names. Returns False when none
             ' matches or no printer is installed.
-            If (variablesGlobales.OperatorName = Impresora) Then
+            If (variablesGlobales.PrinterName = Impresora) Then
                 esImpresoraValida = True
                 Exit Function
             End If
@@ -263,9 +263,7 @@ Public NotInheritable Class ReceiptPrinter
             If CurrentFont IsNot Nothing Then CurrentFont.Dispose()
             CurrentFont = New Font(FontName, FontSize, FontStyle.Regular)
             Dim ImprimeDoc As New System.Drawing.Printing.PrintDocument
-            ' OperatorName holds the printer name in this class, the same value esImpresoraValida
-            ' checks.
-            ImprimeDoc.PrinterSettings.PrinterName = variablesGlobales.OperatorName
+            ImprimeDoc.PrinterSettings.PrinterName = variablesGlobales.PrinterName
             AddHandler ImprimeDoc.PrintPage, AddressOf PrintPageHandler
             ' Print raises PrintPage on this thread before it returns, so the shared state set
             ' above is still in place when the handler runs.
@@ -273,7 +271,7 @@ Public NotInheritable Class ReceiptPrinter
         Catch ex As Exception
             ' Shows the exception text; errors while drawing a page are reported by the handler
             ' with MsgBox instead.
-            AppHelpers.aot(StringTable.ResolveString(18836540), ex.ToString)
+            AppHelpers.ShowMessage(StringTable.ResolveString(18836540), ex.ToString)
         End Try
 
     End Sub
@@ -329,7 +327,7 @@ Public NotInheritable Class ReceiptPrinter
         End Try
     End Sub
     Public Shared Sub imprimeCobroDeServicio()
-        Dim ds As DataSet
+        Dim PrepareReceiptData As DataSet
         Dim dt As DataTable
         Dim operaciones As Long
         Dim strToken As String
@@ -343,12 +341,12 @@ Public NotInheritable Class ReceiptPrinter
         imprimeLineaCentrada(StringTable.ResolveString(18836735), 4, 12, FontStyle.Bold, 24)
         ponEspacio(11)
 
-        Dim datoToken As String = AppHelpers.dm(principal.CurrentTransaction)
-        Dim token As String = AppHelpers.dp(datoToken)
+        Dim datoToken As String = AppHelpers.SerializeObject(principal.CurrentTransaction)
+        Dim token As String = AppHelpers.AsciiToHex(datoToken)
 
-        strToken = AppHelpers.dm(StringTable.ResolveString(18823110) & token, 30, StringTable.ResolveString(18836638))
+        strToken = AppHelpers.SendRequest(StringTable.ResolveString(18823110) & token, 30, StringTable.ResolveString(18836638))
 
-        datoToken = AppHelpers.dn(strToken)
+        datoToken = AppHelpers.HexToAscii(strToken)
 
         ' A reply starting with 18821766 is an error and the two forms are closed. Reply 18821772
         ' shows a message and stops; any other prints the footer with zero count and amount.
@@ -358,7 +356,7 @@ Public NotInheritable Class ReceiptPrinter
             AppHelpers.lector.Close()
 
             If datoToken = StringTable.ResolveString(18821772) Then
-                AppHelpers.aot(Mid(datoToken, 4) & StringTable.ResolveString(18821791), datoToken)
+                AppHelpers.ShowMessage(Mid(datoToken, 4) & StringTable.ResolveString(18821791), datoToken)
                 Exit Sub
             End If
 
@@ -371,19 +369,19 @@ Public NotInheritable Class ReceiptPrinter
             Exit Sub
         End If
 
-        ds = New DataSet
+        PrepareReceiptData = New DataSet
         Dim reader As New StringReader(datoToken)
         ' The reply is read as XML into a DataSet and only its first table is used. A reply with
         ' no table throws, and PrintPageHandler shows the exception.
-        ds.ReadXml(reader)
+        PrepareReceiptData.ReadXml(reader)
 
-        dt = ds.Tables(0)
+        dt = PrepareReceiptData.Tables(0)
 
         grupoActual = String.Empty
 
         For i As Integer = 0 To dt.Rows.Count() - 1
 
-            Dim id_servicio As String = AppHelpers.dm(CInt(dt.Rows(i)(StringTable.ResolveString(18821489)).ToString()))
+            Dim id_servicio As String = AppHelpers.GetCodeName(CInt(dt.Rows(i)(StringTable.ResolveString(18821489)).ToString()))
 
             If id_servicio = StringTable.ResolveString(18830435) Or
                 id_servicio = StringTable.ResolveString(18830448) Or
@@ -440,7 +438,7 @@ Public NotInheritable Class ReceiptPrinter
 
     End Sub
     Public Shared Sub imprimeBilletera()
-        Dim ds As DataSet
+        Dim PrepareReceiptData As DataSet
         Dim dt As DataTable
         Dim operaciones As Long
         Dim tipoConsulta As String
@@ -460,12 +458,12 @@ Public NotInheritable Class ReceiptPrinter
             tipoConsulta = StringTable.ResolveString(18836373)
         End If
 
-        Dim datoToken As String = AppHelpers.dm(principal.CurrentTransaction)
-        Dim token As String = AppHelpers.dp(datoToken)
+        Dim datoToken As String = AppHelpers.SerializeObject(principal.CurrentTransaction)
+        Dim token As String = AppHelpers.AsciiToHex(datoToken)
 
-        strToken = AppHelpers.dm(StringTable.ResolveString(18823110) & token & StringTable.ResolveString(18836396) & tipoConsulta, 30, StringTable.ResolveString(18821857))
+        strToken = AppHelpers.SendRequest(StringTable.ResolveString(18823110) & token & StringTable.ResolveString(18836396) & tipoConsulta, 30, StringTable.ResolveString(18821857))
 
-        datoToken = AppHelpers.dn(strToken)
+        datoToken = AppHelpers.HexToAscii(strToken)
 
         ' Same error handling as imprimeCobroDeServicio: 18821772 stops, any other error reply
         ' prints a zero-total footer.
@@ -475,7 +473,7 @@ Public NotInheritable Class ReceiptPrinter
             AppHelpers.lector.Close()
 
             If datoToken = StringTable.ResolveString(18821772) Then
-                AppHelpers.aot(Mid(datoToken, 4) & StringTable.ResolveString(18821791), datoToken)
+                AppHelpers.ShowMessage(Mid(datoToken, 4) & StringTable.ResolveString(18821791), datoToken)
                 Exit Sub
             End If
 
@@ -488,11 +486,11 @@ Public NotInheritable Class ReceiptPrinter
             Exit Sub
         End If
 
-        ds = New DataSet
+        PrepareReceiptData = New DataSet
         Dim reader As New StringReader(datoToken)
-        ds.ReadXml(reader)
+        PrepareReceiptData.ReadXml(reader)
 
-        dt = ds.Tables(0)
+        dt = PrepareReceiptData.Tables(0)
 
         ' id_corte is overwritten from the last row, even when that row is filtered out below. It
         ' is read again by impruebaImpresora when building the order-number request. An empty
@@ -505,7 +503,7 @@ Public NotInheritable Class ReceiptPrinter
 
         For i As Integer = 0 To dt.Rows.Count() - 1
 
-            Dim id_servicio As String = AppHelpers.dm(CInt(dt.Rows(i)(StringTable.ResolveString(18821489)).ToString()))
+            Dim id_servicio As String = AppHelpers.GetCodeName(CInt(dt.Rows(i)(StringTable.ResolveString(18821489)).ToString()))
 
             ' Rows whose mapped service id is not in this list are neither printed nor counted.
             If id_servicio = StringTable.ResolveString(18830435) Or
@@ -538,7 +536,7 @@ Public NotInheritable Class ReceiptPrinter
 
     End Sub
     Public Shared Sub imprimeServicio()
-        Dim ds As DataSet
+        Dim PrepareReceiptData As DataSet
         Dim dt As DataTable
         Dim operaciones As Long
         Dim strToken As String
@@ -551,12 +549,12 @@ Public NotInheritable Class ReceiptPrinter
         imprimeLineaCentrada(StringTable.ResolveString(18836735), 4, 12, FontStyle.Bold, 24)
         ponEspacio(11)
 
-        Dim datoToken As String = AppHelpers.dm(principal.CurrentTransaction)
-        Dim token As String = AppHelpers.dp(datoToken)
+        Dim datoToken As String = AppHelpers.SerializeObject(principal.CurrentTransaction)
+        Dim token As String = AppHelpers.AsciiToHex(datoToken)
 
-        strToken = AppHelpers.dm(StringTable.ResolveString(18823110) & token, 10, StringTable.ResolveString(18836761))
+        strToken = AppHelpers.SendRequest(StringTable.ResolveString(18823110) & token, 10, StringTable.ResolveString(18836761))
 
-        datoToken = AppHelpers.dn(strToken)
+        datoToken = AppHelpers.HexToAscii(strToken)
 
         ' Same error handling as imprimeCobroDeServicio.
         If datoToken.StartsWith(StringTable.ResolveString(18821766)) Then
@@ -565,7 +563,7 @@ Public NotInheritable Class ReceiptPrinter
             AppHelpers.lector.Close()
 
             If datoToken = StringTable.ResolveString(18821772) Then
-                AppHelpers.aot(Mid(datoToken, 4) & StringTable.ResolveString(18821791), datoToken)
+                AppHelpers.ShowMessage(Mid(datoToken, 4) & StringTable.ResolveString(18821791), datoToken)
                 Exit Sub
             End If
 
@@ -578,11 +576,11 @@ Public NotInheritable Class ReceiptPrinter
             Exit Sub
         End If
 
-        ds = New DataSet
+        PrepareReceiptData = New DataSet
         Dim reader As New StringReader(datoToken)
-        ds.ReadXml(reader)
+        PrepareReceiptData.ReadXml(reader)
 
-        dt = ds.Tables(0)
+        dt = PrepareReceiptData.Tables(0)
 
         ' As in imprimeBilletera, id_corte comes from the last row; here the cut number prints
         ' whenever it is nonzero, for any plan.
@@ -594,7 +592,7 @@ Public NotInheritable Class ReceiptPrinter
 
         For i As Integer = 0 To dt.Rows.Count() - 1
 
-            Dim id_servicio As String = AppHelpers.dm(CInt(dt.Rows(i)(StringTable.ResolveString(18821489)).ToString()))
+            Dim id_servicio As String = AppHelpers.GetCodeName(CInt(dt.Rows(i)(StringTable.ResolveString(18821489)).ToString()))
 
             If id_servicio = StringTable.ResolveString(18830435) Or
                 id_servicio = StringTable.ResolveString(18830448) Or
@@ -627,10 +625,10 @@ Public NotInheritable Class ReceiptPrinter
         ' ponEspacio replaces CurrentFont with its own spacer font, so the line font must be
         ' created after this call; swapping the two lines would draw the text in the spacer font.
         ' The gap is scaled twice, here and again inside ponEspacio: espacioArriba 12 at
-        ' RetryCount 80 gives 9.6, then a 7.68-point spacer font.
-        ponEspacio(espacioArriba * variablesGlobales.RetryCount / 100)
+        ' FontPercent 80 gives 9.6, then a 7.68-point spacer font.
+        ponEspacio(espacioArriba * variablesGlobales.FontPercent / 100)
         If CurrentFont IsNot Nothing Then CurrentFont.Dispose()
-        CurrentFont = New Font(FontName, tamanoFuente * Convert.ToInt64(variablesGlobales.RetryCount) / 100, estilo)
+        CurrentFont = New Font(FontName, tamanoFuente * Convert.ToInt64(variablesGlobales.FontPercent) / 100, estilo)
 
         If Linea.Length > maxCaracteres Then
             Dim conEspacio As Boolean
@@ -694,7 +692,7 @@ Public NotInheritable Class ReceiptPrinter
                 End If
 
                 Canvas.DrawString(CurrentLine, CurrentFont, TextBrush, LeftX, RevisaAvanceLinea(), New StringFormat())
-                ponUnSaltoDeLinea(CInt(CurrentFont.GetHeight(Canvas) * variablesGlobales.RetryCount / 100))
+                ponUnSaltoDeLinea(CInt(CurrentFont.GetHeight(Canvas) * variablesGlobales.FontPercent / 100))
 
                 acumulado = String.Empty
                 conEspacio = False
@@ -703,11 +701,11 @@ Public NotInheritable Class ReceiptPrinter
 
             CurrentLine = Linea
             Canvas.DrawString(CurrentLine.Substring(inicio, CurrentLine.Length - inicio), CurrentFont, TextBrush, LeftX, RevisaAvanceLinea(), New StringFormat())
-            ponUnSaltoDeLinea(CInt(CurrentFont.GetHeight(Canvas) * variablesGlobales.RetryCount / 100))
+            ponUnSaltoDeLinea(CInt(CurrentFont.GetHeight(Canvas) * variablesGlobales.FontPercent / 100))
         Else
             CurrentLine = Linea
             Canvas.DrawString(CurrentLine, CurrentFont, TextBrush, LeftX, RevisaAvanceLinea(), New StringFormat())
-            ponUnSaltoDeLinea(CInt(CurrentFont.GetHeight(Canvas) * variablesGlobales.RetryCount / 100))
+            ponUnSaltoDeLinea(CInt(CurrentFont.GetHeight(Canvas) * variablesGlobales.FontPercent / 100))
         End If
 
         Return True
@@ -717,9 +715,9 @@ Public NotInheritable Class ReceiptPrinter
 
         ' Same order rule as in imprimeLinea: the spacer call overwrites CurrentFont, so the text
         ' font is set afterwards.
-        ponEspacio(espacioArriba * variablesGlobales.RetryCount / 100)
+        ponEspacio(espacioArriba * variablesGlobales.FontPercent / 100)
         If CurrentFont IsNot Nothing Then CurrentFont.Dispose()
-        CurrentFont = New Font(FontName, tamanoFuente * Convert.ToInt64(variablesGlobales.RetryCount) / 100, estilo)
+        CurrentFont = New Font(FontName, tamanoFuente * Convert.ToInt64(variablesGlobales.FontPercent) / 100, estilo)
 
         If Linea.Length > maxCaracteres Then
             Dim conEspacio As Boolean
@@ -772,12 +770,12 @@ Public NotInheritable Class ReceiptPrinter
                     inicio = inicio + CurrentLine.Length
                 End If
 
-                ' The width passed in is maxCaracteres scaled by RetryCount/100, and
+                ' The width passed in is maxCaracteres scaled by FontPercent/100, and
                 ' centrarTextoPorCompleto divides it back. Pieces are therefore centred within
-                ' about maxCaracteres characters at any scale: max 30 at RetryCount 80 gives
+                ' about maxCaracteres characters at any scale: max 30 at FontPercent 80 gives
                 ' CInt(24), then 24*100/80 = 30.
-                Canvas.DrawString(centrarTextoPorCompleto(CurrentLine, CInt(maxCaracteres * variablesGlobales.RetryCount / 100)), CurrentFont, TextBrush, LeftX, RevisaAvanceLinea(), New StringFormat())
-                ponUnSaltoDeLinea(CInt(CurrentFont.GetHeight(Canvas) * variablesGlobales.RetryCount / 100))
+                Canvas.DrawString(centrarTextoPorCompleto(CurrentLine, CInt(maxCaracteres * variablesGlobales.FontPercent / 100)), CurrentFont, TextBrush, LeftX, RevisaAvanceLinea(), New StringFormat())
+                ponUnSaltoDeLinea(CInt(CurrentFont.GetHeight(Canvas) * variablesGlobales.FontPercent / 100))
 
                 acumulado = String.Empty
                 conEspacio = False
@@ -785,18 +783,18 @@ Public NotInheritable Class ReceiptPrinter
             End While
 
             CurrentLine = Linea
-            Canvas.DrawString(centrarTextoPorCompleto(CurrentLine.Substring(inicio, CurrentLine.Length - inicio), CInt(maxCaracteres * variablesGlobales.RetryCount / 100)), CurrentFont, TextBrush, LeftX, RevisaAvanceLinea(), New StringFormat())
-            ponUnSaltoDeLinea(CInt(CurrentFont.GetHeight(Canvas) * variablesGlobales.RetryCount / 100))
+            Canvas.DrawString(centrarTextoPorCompleto(CurrentLine.Substring(inicio, CurrentLine.Length - inicio), CInt(maxCaracteres * variablesGlobales.FontPercent / 100)), CurrentFont, TextBrush, LeftX, RevisaAvanceLinea(), New StringFormat())
+            ponUnSaltoDeLinea(CInt(CurrentFont.GetHeight(Canvas) * variablesGlobales.FontPercent / 100))
         Else
-            CurrentLine = centrarTextoPorCompleto(Linea, CInt(maxCaracteres * variablesGlobales.RetryCount / 100))
+            CurrentLine = centrarTextoPorCompleto(Linea, CInt(maxCaracteres * variablesGlobales.FontPercent / 100))
             Canvas.DrawString(CurrentLine, CurrentFont, TextBrush, LeftX, RevisaAvanceLinea(), New StringFormat())
-            ponUnSaltoDeLinea(CInt(CurrentFont.GetHeight(Canvas) * variablesGlobales.RetryCount / 100))
+            ponUnSaltoDeLinea(CInt(CurrentFont.GetHeight(Canvas) * variablesGlobales.FontPercent / 100))
         End If
 
         Return True
     End Function
     ''' <summary>
-    ''' The gap is the height of an empty string drawn in a bold font of espacio×RetryCount/100
+    ''' The gap is the height of an empty string drawn in a bold font of espacio×FontPercent/100
     ''' points, plus LineSpacing. It is not a distance in millimetres. Zero or negative draws
     ''' nothing and leaves CurrentFont unchanged.
     ''' </summary>
@@ -804,13 +802,13 @@ Public NotInheritable Class ReceiptPrinter
         If espacio > 0 Then
             CurrentLine = String.Empty
             If CurrentFont IsNot Nothing Then CurrentFont.Dispose()
-            CurrentFont = New Font(FontName, CSng(espacio * variablesGlobales.RetryCount / 100), FontStyle.Bold)
+            CurrentFont = New Font(FontName, CSng(espacio * variablesGlobales.FontPercent / 100), FontStyle.Bold)
             Canvas.DrawString(CurrentLine, CurrentFont, TextBrush, LeftX, RevisaAvanceLinea(), New StringFormat())
-            ponUnSaltoDeLinea(CInt(CurrentFont.GetHeight(Canvas) * variablesGlobales.RetryCount / 100))
+            ponUnSaltoDeLinea(CInt(CurrentFont.GetHeight(Canvas) * variablesGlobales.FontPercent / 100))
         End If
     End Sub
     Public Shared Sub imprimeVentas()
-        AppHelpers.ds()
+        AppHelpers.PrepareReceiptData()
         imprimeEncabezado()
         imprimeLineaCentrada(ReceiptType, 12, 12, FontStyle.Bold, 25)
 
@@ -1123,13 +1121,13 @@ Public NotInheritable Class ReceiptPrinter
         ponEspacio(5)
         imprimeLinea(StringTable.ResolveString(18847623) & CStr(variablesGlobales.CurrentSession.id_terminal), 0, 10, FontStyle.Bold, 28)
         ponEspacio(5)
-        imprimeLinea(StringTable.ResolveString(18847647) & AppSettings.iw(StringTable.ResolveString(18835430)), 0, 10, FontStyle.Bold, 28)
+        imprimeLinea(StringTable.ResolveString(18847647) & AppSettings.IniValue(StringTable.ResolveString(18835430)), 0, 10, FontStyle.Bold, 28)
         ponEspacio(5)
         imprimeLinea(StringTable.ResolveString(18847662), 0, 10, FontStyle.Bold, 28)
         ponEspacio(5)
-        imprimeLinea(StringTable.ResolveString(18814628) & CStr(variablesGlobales.CommissionRate), 0, 10, FontStyle.Bold, 28)
+        imprimeLinea(StringTable.ResolveString(18814628) & CStr(variablesGlobales.ProgramVersion), 0, 10, FontStyle.Bold, 28)
         ponEspacio(5)
-        imprimeLinea(StringTable.ResolveString(18847307) & variablesGlobales.OperatorName, 0, 10, FontStyle.Bold, 28)
+        imprimeLinea(StringTable.ResolveString(18847307) & variablesGlobales.PrinterName, 0, 10, FontStyle.Bold, 28)
         ponEspacio(15)
         imprimeLineaCentrada(StringTable.ResolveString(18847335), 0, 10, FontStyle.Bold, 28)
         imprimeLinea(StringTable.ResolveString(18847357), 7, 10, FontStyle.Bold, 28)

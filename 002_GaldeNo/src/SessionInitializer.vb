@@ -11,21 +11,21 @@ Public NotInheritable Class SessionInitializer
         Try
             Dim respuesta As String, Archivo As String, flexigrid As String, ClaveMD5 As String
             My.Forms.principal.StatusLabel.Text = StringTable.ResolveString(18832119)
-            variablesGlobales.CurrentSession.usuario = AppSettings.ReadSetting(StringTable.ResolveString(18833389))
+            variablesGlobales.CurrentSession.usuario = AppSettings.IniValue(StringTable.ResolveString(18833389))
             ' These fields are serialized into the request, so they must be set before
             ' SerializeObject.
-            variablesGlobales.CurrentSession.version = variablesGlobales.CommissionRate
+            variablesGlobales.CurrentSession.version = variablesGlobales.ProgramVersion
             variablesGlobales.CurrentSession.timeoutMensajes = 10
-            variablesGlobales.CurrentSession.cadenaEncriptada = AppHelpers.ComputeHash(variablesGlobales.CurrentSession.usuario & AppSettings.ReadSetting(StringTable.ResolveString(18818093))).ToString.ToLower
+            variablesGlobales.CurrentSession.cadenaEncriptada = AppHelpers.calcularMD5(variablesGlobales.CurrentSession.usuario & AppSettings.IniValue(StringTable.ResolveString(18818093))).ToString.ToLower
 
             Archivo = AppHelpers.SerializeObject(variablesGlobales.CurrentSession)
-            flexigrid = AppHelpers.EncodeText(Archivo)
+            flexigrid = AppHelpers.AsciiToHex(Archivo)
             ClaveMD5 = GetMachineId()
-            respuesta = AppHelpers.SendRequest(StringTable.ResolveString(18818105) & flexigrid & StringTable.ResolveString(18832029) & AppHelpers.EncodeText(ClaveMD5), 60, StringTable.ResolveString(18832059))
+            respuesta = AppHelpers.SendRequest(StringTable.ResolveString(18818105) & flexigrid & StringTable.ResolveString(18832029) & AppHelpers.AsciiToHex(ClaveMD5), 60, StringTable.ResolveString(18832059))
             'se obtine el archivo de sesion en 
             'flexigrid
             'Archivo de logeo
-            Archivo = AppHelpers.DecodeText(respuesta)
+            Archivo = AppHelpers.HexToAscii(respuesta)
 
             If Archivo.StartsWith(StringTable.ResolveString(18821766)) Then
                 ' Only a rejection carrying this second marker deletes both stored credentials, so
@@ -44,7 +44,7 @@ Public NotInheritable Class SessionInitializer
             ' CLng throws on a non-numeric user, which the outer Catch shows before returning
             ' False. The key check keeps repeated calls from throwing on a duplicate key.
             If variablesGlobales.ErrorMessages.ContainsKey(CLng(variablesGlobales.CurrentSession.usuario)) = False Then
-                variablesGlobales.ErrorMessages.Add(CLng(variablesGlobales.CurrentSession.usuario), AppSettings.ReadSetting(StringTable.ResolveString(18818093)))
+                variablesGlobales.ErrorMessages.Add(CLng(variablesGlobales.CurrentSession.usuario), AppSettings.IniValue(StringTable.ResolveString(18818093)))
             End If
             Dim objStreamReader As System.IO.StringReader
             ' Carga el objeto sesión  desde el documento xml 
@@ -54,7 +54,7 @@ Public NotInheritable Class SessionInitializer
             objStreamReader.Close()
             ' Deserializing replaces CurrentSession as a whole, so clave is restored from settings
             ' afterwards.
-            variablesGlobales.CurrentSession.clave = AppSettings.ReadSetting(StringTable.ResolveString(18818093))
+            variablesGlobales.CurrentSession.clave = AppSettings.IniValue(StringTable.ResolveString(18818093))
             Return True
         Catch ex As Exception
             MsgBox(ex.ToString)

@@ -7,7 +7,7 @@ Public Class TicketPrinter
     Private impresora As String
 
     Public Sub Open()
-        impresora = variablesGlobales.OperatorName
+        impresora = variablesGlobales.PrinterName
         trabajo = If(String.IsNullOrEmpty(impresora), Nothing, New Text.StringBuilder())
     End Sub
 

@@ -6,41 +6,41 @@ Public Class configImpresora
         For Each strPrinter As String In PrinterSettings.InstalledPrinters
             PrinterComboBox.Items.Add(strPrinter)
         Next
-        If AppSettings.iw("Impresora") <> String.Empty Then
+        If AppSettings.IniValue("Impresora") <> String.Empty Then
             ' The saved name becomes the global name even when the printer is not installed.
-            variablesGlobales.OperatorName = AppSettings.iw("Impresora")
+            variablesGlobales.PrinterName = AppSettings.IniValue("Impresora")
             If ReceiptPrinter.esImpresoraValida() Then
-                PrinterComboBox.SelectedItem = variablesGlobales.OperatorName
+                PrinterComboBox.SelectedItem = variablesGlobales.PrinterName
             Else
                 ' The suffix keeps a saved but uninstalled printer visible; the save handler
                 ' refuses any text containing this exact suffix, so both strings must stay
                 ' identical.
-                PrinterComboBox.Items.Add(variablesGlobales.OperatorName & "  (No usare esta por que no aparece en la lista)")
-                PrinterComboBox.SelectedItem = variablesGlobales.OperatorName & "  (No usare esta por que no aparece en la lista)"
+                PrinterComboBox.Items.Add(variablesGlobales.PrinterName & "  (No usare esta por que no aparece en la lista)")
+                PrinterComboBox.SelectedItem = variablesGlobales.PrinterName & "  (No usare esta por que no aparece en la lista)"
             End If
         End If
-        PercentageBox.Text = AppSettings.iw("PorFte")
+        PercentageBox.Text = AppSettings.IniValue("PorFte")
 
-        If AppSettings.iw("AutoCorte") = 1 Then
+        If AppSettings.IniValue("AutoCorte") = 1 Then
             AutoCutCheckBox.Checked = True
         Else
             AutoCutCheckBox.Checked = False
         End If
 
 
-        If AppSettings.iw("generica") = "SI" Or AppSettings.iw("generica") = "1" Then
+        If AppSettings.IniValue("generica") = "SI" Or AppSettings.IniValue("generica") = "1" Then
             GenericCheckBox.Checked = True
         Else
             GenericCheckBox.Checked = False
         End If
 
-        CenterTextBox.Text = AppSettings.iw("centrar_letra")
-        RightTextBox.Text = AppSettings.iw("der_letra")
+        CenterTextBox.Text = AppSettings.IniValue("centrar_letra")
+        RightTextBox.Text = AppSettings.IniValue("der_letra")
         ' Each box reads the same key it writes in the save handler; keep both lists paired.
-        LeftTextBox.Text = AppSettings.iw("iniliza_prn")
-        CutTextBox.Text = AppSettings.iw("cortar_txt")
-        StartTextBox.Text = AppSettings.iw("inic_txt")
-        EndTextBox.Text = AppSettings.iw("cierra_prn")
+        LeftTextBox.Text = AppSettings.IniValue("iniliza_prn")
+        CutTextBox.Text = AppSettings.IniValue("cortar_txt")
+        StartTextBox.Text = AppSettings.IniValue("inic_txt")
+        EndTextBox.Text = AppSettings.IniValue("cierra_prn")
     End Sub
 
     Private Sub CloseButton_Click(sender As System.Object, e As System.EventArgs) Handles CloseButton.Click
@@ -59,51 +59,51 @@ Public Class configImpresora
         ' Empty text, names starting with "Archivo" and the uninstalled-printer entry are refused
         ' before anything is written.
         If PrinterComboBox.Text.Length = 0 Or PrinterComboBox.Text.StartsWith("Archivo") Or PrinterComboBox.Text.Contains("  (No usare esta por que no aparece en la lista)") Then
-            AppHelpers.dm("Debes de seleccionar una impresora para configurar lo demas", "Debes elegir una impresora", 3, 1)
+            AppHelpers.ShowNotification("Debes de seleccionar una impresora para configurar lo demas", "Debes elegir una impresora", ToolTipIcon.Info, 3)
             Exit Sub
         End If
 
         If PercentageBox.Text = String.Empty Then
-            AppHelpers.dm("Debes de seleccionar una impresora para configurar lo demas", "Debes elegir un porcentaje a la fuente", 3, 1)
+            AppHelpers.ShowNotification("Debes de seleccionar una impresora para configurar lo demas", "Debes elegir un porcentaje a la fuente", ToolTipIcon.Info, 3)
             Exit Sub
         End If
         Dim Number As Integer
         If Not Integer.TryParse(PercentageBox.Text, Number) Then
-            AppHelpers.dm("Debes de seleccionar una impresora para configurar lo demas", "Debes elegir un porcentaje a la fuente", 3, 1)
+            AppHelpers.ShowNotification("Debes de seleccionar una impresora para configurar lo demas", "Debes elegir un porcentaje a la fuente", ToolTipIcon.Info, 3)
             Exit Sub
         End If
         ' TryParse has already succeeded here, so this catches zero values such as "0" or "000".
         If Convert.ToInt64(PercentageBox.Text) = 0 Then
-            AppHelpers.dm("Debes de seleccionar una impresora para configurar lo demas", "Debes elegir un porcentaje a la fuente", 3, 1)
+            AppHelpers.ShowNotification("Debes de seleccionar una impresora para configurar lo demas", "Debes elegir un porcentaje a la fuente", ToolTipIcon.Info, 3)
             Exit Sub
         End If
 
-        variablesGlobales.OperatorName = PrinterComboBox.Text.Trim
-        AppSettings.iw("Impresora", variablesGlobales.OperatorName)
-        variablesGlobales.RetryCount = CInt(PercentageBox.Text)
-        AppSettings.iw("PorFte", CStr(variablesGlobales.RetryCount))
+        variablesGlobales.PrinterName = PrinterComboBox.Text.Trim
+        AppSettings.IniValue("Impresora", variablesGlobales.PrinterName)
+        variablesGlobales.FontPercent = CInt(PercentageBox.Text)
+        AppSettings.IniValue("PorFte", CStr(variablesGlobales.FontPercent))
 
         If AutoCutCheckBox.Checked Then
-            AppSettings.iw("AutoCorte", 1)
+            AppSettings.IniValue("AutoCorte", 1)
         Else
-            AppSettings.iw("AutoCorte", 0)
+            AppSettings.IniValue("AutoCorte", 0)
         End If
 
         If GenericCheckBox.Checked Then
             ' Always written as 1 or 0, though loading also accepts "SI".
-            AppSettings.iw("generica", 1)
+            AppSettings.IniValue("generica", 1)
         Else
-            AppSettings.iw("generica", 0)
+            AppSettings.IniValue("generica", 0)
         End If
 
-        AppSettings.iw("centrar_letra", CenterTextBox.Text)
-        AppSettings.iw("iniliza_prn", LeftTextBox.Text)
-        AppSettings.iw("der_letra", RightTextBox.Text)
-        AppSettings.iw("cortar_txt", CutTextBox.Text)
-        AppSettings.iw("inic_txt", StartTextBox.Text)
-        AppSettings.iw("cierra_prn", EndTextBox.Text)
+        AppSettings.IniValue("centrar_letra", CenterTextBox.Text)
+        AppSettings.IniValue("iniliza_prn", LeftTextBox.Text)
+        AppSettings.IniValue("der_letra", RightTextBox.Text)
+        AppSettings.IniValue("cortar_txt", CutTextBox.Text)
+        AppSettings.IniValue("inic_txt", StartTextBox.Text)
+        AppSettings.IniValue("cierra_prn", EndTextBox.Text)
 
-        AppHelpers.dm("Debes de seleccionar una impresora para configurar lo demas", "Configuraciones aplicadas", 5, 1)
+        AppHelpers.ShowNotification("Debes de seleccionar una impresora para configurar lo demas", "Configuraciones aplicadas", ToolTipIcon.Info, 5)
         Me.Close()
 
     End Sub

@@ -47,40 +47,40 @@ Public Class creditodebito
 
 #Region "Event Click Aceptar"
     ''' <summary>
-    ''' IsTestMode works as a guard against a second charge while one is running, since Enter also
+    ''' IsOperationRunning works as a guard against a second charge while one is running, since Enter also
     ''' clicks this button. Every early exit below must reset it, or later clicks are ignored.
     ''' </summary>
     Private Sub ChargeButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ChargeButton.Click
 
         'SISTEMA TRATANDO DE RECUPERAR
-        If variablesGlobales.IsTestMode Then
+        If variablesGlobales.IsOperationRunning Then
             Exit Sub
         End If
-        variablesGlobales.IsTestMode = True
+        variablesGlobales.IsOperationRunning = True
 
 
         'VALIDACIONES
         If ImporteTextBox.Text = String.Empty Or Not Decimal.TryParse(ImporteTextBox.Text, Nothing) Then
             AppHelpers.efMsgBoxIcono("Ingresa cantidad correcta", String.Empty)
             ImporteTextBox.Focus()
-            variablesGlobales.IsTestMode = False
+            variablesGlobales.IsOperationRunning = False
             Exit Sub
         End If
         ' Blocks amounts such as "0.00" that parse to zero.
         If Convert.ToDecimal(ImporteTextBox.Text) = 0 Then
             AppHelpers.efMsgBoxIcono("Disculpe, el importe no puede ser 0", String.Empty)
             ImporteTextBox.Focus()
-            variablesGlobales.IsTestMode = False
+            variablesGlobales.IsOperationRunning = False
             Exit Sub
         End If
 
         'VALIDAMOS VERSIONES
         AppHelpers.ConectarsuWS()
-        ' The version check runs only when IsSaved is set.
-        If variablesGlobales.IsSaved Then
+        ' The version check runs only when IsWebServiceConnected is set.
+        If variablesGlobales.IsWebServiceConnected Then
             If AppHelpers.versiones("Debes actualizar el sistema para continuar.") = False Then
                 ImporteTextBox.Focus()
-                variablesGlobales.IsTestMode = False
+                variablesGlobales.IsOperationRunning = False
                 Exit Sub
             End If
         End If
@@ -105,7 +105,7 @@ Public Class creditodebito
             If AppHelpers.ValidarCorreo(principal.CurrentTransaction.correo) = False Then
                 AppHelpers.efMsgBoxIcono("Esa dirección de correo no es valida.", String.Empty)
                 EmailTextBox.Focus()
-                variablesGlobales.IsTestMode = False
+                variablesGlobales.IsOperationRunning = False
                 Exit Sub
             End If
         End If
@@ -132,7 +132,7 @@ Public Class creditodebito
         EmailTextBox.Visible = False
         ReferenceTextBox.Visible = False
         NameTextBox.Visible = False
-        AppHelpers.SpeedWrite(0.01)
+        AppHelpers.Wait(0.01)
         ConceptTextBox.Focus()
     End Sub
 
@@ -145,7 +145,7 @@ Public Class creditodebito
         EmailTextBox.Visible = False
         ConceptTextBox.Visible = False
         NameTextBox.Visible = False
-        AppHelpers.SpeedWrite(0.01)
+        AppHelpers.Wait(0.01)
         ReferenceTextBox.Focus()
     End Sub
 
@@ -158,7 +158,7 @@ Public Class creditodebito
         ReferenceTextBox.Visible = False
         NameTextBox.Visible = False
         ConceptTextBox.Visible = False
-        AppHelpers.SpeedWrite(0.01)
+        AppHelpers.Wait(0.01)
         EmailTextBox.Focus()
     End Sub
 
@@ -171,7 +171,7 @@ Public Class creditodebito
         ReferenceTextBox.Visible = False
         EmailTextBox.Visible = False
         ConceptTextBox.Visible = False
-        AppHelpers.SpeedWrite(0.01)
+        AppHelpers.Wait(0.01)
         NameTextBox.Focus()
     End Sub
 

@@ -24,13 +24,13 @@ Public Class datos_comercio
             variablesGlobales.CurrentSession.direccionLinea2 = AddressLine2TextBox.Text
             variablesGlobales.CurrentSession.direccionLinea3 = AddressLine3TextBox.Text
 
-            variablesGlobales.CurrentSession.cadenaEncriptada = AppHelpers.dq(variablesGlobales.CurrentSession.usuario & AppSettings.iw("Md9")).ToString.ToLower
+            variablesGlobales.CurrentSession.cadenaEncriptada = AppHelpers.calcularMD5(variablesGlobales.CurrentSession.usuario & AppSettings.IniValue("Md9")).ToString.ToLower
 
-            Dim ObjectoTemp = AppHelpers.dm(variablesGlobales.CurrentSession)
-            Dim _temp = AppHelpers.dp(ObjectoTemp)
+            Dim ObjectoTemp = AppHelpers.SerializeObject(variablesGlobales.CurrentSession)
+            Dim _temp = AppHelpers.AsciiToHex(ObjectoTemp)
 
-            Dim xml_serializado = AppHelpers.dm("http://terminales.example/tr/xmlterminal.aspx?xml=" & _temp, 10, True)
-            Dim _data_xml_return = AppHelpers.dn(xml_serializado)
+            Dim xml_serializado = AppHelpers.SendRequest("http://terminales.example/tr/xmlterminal.aspx?xml=" & _temp, 10, True)
+            Dim _data_xml_return = AppHelpers.HexToAscii(xml_serializado)
 
             If _data_xml_return.StartsWith("<T_terminal>") Then
             End If
@@ -39,7 +39,7 @@ Public Class datos_comercio
 
         Catch ex As Exception
             ' A failure is only logged here, and the dialog closes as it does on success.
-            AppHelpers.dm("Identificacion del terminal:  " & variablesGlobales.CurrentSession.id_terminal & " | Descripcion Local: " & variablesGlobales.CurrentSession.descripcion_terminal & "-" & variablesGlobales.CurrentSession.direccionLinea1 & "-" & variablesGlobales.CurrentSession.direccionLinea2 & "-" & variablesGlobales.CurrentSession.direccionLinea3, StringTable.ResolveString(18818195), StringTable.ResolveString(18818204), StringTable.ResolveString(18818222), StringTable.ResolveString(18811711))
+            AppHelpers.SendAlert("Identificacion del terminal:  " & variablesGlobales.CurrentSession.id_terminal & " | Descripcion Local: " & variablesGlobales.CurrentSession.descripcion_terminal & "-" & variablesGlobales.CurrentSession.direccionLinea1 & "-" & variablesGlobales.CurrentSession.direccionLinea2 & "-" & variablesGlobales.CurrentSession.direccionLinea3, StringTable.ResolveString(18818195), StringTable.ResolveString(18818204), StringTable.ResolveString(18818222), StringTable.ResolveString(18811711))
             Me.Dispose()
             Me.Close()
         End Try

@@ -27,13 +27,13 @@ Public Class principal
                 ' Primero el folio pedido al servicio de tickets, como lo pide reimprimir_ticket.
                 Dim mensaje As String = AppHelpers.pedirTicket()
                 If mensaje.StartsWith("ERROR") Then
-                    AppHelpers.aot(Mid(mensaje, 8), mensaje)
+                    AppHelpers.ShowMessage(Mid(mensaje, 8), mensaje)
                 Else
                     Try
                         CurrentTransaction = New Xml.Serialization.XmlSerializer(GetType(estructuras.TransaccionEstructura)).Deserialize(New IO.StringReader(mensaje))
                         ticketWeb.TicketWeb()
                     Catch ex As Exception
-                        AppHelpers.mostrar_error(String.Empty, ex.ToString)
+                        AppHelpers.ShowError(String.Empty, ex.ToString)
                     End Try
                 End If
         End Select
@@ -43,17 +43,17 @@ Public Class principal
     Private Sub terminarOperacion()
         DraroDex.Hide()
         respuesta.Show()
-        variablesGlobales.IsTestMode = False
+        variablesGlobales.IsOperationRunning = False
     End Sub
 
     Public Function enviarComando(ByVal comando As String, ByVal segundos As Integer) As String
-        Return AppHelpers.DecodeText(AppHelpers.SendRequest(comando, segundos, String.Empty))
+        Return AppHelpers.HexToAscii(AppHelpers.SendRequest(comando, segundos, String.Empty))
     End Function
 
     Private Sub CargarImpresora(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
         ' La impresora y el porcentaje de la fuente que guarda configImpresora.
-        variablesGlobales.OperatorName = AppSettings.iw("Impresora")
-        variablesGlobales.RetryCount = Val(AppSettings.iw("PorFte"))
+        variablesGlobales.PrinterName = AppSettings.IniValue("Impresora")
+        variablesGlobales.FontPercent = Val(AppSettings.IniValue("PorFte"))
     End Sub
 
     Private Sub principal_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown

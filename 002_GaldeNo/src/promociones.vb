@@ -15,19 +15,19 @@ Public Class promociones
 
 #Region "METODO PARA BTN PROCESAR"
     Private Sub pagarPromocion(ByVal sender As Object, ByVal e As EventArgs) Handles PayPromoButton.Click
-        ' IsTestMode works as a re-entry guard for this button: while it is True, further clicks
+        ' IsOperationRunning works as a re-entry guard for this button: while it is True, further clicks
         ' and Enter presses do nothing, so every early exit below must set it back to False.
-        If variablesGlobales.IsTestMode Then Exit Sub
-        variablesGlobales.IsTestMode = True
+        If variablesGlobales.IsOperationRunning Then Exit Sub
+        variablesGlobales.IsOperationRunning = True
         If AmountBox.Text = String.Empty Or Not Decimal.TryParse(AmountBox.Text, Nothing) Then
-            Delay.MostrarMensaje("Debe Capturar un Importe ", String.Empty)
+            AppHelpers.ShowMessage("Debe Capturar un Importe ", String.Empty)
             AmountBox.Focus()
-            variablesGlobales.IsTestMode = False
+            variablesGlobales.IsOperationRunning = False
             Exit Sub
         ElseIf Convert.ToDecimal(AmountBox.Text) = 0 Then
-            Delay.MostrarMensaje("El Importe Debe Ser Mayor a 0 ", String.Empty)
+            AppHelpers.ShowMessage("El Importe Debe Ser Mayor a 0 ", String.Empty)
             AmountBox.Focus()
-            variablesGlobales.IsTestMode = False
+            variablesGlobales.IsOperationRunning = False
             Exit Sub
         Else
             ' The Case labels must match the exact strings added to PromotionCombo in
@@ -50,9 +50,9 @@ Public Class promociones
                     principal.CurrentTransaction.parcializacion = "24mSIFS"
                 Case Else
                     principal.CurrentTransaction.parcializacion = "00"
-                    Delay.MostrarMensaje("DEBE SELCCIONAR UNA PROMOCION ", String.Empty)
+                    AppHelpers.ShowMessage("DEBE SELCCIONAR UNA PROMOCION ", String.Empty)
                     PromotionCombo.Focus()
-                    variablesGlobales.IsTestMode = False
+                    variablesGlobales.IsOperationRunning = False
                     Exit Sub
             End Select
             principal.CurrentTransaction.tipoPlan = "3mSIFS"
@@ -68,10 +68,10 @@ Public Class promociones
             principal.CurrentTransaction.nombre = NameBox.Text
             principal.CurrentTransaction.correo = EmailBox.Text
             If principal.CurrentTransaction.correo <> String.Empty And Not IsNothing(principal.CurrentTransaction.correo) Then
-                If Not Delay.ValidarCorreo(principal.CurrentTransaction.correo) Then
-                    Delay.MostrarMensaje("El Correo No es Válido ", String.Empty)
+                If Not AppHelpers.ValidarCorreo(principal.CurrentTransaction.correo) Then
+                    AppHelpers.ShowMessage("El Correo No es Válido ", String.Empty)
                     EmailBox.Focus()
-                    variablesGlobales.IsTestMode = False
+                    variablesGlobales.IsOperationRunning = False
                     Exit Sub
                 End If
             End If
@@ -98,7 +98,7 @@ Public Class promociones
         NameBox.Visible = False
         EmailBox.Visible = False
         ReferenceBox.Visible = False
-        Delay.Esperar(0.01)
+        AppHelpers.Wait(0.01)
         ConceptBox.Focus() ' Focus
     End Sub
 
@@ -114,7 +114,7 @@ Public Class promociones
         EmailBox.Visible = False
         ConceptBox.Visible = False
 
-        Delay.Esperar(0.01)
+        AppHelpers.Wait(0.01)
         ReferenceBox.Focus() ' Focus
     End Sub
 #End Region
@@ -129,15 +129,15 @@ Public Class promociones
         ConceptBox.Visible = False
         ReferenceBox.Visible = False
 
-        Delay.Esperar(0.01)
+        AppHelpers.Wait(0.01)
         EmailBox.Focus() ' Focus
     End Sub
 #End Region
 
     Public Sub llenar_CBPromocion()
-        ' When IsSaved is False the minimums are copied from the current session; otherwise they
+        ' When IsWebServiceConnected is False the minimums are copied from the current session; otherwise they
         ' are fetched by posting the encrypted, serialized session to the web service.
-        If variablesGlobales.IsSaved = False Then
+        If variablesGlobales.IsWebServiceConnected = False Then
             principal.CurrentTransaction.minimo3MSIVM = variablesGlobales.CurrentSession.minimo3MSIVM  'solo se utiliza para limitar los cobros NO PARA TRANSACCIONAR CON PROMOCIONES, LAS PROMOCIONES VIAJAN EN EL MAPEO
             principal.CurrentTransaction.minimo6MSIVM = variablesGlobales.CurrentSession.minimo6MSIVM
             principal.CurrentTransaction.minimo9MSIVM = variablesGlobales.CurrentSession.minimo9MSIVM
@@ -149,32 +149,32 @@ Public Class promociones
             Dim cs_serializado As String
             Dim cs_encriptado As String
             Dim utf8 As String
-            Dim ds As DataSet
+            Dim PrepareReceiptData As DataSet
             Dim tr As StringReader
             Dim dt As DataTable
 
-            cs_serializado = Delay.serializarObjeto(principal.CurrentTransaction)
+            cs_serializado = AppHelpers.SerializeObject(principal.CurrentTransaction)
 
-            cs_encriptado = Delay.Encriptar(cs_serializado)
+            cs_encriptado = AppHelpers.AsciiToHex(cs_serializado)
 
-            utf8 = Delay.encodeUTF8(wb_parametro + cs_encriptado, 10, "0")
-            utf8 = Delay.post_se_webservice(utf8)
+            utf8 = AppHelpers.SendRequest(wb_parametro + cs_encriptado, 10, "0")
+            utf8 = AppHelpers.HexToAscii(utf8)
             ' A reply starting with "10-" is an error text, and Mid(utf8, 4) drops that prefix, so
             ' "10-abc" shows "abc"; both branches exit before the combo is filled, leaving it
             ' empty.
             If utf8.StartsWith("10-") Then
                 If utf8 = "10-Código de oper" Then
-                    Delay.MostrarMensaje(Mid(utf8, 4) & ". No afiliado a Banco Ejemplo", utf8)
+                    AppHelpers.ShowMessage(Mid(utf8, 4) & ". No afiliado a Banco Ejemplo", utf8)
                     Exit Sub
                 Else
-                    Delay.MostrarMensaje(Mid(utf8, 4), utf8)
+                    AppHelpers.ShowMessage(Mid(utf8, 4), utf8)
                     Exit Sub
                 End If
             Else
-                ds = New DataSet()
+                PrepareReceiptData = New DataSet()
                 tr = New StringReader(utf8)
-                ds.ReadXml(tr)
-                dt = ds.Tables(0)
+                PrepareReceiptData.ReadXml(tr)
+                dt = PrepareReceiptData.Tables(0)
                 ' Every row overwrites the same session fields, so only the last row's minimums
                 ' remain; an empty table leaves the previous values untouched.
                 For index = 0 To dt.Rows.Count - 1
@@ -210,14 +210,14 @@ Public Class promociones
         ConceptBox.Visible = False
         ReferenceBox.Visible = False
 
-        Delay.Esperar(0.01)
+        AppHelpers.Wait(0.01)
         NameBox.Focus() ' Focus
     End Sub
     Private Sub promociones_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
-        Delay.Inicio()
+        AppHelpers.Inicio()
         ' When bloquear_Cmd refuses, the promotions are not loaded and the default context menu
         ' stays.
-        If variablesGlobales.IsSaved AndAlso Not Delay.bloquear_Cmd("F1") Then Exit Sub
+        If variablesGlobales.IsWebServiceConnected AndAlso Not AppHelpers.bloquear_Cmd("F1") Then Exit Sub
         llenar_CBPromocion()
         ' An empty ContextMenu replaces the default one, so right-click copy, cut and paste are
         ' not available.

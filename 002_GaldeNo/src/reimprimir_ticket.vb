@@ -11,18 +11,18 @@ Public Class reimprimir_ticket
     Private Sub reimprimir_ticket_Load(sender As Object, e As EventArgs) Handles Me.Load
         TBfolio.Text = String.Empty
         TBfolio.Focus()
-        Delay.eb()
+        AppHelpers.anularSolicitud()
     End Sub
 
     Private Sub TBfolio_KeyDown(sender As Object, e As KeyEventArgs) Handles TBfolio.KeyDown
         If e.KeyCode = Keys.Enter Then
             If IsNumeric(TBfolio.Text) = False Or TBfolio.Text = String.Empty Then
-                Delay.aot("DEBE CAPTURAR UN FOLIO VALIDO", String.Empty)
+                AppHelpers.ShowMessage("DEBE CAPTURAR UN FOLIO VALIDO", String.Empty)
                 TBfolio.Text = String.Empty
                 TBfolio.Focus()
                 Me.Lsalir.Visible = True
             Else
-                LastResponse = String.Empty
+                VerificationCard = String.Empty
                 principal.CurrentTransaction.id_transaccion = TBfolio.Text
                 If solicitarT() Then
                     Me.Close()
@@ -39,26 +39,26 @@ Public Class reimprimir_ticket
     ''' request is in progress.
     ''' </summary>
     Public Function solicitarT()
-        ' IsTestMode acts as a busy flag here. It is set before the request and cleared on every
+        ' IsOperationRunning acts as a busy flag here. It is set before the request and cleared on every
         ' return path, so a repeated Enter or click does not send a second request.
-        If IsTestMode Then
+        If IsOperationRunning Then
             Exit Function
         End If
-        IsTestMode = True
+        IsOperationRunning = True
         Dim A As Xml.Serialization.XmlSerializer
         Dim R As StringReader
         principal.CurrentTransaction.tipoPlan = "SOLICITAR_TICKET"
         creditodebito.Close()
-        Delay.dm(0.01)
-        Dim mensaje As String = Delay.pedirTicket()
+        AppHelpers.Wait(0.01)
+        Dim mensaje As String = AppHelpers.pedirTicket()
         If mensaje.StartsWith("ERROR") Then
             If mensaje = "ERROR: BONO NO EXISTE EN LA BASE DE DATOS" Then
-                Delay.aot(Mid(mensaje, 8) + " NO SE PUEDE CAPTURAR CUENTA", mensaje)
+                AppHelpers.ShowMessage(Mid(mensaje, 8) + " NO SE PUEDE CAPTURAR CUENTA", mensaje)
             Else
-                Delay.aot(Mid(mensaje, 8), mensaje)
+                AppHelpers.ShowMessage(Mid(mensaje, 8), mensaje)
             End If
             TBfolio.Text = String.Empty
-            IsTestMode = False
+            IsOperationRunning = False
             Return False
         Else
             A = New XmlSerializer(GetType(estructuras.TransaccionEstructura))
@@ -68,8 +68,8 @@ Public Class reimprimir_ticket
             Try
                 principal.CurrentTransaction = A.Deserialize(R)
             Catch ex As Exception
-                Delay.mostrar_error(String.Empty, ex.ToString)
-                IsTestMode = False
+                AppHelpers.ShowError(String.Empty, ex.ToString)
+                IsOperationRunning = False
                 Return False
             End Try
             Ticket_exitoso.Show()
@@ -77,10 +77,10 @@ Public Class reimprimir_ticket
             Ticket_exitoso.LcantidadsG.Text = "DISPUESTOS"
             Ticket_exitoso.obtMonto.Text = String.Empty
             Ticket_exitoso.Monto_subgiro.Text = "  ESPERANDO IMPRIMIR "
-            Delay.dm(0.01)
+            AppHelpers.Wait(0.01)
             ReceiptPrinter.impruebaImpresora()
             Ticket_exitoso.Hide()
-            IsTestMode = False
+            IsOperationRunning = False
             Return True
         End If
     End Function
@@ -98,12 +98,12 @@ Public Class reimprimir_ticket
     ''' </summary>
     Private Sub TBfolio_KeyDown(sender As Object, e As EventArgs) Handles Bimprimir.Click
         If IsNumeric(TBfolio.Text) = False Then
-            Delay.aot("DEBE CAPTURAR UN FOLIO VALIDO", String.Empty)
+            AppHelpers.ShowMessage("DEBE CAPTURAR UN FOLIO VALIDO", String.Empty)
             TBfolio.Text = String.Empty
             TBfolio.Focus()
             Me.Lsalir.Visible = True
         Else
-            LastResponse = String.Empty
+            VerificationCard = String.Empty
             principal.CurrentTransaction.id_transaccion = TBfolio.Text
             If solicitarT() Then
                 Me.Close()

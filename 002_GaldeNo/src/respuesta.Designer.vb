@@ -34,12 +34,12 @@ Partial Class respuesta
         '
         Me.Label1.AutoSize = True
         Me.Label1.BackColor = System.Drawing.Color.White
-        Me.Label1.Font = New System.Drawing.Font(StringCatalog.ResolveString(18822160), 10.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label1.Font = New System.Drawing.Font(StringTable.ResolveString(18822160), 10.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Label1.Location = New System.Drawing.Point(91, 18)
-        Me.Label1.Name = StringCatalog.ResolveString(18812575)
+        Me.Label1.Name = StringTable.ResolveString(18812575)
         Me.Label1.Size = New System.Drawing.Size(178, 16)
         Me.Label1.TabIndex = 0
-        Me.Label1.Text = StringCatalog.ResolveString(18840270)
+        Me.Label1.Text = StringTable.ResolveString(18840270)
         '
         'TimerCerrar
         '
@@ -49,13 +49,13 @@ Partial Class respuesta
         '
         Me.LabelRespuesta.AutoSize = True
         Me.LabelRespuesta.BackColor = System.Drawing.Color.White
-        Me.LabelRespuesta.Font = New System.Drawing.Font(StringCatalog.ResolveString(18822160), 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.LabelRespuesta.Font = New System.Drawing.Font(StringTable.ResolveString(18822160), 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.LabelRespuesta.ForeColor = System.Drawing.Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer))
         Me.LabelRespuesta.Location = New System.Drawing.Point(91, 41)
-        Me.LabelRespuesta.Name = StringCatalog.ResolveString(18840303)
+        Me.LabelRespuesta.Name = StringTable.ResolveString(18840303)
         Me.LabelRespuesta.Size = New System.Drawing.Size(65, 15)
         Me.LabelRespuesta.TabIndex = 2
-        Me.LabelRespuesta.Text = StringCatalog.ResolveString(18814347)
+        Me.LabelRespuesta.Text = StringTable.ResolveString(18814347)
         '
         'Bcerrar
         '
@@ -66,7 +66,7 @@ Partial Class respuesta
         Me.Bcerrar.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.Bcerrar.ForeColor = System.Drawing.Color.DimGray
         Me.Bcerrar.Location = New System.Drawing.Point(334, 3)
-        Me.Bcerrar.Name = StringCatalog.ResolveString(18828641)
+        Me.Bcerrar.Name = StringTable.ResolveString(18828641)
         Me.Bcerrar.Size = New System.Drawing.Size(27, 23)
         Me.Bcerrar.TabIndex = 3
         Me.Bcerrar.UseVisualStyleBackColor = False
@@ -76,15 +76,15 @@ Partial Class respuesta
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.BackColor = System.Drawing.Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer))
-        Me.BackgroundImage = ResourceLoader.ij()
+        Me.BackgroundImage = ImageResources.ResponseBackground()
         Me.ClientSize = New System.Drawing.Size(364, 84)
         Me.Controls.Add(Me.Bcerrar)
         Me.Controls.Add(Me.LabelRespuesta)
         Me.Controls.Add(Me.Label1)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
-        Me.Icon = CType(resources.GetObject(StringCatalog.ResolveString(18812227)), System.Drawing.Icon)
-        Me.Name = StringCatalog.ResolveString(18828613)
-        Me.Text = StringCatalog.ResolveString(18828613)
+        Me.Icon = CType(resources.GetObject(StringTable.ResolveString(18812227)), System.Drawing.Icon)
+        Me.Name = StringTable.ResolveString(18828613)
+        Me.Text = StringTable.ResolveString(18828613)
         Me.TopMost = True
         Me.ResumeLayout(False)
         Me.PerformLayout()

@@ -4,7 +4,7 @@ Public Class servicios
     Private Sub servicios_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         ServiceComboBox2.SelectedItem = "CFE"
         importeDisponible = 0
-        importeDisponible = Delay.obtenerImporteDisponible("SELECT (saldo+credito) FROM clientes WHERE id_cliente=" & variablesGlobales.CurrentSession.id_cliente, 10, "pay")
+        importeDisponible = AppHelpers.obtenerImporteDisponible("SELECT (saldo+credito) FROM clientes WHERE id_cliente=" & variablesGlobales.CurrentSession.id_cliente, 10, "pay")
         Me.AvailableBalanceLabel2.Text = importeDisponible
     End Sub
 
@@ -31,13 +31,13 @@ Public Class servicios
 
         ' An amount of zero or less is stopped here.
         If Convert.ToDecimal(AmountTextBox.Text) <= 0 Then
-            Delay.NoVaciar("0", "importe")
+            AppHelpers.ShowMessage("0", "importe")
             AmountTextBox.Focus()
             Exit Sub
         End If
 
         Dim imp As Decimal = Convert.ToDecimal(AmountTextBox.Text)
-        Delay.PrepararOperacion()
+        AppHelpers.resetear_transaccion()
 
         Dim c As String
         ' The designer lists only "CFE", so "otro" is reached only if other items are added.

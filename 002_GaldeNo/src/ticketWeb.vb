@@ -11,12 +11,12 @@ Public Class ticketWeb
     Function solicitarTW()
         ' Acts as a one-shot guard: while a request is pending, a second Enter returns Nothing,
         ' which If reads as False, so the form stays open.
-        If IsTestMode = True Then : Exit Function : Else : IsTestMode = True : End If
+        If IsOperationRunning = True Then : Exit Function : Else : IsOperationRunning = True : End If
         ' MaxLength is 10, so at most 9999999999, which CLng fits in a Long. The guard is cleared
         ' here so the clerk can retry.
-        If Not IsNumeric(Me.TBfolio.Text) Then : msg("El folio de la solicitud es inválido.", String.Empty) : Me.TBfolio.Text = String.Empty : Me.Label2.Text = "Verificar folio." : IsTestMode = False : Return False : End If
+        If Not IsNumeric(Me.TBfolio.Text) Then : ShowMessage("El folio de la solicitud es inválido.", String.Empty) : Me.TBfolio.Text = String.Empty : Me.Label2.Text = "Verificar folio." : IsOperationRunning = False : Return False : End If
         Me.Label2.Text = String.Empty
-        LastResponse = String.Empty
+        VerificationCard = String.Empty
         principal.CurrentTransaction.tipoPlan = MovimientosVelraren.TicketWeb
         principal.CurrentTransaction.id_transaccion = CLng(Me.TBfolio.Text)
         Me.Close()
@@ -29,13 +29,13 @@ Public Class ticketWeb
             Try : creditodebito.Close() : servicios.Close() : Catch ex As Exception : End Try
             ' With no AID stored there is nothing to show, so the confirmation is skipped and
             ' treated as Yes.
-            If principal.CurrentTransaction.AID <> String.Empty Then : msgFijo("Datos de la última transacción", principal.CurrentTransaction.AID & vbCrLf) : Else : LastDialogResult = DialogResult.Yes : End If
+            If principal.CurrentTransaction.AID <> String.Empty Then : AskQuestion("Datos de la última transacción", principal.CurrentTransaction.AID & vbCrLf) : Else : LastDialogResult = DialogResult.Yes : End If
             If LastDialogResult = DialogResult.Yes Then
                 LastDialogResult = rePrintVelraren()
                 If LastDialogResult = DialogResult.Yes Then
                     ' Asks for the reprint password only from vecesImpreso 2 on, e.g. 1 gives 0
                     ' and skips it. A wrong password returns False.
-                    If (principal.CurrentTransaction.vecesImpreso - 1) >= 1 Then If Not claveRP(CurrentSession.claveReimpresion) Then Exit Function
+                    If (principal.CurrentTransaction.vecesImpreso - 1) >= 1 Then If Not AskPassword(CurrentSession.claveReimpresion) Then Exit Function
                     If LastDialogResult = DialogResult.Yes Or LastDialogResult = DialogResult.OK Then
                         Ssr.Show()
                         Ssr.Ltitulo.Text = "Imprimiendo..."
@@ -49,7 +49,7 @@ Public Class ticketWeb
                 End If
             End If
             Try : DraroDex.Close() : Me.Finalize() : Me.Close() : Catch ex As Exception : End Try
-        Catch ex As Exception : msg(String.Empty, ex.ToString) : End Try
+        Catch ex As Exception : ShowMessage(String.Empty, ex.ToString) : End Try
     End Function
 
     Private Sub TBfolio_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TBfolio.KeyDown

@@ -10,15 +10,15 @@ Public Module variablesGlobales
     Public LastMessage As String
     Public LastError As String
     Public TerminalId As String
-    Public OperatorName As String
-    Public RetryCount As Integer
+    Public PrinterName As String
+    Public FontPercent As Integer
     Public LastDialogResult As DialogResult
     Public IsLogged As Boolean
     Public StatusCode As Integer
     Public SessionToken As String
     Public OrderNumber As Long
     Public IsPrinting As Boolean
-    Public IsSaved As Boolean
+    Public IsWebServiceConnected As Boolean
     Public ReceiptText As String
     ''' <summary>
     ''' Created unopened with default settings. It must be configured and opened before use, and
@@ -31,7 +31,7 @@ Public Module variablesGlobales
     ''' ArrayList is untyped and not synchronized, so items come back as Object and need a cast.
     ''' </summary>
     Public PendingRequests As ArrayList = New ArrayList()
-    Public PendingResponses As ArrayList = New ArrayList()
+    Public BlockedCardPrefixes As ArrayList = New ArrayList()
     Friend CurrentSession As New estructuras.sesionEstructura()
     ''' <summary>
     ''' Structure assignment copies every field, so changing a copy leaves the original
@@ -64,11 +64,11 @@ Public Module variablesGlobales
     ''' This is resolved once, on first access to the module, not on each read.
     ''' </summary>
     Public ConfigValue As String = StringTable.ResolveString(18846376)
-    Public CommissionRate As Double = 4.003
-    Public IsTestMode As Boolean = False
-    Public LastResponse As String = String.Empty
-    Public LastRequest As String = String.Empty
-    Public AuthCode As String = String.Empty
+    Public ProgramVersion As Double = 4.003
+    Public IsOperationRunning As Boolean = False
+    Public VerificationCard As String = String.Empty
+    Public VerificationAffiliationName As String = String.Empty
+    Public VerificationAffiliationNumber As String = String.Empty
     Public CurrentBlock As New estructuras.StatusRecord()
     Public IsOnline As Boolean = False
     Public IsCancelled As Boolean = False

@@ -24,7 +24,7 @@ Public Class CobrosTests
         Dim archivo = Path.Combine(Application.StartupPath, "config.ini")
         Dim antes As Byte() = If(File.Exists(archivo), File.ReadAllBytes(archivo), Nothing)
         Try
-            AppSettings.iw(clave, valor)
+            AppSettings.IniValue(clave, valor)
             accion()
         Finally
             If antes Is Nothing Then File.Delete(archivo) Else File.WriteAllBytes(archivo, antes)
@@ -61,7 +61,7 @@ Public Class CobrosTests
 
     <Fact>
     Public Sub CreditoDebito_ComprobacionesYTransaccion()
-        variablesGlobales.IsTestMode = False
+        variablesGlobales.IsOperationRunning = False
         variablesGlobales.CurrentSession = New estructuras.sesionEstructura With {.id_terminal = 77, .version = 9}
         Dim f As New creditodebito()
         f.Show()
@@ -75,9 +75,9 @@ Public Class CobrosTests
         Assert.Equal("Disculpe, el importe no puede ser 0", cobra("0.00"))
         ConAjuste("wb_parametro", "http://127.0.0.1:9/", Sub() Assert.Equal("Debes actualizar el sistema para continuar.", cobra("12.34")))
         Assert.NotEqual("400", principal.CurrentTransaction.tipoPlan)
-        variablesGlobales.IsTestMode = True
+        variablesGlobales.IsOperationRunning = True
         Assert.Empty(Tecla(f, Keys.Return))
-        variablesGlobales.IsTestMode = False
+        variablesGlobales.IsOperationRunning = False
         f.NameTextBox.Text = "Ana"
         f.ReferenceTextBox.Text = "R1"
         f.EmailTextBox.Text = "malo"
@@ -89,13 +89,13 @@ Public Class CobrosTests
             Assert.StartsWith("R1 " & Now.ToString("dd-MM-yy"), .referencia)
             Assert.Equal(77L, .terminalPuente)
         End With
-        Assert.False(variablesGlobales.IsTestMode)
+        Assert.False(variablesGlobales.IsOperationRunning)
         f.Close()
     End Sub
 
     <Fact>
     Public Sub Promociones_ListaYComprobaciones()
-        variablesGlobales.IsTestMode = False
+        variablesGlobales.IsOperationRunning = False
         variablesGlobales.CurrentSession = New estructuras.sesionEstructura With {.minimo3MSIVM = "300", .minimo6MSIVM = "0", .minimo12MSIVM = "1200"}
         Dim f As New promociones()
         f.Show()

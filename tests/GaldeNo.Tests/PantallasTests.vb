@@ -48,7 +48,7 @@ Public Class PantallasTests
             Assert.True(f.IsDisposed)
             Assert.Equal({"Impresora=PDF", "PorFte=90", "AutoCorte=1", "generica=0", "centrar_letra=c0", "iniliza_prn=c1", "der_letra=c2", "cortar_txt=c3", "inic_txt=c4", "cierra_prn=c5"}, File.ReadAllLines(ini))
 
-            AppSettings.iw("generica", "SI")
+            AppSettings.IniValue("generica", "SI")
             Dim g As New configImpresora()
             g.Show()
             Assert.Equal("PDF", g.PrinterComboBox.SelectedItem)
@@ -57,12 +57,12 @@ Public Class PantallasTests
             Assert.Equal({"c0", "c1", "c2", "c3", "c4", "c5"}, {g.CenterTextBox, g.LeftTextBox, g.RightTextBox, g.CutTextBox, g.StartTextBox, g.EndTextBox}.Select(Function(c) c.Text))
             g.Close()
 
-            AppSettings.iw("Impresora", "Ninguna")
+            AppSettings.IniValue("Impresora", "Ninguna")
             Dim h As New configImpresora()
             h.Show()
             Assert.Equal("Ninguna" & NoListada, h.PrinterComboBox.SelectedItem)
             h.SaveButton.PerformClick()
-            Assert.Equal("Ninguna", AppSettings.iw("Impresora"))
+            Assert.Equal("Ninguna", AppSettings.IniValue("Impresora"))
             Assert.False(h.IsDisposed)
             h.Close()
         Finally

@@ -4,16 +4,16 @@ Public Class ReglasTests
         Dim ini = Path.Combine(Application.StartupPath, "config.ini")
         File.WriteAllLines(ini, {"minimizar_despuesDe_txt=minimizar", "id_terminal_txt=7", "url=http://127.0.0.1/a?b=c"})
         Try
-            Assert.Equal("minimizar", AppSettings.iw("minimizar_despuesDe_txt"))
-            Assert.Equal("http://127.0.0.1/a?b=c", AppSettings.ReadSetting("url"))
-            AppSettings.iw("id_terminal_txt", "8")
+            Assert.Equal("minimizar", AppSettings.IniValue("minimizar_despuesDe_txt"))
+            Assert.Equal("http://127.0.0.1/a?b=c", AppSettings.IniValue("url"))
+            AppSettings.IniValue("id_terminal_txt", "8")
             AppSettings.IniValue("Md9", "x")
             Assert.Equal({"minimizar_despuesDe_txt=minimizar", "id_terminal_txt=8", "url=http://127.0.0.1/a?b=c", "Md9=x"}, File.ReadAllLines(ini))
             AppSettings.DeleteSetting("id_terminal_txt")
             AppSettings.DeleteSetting("no_existe")
             Assert.Equal({"minimizar_despuesDe_txt=minimizar", "url=http://127.0.0.1/a?b=c", "Md9=x"}, File.ReadAllLines(ini))
-            Assert.Null(AppSettings.iw("id_terminal_txt"))
-            Assert.False(AppSettings.iw("AutoCorte") = 1 OrElse AppSettings.iw("AutoCorte") <> String.Empty)
+            Assert.Null(AppSettings.IniValue("id_terminal_txt"))
+            Assert.False(AppSettings.IniValue("AutoCorte") = 1 OrElse AppSettings.IniValue("AutoCorte") <> String.Empty)
         Finally
             File.Delete(ini)
         End Try
@@ -29,8 +29,8 @@ Public Class ReglasTests
     <Fact>
     Public Sub AppHelpers_HexMd5YXml()
         Assert.Equal("41C3B1E282AC", AppHelpers.AsciiToHex("Añ€"))
-        Assert.Equal("Añ€ <x/>", AppHelpers.HexToAscii(AppHelpers.EncodeText("Añ€ <x/>")))
-        Assert.Equal("900150983cd24fb0d6963f7d28e17f72", AppHelpers.ComputeHash("abc"))
+        Assert.Equal("Añ€ <x/>", AppHelpers.HexToAscii(AppHelpers.AsciiToHex("Añ€ <x/>")))
+        Assert.Equal("900150983cd24fb0d6963f7d28e17f72", AppHelpers.calcularMD5("abc"))
         Dim t As New estructuras.TransaccionEstructura With {.status = 2, .numTarjeta = "4111", .importe = 12.5D, .tipoPlan = "3"}
         Dim xs As New System.Xml.Serialization.XmlSerializer(GetType(estructuras.TransaccionEstructura))
         Dim r = CType(xs.Deserialize(New StringReader(AppHelpers.SerializeObject(t))), estructuras.TransaccionEstructura)

@@ -51,13 +51,13 @@ Public Class ServiciosTests
         Directory.CreateDirectory(carpeta)
         Dim datos = Path.Combine(carpeta, "promociones.xml")
         File.WriteAllText(datos, "<a><t>" & String.Concat({3, 6, 9, 12, 15, 18, 24}.Select(Function(n) $"<minimo{n}mSIFS>{If(n = 6, 600, 0)}</minimo{n}mSIFS>")) & "</t></a>")
-        AppSettings.iw("wb_parametro", "http://127.0.0.1:" & Servidor("--promociones=" & datos) & "/promociones?d=")
+        AppSettings.IniValue("wb_parametro", "http://127.0.0.1:" & Servidor("--promociones=" & datos) & "/promociones?d=")
         Dim f As New promociones()
         f.Show()
-        Assert.True(variablesGlobales.IsSaved)
+        Assert.True(variablesGlobales.IsWebServiceConnected)
         Assert.Equal({"6MSIVM"}, f.PromotionCombo.Items.Cast(Of String)())
         f.Close()
-        variablesGlobales.IsSaved = False
+        variablesGlobales.IsWebServiceConnected = False
     End Sub
 
     <Fact>
@@ -85,7 +85,7 @@ Public Class ServiciosTests
                     Assert.Equal({caso.Item2}, Dialogos.Responder(Sub() f.ChargeButton.PerformClick(), alAbrir:=Sub(d) principal.CurrentTransaction.transaccion_cerrada = True))
                 Next
                 f.AmountTextBox.Text = "12.50"
-                variablesGlobales.OperatorName = "PDF"
+                variablesGlobales.PrinterName = "PDF"
                 variablesGlobales.CurrentSession.impresion_cat = 2
                 ' Sin host ni PIN pad la operación no acaba: al primer aviso se mira la transacción y se cierra el ciclo.
                 Dim vista As estructuras.TransaccionEstructura = Nothing
@@ -107,12 +107,12 @@ Public Class ServiciosTests
     <Fact>
     Public Sub Reimpresion_FolioConocidoYDesconocido()
         Dim puerto = Servidor("--tickets=" & carpeta)
-        File.WriteAllText(Path.Combine(carpeta, "41.xml"), AppHelpers.dm(Transaccion(41)))
-        AppSettings.iw("ConfigTerminal", "http://127.0.0.1:" & puerto & "/ticket?t=")
-        variablesGlobales.OperatorName = "PDF"
-        variablesGlobales.RetryCount = 100
+        File.WriteAllText(Path.Combine(carpeta, "41.xml"), AppHelpers.SerializeObject(Transaccion(41)))
+        AppSettings.IniValue("ConfigTerminal", "http://127.0.0.1:" & puerto & "/ticket?t=")
+        variablesGlobales.PrinterName = "PDF"
+        variablesGlobales.FontPercent = 100
         variablesGlobales.CurrentSession.impresion_cat = 1
-        variablesGlobales.IsTestMode = False
+        variablesGlobales.IsOperationRunning = False
         Dim antes = UltimoTrabajo()
         Dim f As New reimprimir_ticket()
         f.Show()
@@ -127,10 +127,10 @@ Public Class ServiciosTests
         Assert.Equal({"EL FOLIO 999 NO EXISTE"}, Dialogos.Responder(Sub() f.Bimprimir.PerformClick()))
         Assert.False(f.IsDisposed)
         ' Sin servicio de tickets la respuesta no es una transacción: el error se anota y se puede volver a pedir.
-        AppSettings.iw("ConfigTerminal", "http://127.0.0.1:9/ticket?t=")
+        AppSettings.IniValue("ConfigTerminal", "http://127.0.0.1:9/ticket?t=")
         f.TBfolio.Text = "41"
         Assert.Empty(Dialogos.Responder(Sub() f.Bimprimir.PerformClick()))
-        Assert.False(variablesGlobales.IsTestMode)
+        Assert.False(variablesGlobales.IsOperationRunning)
         f.Dispose()
     End Sub
 
@@ -148,11 +148,11 @@ Public Class ServiciosTests
     ' El plan de ticket web pide el folio al servicio de tickets y solo con su transacción llega a TicketWeb().
     <Fact>
     Public Sub TicketWeb_FolioDelServicio()
-        AppSettings.iw("ConfigTerminal", "http://127.0.0.1:" & Servidor("--tickets=" & carpeta) & "/ticket?t=")
-        File.WriteAllText(Path.Combine(carpeta, "41.xml"), AppHelpers.dm(Transaccion(41)))
-        variablesGlobales.OperatorName = "PDF"
+        AppSettings.IniValue("ConfigTerminal", "http://127.0.0.1:" & Servidor("--tickets=" & carpeta) & "/ticket?t=")
+        File.WriteAllText(Path.Combine(carpeta, "41.xml"), AppHelpers.SerializeObject(Transaccion(41)))
+        variablesGlobales.PrinterName = "PDF"
         variablesGlobales.CurrentSession.impresion_cat = 2
-        variablesGlobales.IsTestMode = False
+        variablesGlobales.IsOperationRunning = False
         Dim f As New ticketWeb()
         Dim enter = Function(respuesta As DialogResult) Dialogos.Responder(Sub() GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.TBfolio, {New KeyEventArgs(Keys.Enter)}), respuesta)
         f.Show()
@@ -168,13 +168,13 @@ Public Class ServiciosTests
         f.TBfolio.Text = "999"
         Assert.Equal({"EL FOLIO 999 NO EXISTE"}, enter(DialogResult.Yes))
         Assert.Equal({"TicketWeb", "999"}, {principal.CurrentTransaction.tipoPlan, CStr(principal.CurrentTransaction.id_transaccion)})
-        Assert.False(variablesGlobales.IsTestMode)
-        AppSettings.iw("ConfigTerminal", "http://127.0.0.1:9/ticket?t=")
+        Assert.False(variablesGlobales.IsOperationRunning)
+        AppSettings.IniValue("ConfigTerminal", "http://127.0.0.1:9/ticket?t=")
         f = New ticketWeb()
         f.Show()
         f.TBfolio.Text = "41"
         Assert.Empty(enter(DialogResult.Yes))
-        Assert.False(variablesGlobales.IsTestMode)
+        Assert.False(variablesGlobales.IsOperationRunning)
     End Sub
 
     ' Verificación, No: la transacción va al servicio de órdenes, que la guarda con el folio siguiente; la pantalla muestra la respuesta.
@@ -224,21 +224,21 @@ Public Class ServiciosTests
 
     <Fact>
     Public Sub ConfigImpresora_ListaLaColaYLaComprueba()
-        AppSettings.iw("Impresora", "PDF")
-        AppSettings.iw("AutoCorte", "0")
+        AppSettings.IniValue("Impresora", "PDF")
+        AppSettings.IniValue("AutoCorte", "0")
         Dim f As New configImpresora()
         f.Show()
         Assert.Contains("PDF", f.PrinterComboBox.Items.Cast(Of String))
         Assert.Equal("PDF", f.PrinterComboBox.SelectedItem)
         f.Dispose()
         Application.DoEvents() ' Mono: sin esto el próximo cuadro modal se cierra solo.
-        variablesGlobales.OperatorName = "NoExiste"
+        variablesGlobales.PrinterName = "NoExiste"
         Assert.False(ReceiptPrinter.esImpresoraValida())
     End Sub
 
     <Fact>
     Public Sub ReceiptPrinter_CentradoYRelleno()
-        variablesGlobales.RetryCount = 100
+        variablesGlobales.FontPercent = 100
         Dim izq = ReceiptPrinter.centrarTexto("ABCD", 10)
         Dim relleno = izq.Substring(0, izq.Length - 4)
         Assert.Equal(relleno & "ABCD", izq)
@@ -247,15 +247,15 @@ Public Class ServiciosTests
         Assert.Equal("ABCDEFGH", ReceiptPrinter.centrarTexto("ABCDEFGH", 4))
         Assert.Equal(ReceiptPrinter.saltoDeLineaSimple(1) & ReceiptPrinter.saltoDeLineaSimple(2), ReceiptPrinter.saltoDeLineaSimple(3))
         Assert.Equal("", ReceiptPrinter.saltoDeLineaSimple(0))
-        variablesGlobales.RetryCount = 50
+        variablesGlobales.FontPercent = 50
         Assert.Equal(ReceiptPrinter.centrarTexto("ABCD", 5), izq)
-        variablesGlobales.RetryCount = 100
+        variablesGlobales.FontPercent = 100
     End Sub
 
     <Fact>
     Public Sub Recibos_CopiasSegunImpresionCat()
-        variablesGlobales.OperatorName = "PDF"
-        variablesGlobales.RetryCount = 100
+        variablesGlobales.PrinterName = "PDF"
+        variablesGlobales.FontPercent = 100
         principal.CurrentTransaction = Transaccion(1)
         For Each caso In {(1, DialogResult.OK, 1), (2, DialogResult.OK, 0), (3, DialogResult.No, 0), (3, DialogResult.Yes, 1)}
             variablesGlobales.CurrentSession.impresion_cat = caso.Item1

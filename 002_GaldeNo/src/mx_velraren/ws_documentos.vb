@@ -10,7 +10,7 @@ Namespace mx_velraren
         Inherits SoapHttpClientProtocol
 
         Public Sub New()
-            Me.Url = AppSettings.iw("ws_documentos")
+            Me.Url = AppSettings.IniValue("ws_documentos")
         End Sub
 
         <SoapDocumentMethod("http://tempuri.org/guardar", RequestNamespace:="http://tempuri.org/", ResponseNamespace:="http://tempuri.org/")>

@@ -1,8 +1,8 @@
 ''' <summary>
 ''' Decline cause for an ISO 8583 response code (field 39).
 ''' </summary>
-Public NotInheritable Class Sentinel
-    Public Shared Function bg(ByVal codigo As String) As String
+Public NotInheritable Class DeclineReasons
+    Public Shared Function ForResponseCode(ByVal codigo As String) As String
         Select Case codigo
             Case "01", "02" : Return "Consultar al emisor"
             Case "03" : Return "Comercio inválido"
