@@ -33,7 +33,7 @@ Public Module ServerGateway
     End Function
 
     'Base64 de un texto UTF-8 comprimido con GZip.
-    Public Function Descompress(texto As String) As String
+    Public Function Descomprimir(texto As String) As String
         Using gz As New GZipStream(New MemoryStream(Convert.FromBase64String(texto)), CompressionMode.Decompress), lector As New StreamReader(gz, Text.Encoding.UTF8)
             Return lector.ReadToEnd()
         End Using

@@ -24,51 +24,51 @@ Partial Class principal
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(principal))
-        Me.ProgressBarControl = New System.Windows.Forms.ProgressBar()
-        Me.Label1Control = New System.Windows.Forms.Label()
-        Me.Label3Control = New System.Windows.Forms.Label()
-        Me.NotifyIconControl = New System.Windows.Forms.NotifyIcon(Me.components)
+        Me.DownloadProgressBar = New System.Windows.Forms.ProgressBar()
+        Me.StatusLabel = New System.Windows.Forms.Label()
+        Me.DetailLabel = New System.Windows.Forms.Label()
+        Me.TrayIcon = New System.Windows.Forms.NotifyIcon(Me.components)
         Me.MinimizeButton = New System.Windows.Forms.Button()
         Me.CloseButton = New System.Windows.Forms.Button()
-        Me.PictureBoxControl = New System.Windows.Forms.PictureBox()
-        CType(Me.PictureBoxControl, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.LogoPicture = New System.Windows.Forms.PictureBox()
+        CType(Me.LogoPicture, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
         'ProgressBar1
         '
-        Me.ProgressBarControl.Location = New System.Drawing.Point(80, 46)
-        Me.ProgressBarControl.MarqueeAnimationSpeed = 10
-        Me.ProgressBarControl.Name = "ProgressBar1"
-        Me.ProgressBarControl.Size = New System.Drawing.Size(230, 24)
-        Me.ProgressBarControl.TabIndex = 0
+        Me.DownloadProgressBar.Location = New System.Drawing.Point(80, 46)
+        Me.DownloadProgressBar.MarqueeAnimationSpeed = 10
+        Me.DownloadProgressBar.Name = "ProgressBar1"
+        Me.DownloadProgressBar.Size = New System.Drawing.Size(230, 24)
+        Me.DownloadProgressBar.TabIndex = 0
         '
         'Label1
         '
-        Me.Label1Control.AutoSize = True
-        Me.Label1Control.BackColor = System.Drawing.Color.White
-        Me.Label1Control.Font = New System.Drawing.Font("Segoe UI", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.Label1Control.Location = New System.Drawing.Point(77, 10)
-        Me.Label1Control.Name = "Label1"
-        Me.Label1Control.Size = New System.Drawing.Size(119, 15)
-        Me.Label1Control.TabIndex = 1
-        Me.Label1Control.Text = "Descargando archivos"
+        Me.StatusLabel.AutoSize = True
+        Me.StatusLabel.BackColor = System.Drawing.Color.White
+        Me.StatusLabel.Font = New System.Drawing.Font("Segoe UI", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.StatusLabel.Location = New System.Drawing.Point(77, 10)
+        Me.StatusLabel.Name = "Label1"
+        Me.StatusLabel.Size = New System.Drawing.Size(119, 15)
+        Me.StatusLabel.TabIndex = 1
+        Me.StatusLabel.Text = "Descargando archivos"
         '
         'Label3
         '
-        Me.Label3Control.AutoSize = True
-        Me.Label3Control.BackColor = System.Drawing.Color.White
-        Me.Label3Control.Font = New System.Drawing.Font("Segoe UI", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.Label3Control.Location = New System.Drawing.Point(77, 27)
-        Me.Label3Control.Name = "Label3"
-        Me.Label3Control.Size = New System.Drawing.Size(106, 15)
-        Me.Label3Control.TabIndex = 4
-        Me.Label3Control.Text = "Del 0% al Finalizar"
+        Me.DetailLabel.AutoSize = True
+        Me.DetailLabel.BackColor = System.Drawing.Color.White
+        Me.DetailLabel.Font = New System.Drawing.Font("Segoe UI", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.DetailLabel.Location = New System.Drawing.Point(77, 27)
+        Me.DetailLabel.Name = "Label3"
+        Me.DetailLabel.Size = New System.Drawing.Size(106, 15)
+        Me.DetailLabel.TabIndex = 4
+        Me.DetailLabel.Text = "Del 0% al Finalizar"
         '
         'Nicon
         '
-        Me.NotifyIconControl.Icon = CType(resources.GetObject("Nicon.Icon"), System.Drawing.Icon)
-        Me.NotifyIconControl.Text = "Pro net "
-        Me.NotifyIconControl.Visible = True
+        Me.TrayIcon.Icon = CType(resources.GetObject("Nicon.Icon"), System.Drawing.Icon)
+        Me.TrayIcon.Text = "Pro net "
+        Me.TrayIcon.Visible = True
         '
         'Bminimizar
         '
@@ -93,14 +93,14 @@ Partial Class principal
         '
         'PictureBox1
         '
-        Me.PictureBoxControl.BackColor = System.Drawing.Color.White
-        Me.PictureBoxControl.Image = CType(resources.GetObject("PictureBox1.Image"), System.Drawing.Image)
-        Me.PictureBoxControl.Location = New System.Drawing.Point(1, 5)
-        Me.PictureBoxControl.Name = "PictureBox1"
-        Me.PictureBoxControl.Size = New System.Drawing.Size(67, 60)
-        Me.PictureBoxControl.SizeMode = System.Windows.Forms.PictureBoxSizeMode.CenterImage
-        Me.PictureBoxControl.TabIndex = 8
-        Me.PictureBoxControl.TabStop = False
+        Me.LogoPicture.BackColor = System.Drawing.Color.White
+        Me.LogoPicture.Image = CType(resources.GetObject("PictureBox1.Image"), System.Drawing.Image)
+        Me.LogoPicture.Location = New System.Drawing.Point(1, 5)
+        Me.LogoPicture.Name = "PictureBox1"
+        Me.LogoPicture.Size = New System.Drawing.Size(67, 60)
+        Me.LogoPicture.SizeMode = System.Windows.Forms.PictureBoxSizeMode.CenterImage
+        Me.LogoPicture.TabIndex = 8
+        Me.LogoPicture.TabStop = False
         '
         'principal
         '
@@ -110,26 +110,26 @@ Partial Class principal
         Me.ClientSize = New System.Drawing.Size(326, 77)
         Me.Controls.Add(Me.MinimizeButton)
         Me.Controls.Add(Me.CloseButton)
-        Me.Controls.Add(Me.PictureBoxControl)
-        Me.Controls.Add(Me.Label3Control)
-        Me.Controls.Add(Me.Label1Control)
-        Me.Controls.Add(Me.ProgressBarControl)
+        Me.Controls.Add(Me.LogoPicture)
+        Me.Controls.Add(Me.DetailLabel)
+        Me.Controls.Add(Me.StatusLabel)
+        Me.Controls.Add(Me.DownloadProgressBar)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.Name = "principal"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "Actualizaciones DRARODEX 2.0"
         Me.TopMost = True
-        CType(Me.PictureBoxControl, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.LogoPicture, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
         Me.PerformLayout()
 
     End Sub
-    Friend WithEvents ProgressBarControl As System.Windows.Forms.ProgressBar
-    Friend WithEvents Label1Control As System.Windows.Forms.Label
-    Friend WithEvents Label3Control As System.Windows.Forms.Label
-    Friend WithEvents NotifyIconControl As System.Windows.Forms.NotifyIcon
-    Friend WithEvents PictureBoxControl As System.Windows.Forms.PictureBox
+    Friend WithEvents DownloadProgressBar As System.Windows.Forms.ProgressBar
+    Friend WithEvents StatusLabel As System.Windows.Forms.Label
+    Friend WithEvents DetailLabel As System.Windows.Forms.Label
+    Friend WithEvents TrayIcon As System.Windows.Forms.NotifyIcon
+    Friend WithEvents LogoPicture As System.Windows.Forms.PictureBox
     Friend WithEvents CloseButton As System.Windows.Forms.Button
     Friend WithEvents MinimizeButton As System.Windows.Forms.Button
 End Class

@@ -17,7 +17,7 @@ Public Class principal
     Public Shared enviePush As Boolean = False
     Private Sub principal_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         ConfigReader.escribir_log("El programa de actualizaciones [se ejecutó Correctamente]", "Log_Actualizaciones")
-        NotifyIconControl.Visible = True
+        TrayIcon.Visible = True
         ServerGateway.inicializar()
 
         Dim minimizarDespues As String
@@ -50,24 +50,24 @@ Public Class principal
             id_terminal = 0
         End If
 
-        Label1Control.Text = "Comprobando Versiones"
+        StatusLabel.Text = "Comprobando Versiones"
 
 
         If ConfigReader.leer_valor("ip_ws") <> String.Empty Then ip_ws = ConfigReader.leer_valor("ip_ws")
         ServerGateway.pause(0.001)
-        Dim xm2 = ServerGateway.Descargar("http://" + ip_ws + "/cajero_spay_2111/archivos/version_dv.spay?random=" + CStr(id_terminal), 5, "Error al buscar actualizaciones, se cerrará el programa.")
-        Dim xm3 As String = ServerGateway.Descompress(xm2) 'Esta línea descomprime el documento XML.
-        If xm3.StartsWith("ERR") Then
-            MsgBox(Mid(xm3, 4) + " Se cerrará el programa.")
-            NotifyIconControl.Visible = False
-            NotifyIconControl.Dispose()
+        Dim respuestaComprimida = ServerGateway.Descargar("http://" + ip_ws + "/cajero_spay_2111/archivos/version_dv.spay?random=" + CStr(id_terminal), 5, "Error al buscar actualizaciones, se cerrará el programa.")
+        Dim versionesXml As String = ServerGateway.Descomprimir(respuestaComprimida) 'Esta línea descomprime el documento XML.
+        If versionesXml.StartsWith("ERR") Then
+            MsgBox(Mid(versionesXml, 4) + " Se cerrará el programa.")
+            TrayIcon.Visible = False
+            TrayIcon.Dispose()
             End
         End If
         ServerGateway.pause(0.001)
-        Dim desXML As New XmlSerializer(GetType(estructuras.version_sistemas))
+        Dim serializador As New XmlSerializer(GetType(estructuras.version_sistemas))
         'Codigo para leer la estructura XML
-        Dim sr As New StringReader(xm3)
-        Dim archivo_xml As estructuras.version_sistemas = DirectCast(desXML.Deserialize(sr), estructuras.version_sistemas)
+        Dim sr As New StringReader(versionesXml)
+        Dim archivo_xml As estructuras.version_sistemas = DirectCast(serializador.Deserialize(sr), estructuras.version_sistemas)
         '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
         '''''''''''''''''''''''''''''''''''''''''Drarodex
         '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
@@ -82,18 +82,18 @@ Public Class principal
             End If
 
             'Si la versión actual es MENOR a la nueva se ejecuta la actualización.
-            If archivo_xml.Drarodex > version_actual_drarodex Or Not System.IO.File.Exists(Application.StartupPath + "\Drarodex.exe") = True Then
-                Label1Control.Text = "Descargando nueva versión de Drarodex"
-                Label3Control.Text = "Del 0% al Finalizar"
+            If archivo_xml.Drarodex > version_actual_drarodex Or Not System.IO.File.Exists(Application.StartupPath + "\Drarodex.exe") Then
+                StatusLabel.Text = "Descargando nueva versión de Drarodex"
+                DetailLabel.Text = "Del 0% al Finalizar"
                 '''''''''''''''''''''''''''''Descargo el archivo de la versión
                 ServerGateway.pause(0.01)
-                Dim WebClient As New System.Net.WebClient
-                AddHandler WebClient.DownloadProgressChanged, AddressOf Me.WebClient_DownloadProgressChanged
-                Dim descarga = WebClient.DownloadFileTaskAsync(New Uri(archivo_xml.Drarodex_url), Application.StartupPath + "\Drarodex.tmp")
+                Dim descargador As New System.Net.WebClient
+                AddHandler descargador.DownloadProgressChanged, AddressOf Me.WebClient_DownloadProgressChanged
+                Dim descarga = descargador.DownloadFileTaskAsync(New Uri(archivo_xml.Drarodex_url), Application.StartupPath + "\Drarodex.tmp")
                 While Not descarga.IsCompleted
                     ServerGateway.pause(0.1)
                 End While
-                RemoveHandler WebClient.DownloadProgressChanged, AddressOf WebClient_DownloadProgressChanged
+                RemoveHandler descargador.DownloadProgressChanged, AddressOf WebClient_DownloadProgressChanged
                 descarga.Wait() 'Si la descarga falló, lanza su error y el Drarodex.exe instalado queda intacto.
                 File.Copy(Application.StartupPath + "\Drarodex.tmp", Application.StartupPath + "\Drarodex.exe", True)
                 File.Delete(Application.StartupPath + "\Drarodex.tmp")
@@ -109,25 +109,24 @@ Public Class principal
         MinimizeButton.Enabled = False
 
 
-        Label1Control.Text = "Ejecutando DVLinea..."
+        StatusLabel.Text = "Ejecutando DVLinea..."
         ServerGateway.pause(0.01)
         If System.IO.File.Exists(Application.StartupPath + "\Drarodex.exe") Then
             Shell(Application.StartupPath + "\Drarodex.exe", AppWinStyle.MinimizedFocus)
         Else
             MsgBox("El progama DVLinea no se encuentra instalado. A es necesario el programa para hacer ventas y activaciones.")
         End If
-        NotifyIconControl.Visible = False
-        NotifyIconControl.Dispose()
+        TrayIcon.Visible = False
+        TrayIcon.Dispose()
         End
 
     End Sub
     Private Sub WebClient_DownloadProgressChanged(ByVal sender As Object, ByVal e As System.Net.DownloadProgressChangedEventArgs)
-        Dim percentage As Integer = e.ProgressPercentage
-        ProgressBarControl.Value = percentage
+        DownloadProgressBar.Value = e.ProgressPercentage
     End Sub
     Private Sub Bcerrar_Click(sender As System.Object, e As System.EventArgs) Handles CloseButton.Click
-        NotifyIconControl.Visible = False
-        NotifyIconControl.Dispose()
+        TrayIcon.Visible = False
+        TrayIcon.Dispose()
         End
     End Sub
 
@@ -135,7 +134,7 @@ Public Class principal
         MyBase.Visible = False
     End Sub
 
-    Private Sub Nicon_MouseDoubleClick(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles NotifyIconControl.MouseDoubleClick
+    Private Sub Nicon_MouseDoubleClick(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles TrayIcon.MouseDoubleClick
         Me.Visible = True
     End Sub
 End Class

@@ -29,8 +29,8 @@ Public Class ReglasTests
     End Sub
 
     <Fact>
-    Public Sub Descompress_DevuelveElTextoDelServidor()
+    Public Sub Descomprimir_DevuelveElTextoDelServidor()
         Dim texto = "<version_sistemas>ñandú</version_sistemas>"
-        Assert.Equal(texto, ServerGateway.Descompress(ServidorPruebas.Servidor.Comprimir(texto)))
+        Assert.Equal(texto, ServerGateway.Descomprimir(ServidorPruebas.Servidor.Comprimir(texto)))
     End Sub
 End Class
