@@ -2,7 +2,7 @@ Imports System.Data.Odbc
 Imports System.Diagnostics
 Imports System.Reflection
 
-' Servicios (G4, G6, G9), impresoras (G8) y recibos (G15): base "pay", stand-in ServidorPruebas y cola CUPS "PDF".
+' Servicios, impresoras y recibos: base "pay", stand-in ServidorPruebas y cola CUPS "PDF".
 Public Class ServiciosTests
     Implements IDisposable
     Private ReadOnly ini As String = Path.Combine(Application.StartupPath, "config.ini")
