@@ -42,20 +42,20 @@ Public NotInheritable Class PinpadSerialLink
     ''' <summary>
     ''' registra la trama y la envia al pinpad
     ''' </summary>
-    ''' <param name="accion">trama a enviar</param>
+    ''' <param name="trama">trama a enviar</param>
     ''' <returns>bool</returns>
-    Public Shared Function WriteRequest(accion As String) As Boolean
+    Public Shared Function WriteRequest(trama As String) As Boolean
         Try
             ' Requests and replies share one folio counter. The newest entry is always the one at
             ' CurrentFolio.
             SyncLock ResponseBuffer
                 variablesGlobales.CurrentFolio = variablesGlobales.CurrentFolio + 1
-                variablesGlobales.FolioDescriptions.Add(variablesGlobales.CurrentFolio, StringTable.ResolveString(18839729) & accion)
+                variablesGlobales.FolioDescriptions.Add(variablesGlobales.CurrentFolio, StringTable.ResolveString(18839729) & trama)
                 ResponseBuffer.Clear()
             End SyncLock
             ' The request is held as hex text and is converted to characters before writing, using
             ' the port's Default encoding.
-            variablesGlobales.PinPadPort.Write(AppHelpers.HexToAscii(accion))
+            variablesGlobales.PinPadPort.Write(AppHelpers.HexToAscii(trama))
             Return True
         Catch ex As Exception
             AppHelpers.ShowError(String.Empty, ex.ToString)
@@ -92,10 +92,10 @@ Public NotInheritable Class PinpadSerialLink
     Public Shared Function EnsurePortReady() As Boolean
         WriteRequest(StringTable.ResolveString(18814338))
         ' Polling every 0.02 s for up to 3 s gives about 150 checks.
-        Dim respuesta As DateTime = DateTime.Now.AddSeconds(3)
+        Dim limite As DateTime = DateTime.Now.AddSeconds(3)
         ' The loop watches only the newest folio entry. ReadIncomingBytes adds a new entry for
         ' each non-empty read, so any later write or read replaces what is compared here.
-        While LatestFolioDescription() <> StringTable.ResolveString(18839742) And (DateTime.Now < respuesta)
+        While LatestFolioDescription() <> StringTable.ResolveString(18839742) And (DateTime.Now < limite)
             AppHelpers.Wait(0.02)
         End While
 
@@ -116,17 +116,17 @@ Public NotInheritable Class PinpadSerialLink
     ''' <summary>
     ''' envia mensaje al pinpad esperando un ack
     ''' </summary>
-    ''' <param name="accion">mensaje a enviar</param>
-    Public Shared Function ExchangeMessage(ByVal accion As String) As String
-        Dim cad As String
+    ''' <param name="trama">mensaje a enviar</param>
+    Public Shared Function ExchangeMessage(ByVal trama As String) As String
+        Dim respuestaPinpad As String
         If EnsurePortReady() = False Then
             Return StringTable.ResolveString(18835269)
 
         End If
 
         ' The prefix is added only when missing, so callers may pass frames with or without it.
-        If accion.StartsWith(StringTable.ResolveString(18814330)) = False Then accion = StringTable.ResolveString(18814330) & accion
-        Call WriteRequest(accion)
+        If trama.StartsWith(StringTable.ResolveString(18814330)) = False Then trama = StringTable.ResolveString(18814330) & trama
+        Call WriteRequest(trama)
         ' This waits with no deadline until the buffer holds something other than empty or the
         ' acknowledgement string sent at the end.
         While BufferedResponse() = String.Empty Or BufferedResponse() = StringTable.ResolveString(18830114)
@@ -135,29 +135,29 @@ Public NotInheritable Class PinpadSerialLink
 
         ' The extra 0.1 s lets the rest of a frame arrive after its first bytes.
         AppHelpers.Wait(0.1)
-        cad = BufferedResponse()
+        respuestaPinpad = BufferedResponse()
         ' One byte is two characters, so only replies longer than one byte get the
         ' acknowledgement.
-        If cad.Length > 2 Then WriteRequest(StringTable.ResolveString(18830114))
+        If respuestaPinpad.Length > 2 Then WriteRequest(StringTable.ResolveString(18830114))
         ' Mid is 1-based, so starting at 3 drops the first two characters, which is one byte.
-        If cad.StartsWith(StringTable.ResolveString(18835282)) = True Then cad = Mid(cad.ToString(), 3).ToString()
-        Return cad
+        If respuestaPinpad.StartsWith(StringTable.ResolveString(18835282)) = True Then respuestaPinpad = Mid(respuestaPinpad.ToString(), 3).ToString()
+        Return respuestaPinpad
     End Function
 
     ''' <summary>
     ''' envia los datos al pinpad en varias tramas, esperando confirmacion de cada una
     ''' </summary>
-    ''' <param name="accion">datos a enviar</param>
+    ''' <param name="datos">datos a enviar</param>
     ''' <returns>bool o false</returns>
-    Public Shared Function SendTransactionData(ByVal accion As String) As Boolean
+    Public Shared Function SendTransactionData(ByVal datos As String) As Boolean
         If EnsurePortReady() = False Then Return False
 
         WriteRequest(ResourceStrings.QuaternaryText)
 
         ' Request log entries start with the same text WriteRequest adds. Each loop waits up to
         ' 3 s, as EnsurePortReady does, for a reply entry to follow the request.
-        Dim respuesta As DateTime = DateTime.Now.AddSeconds(3)
-        While LatestFolioDescription().StartsWith(StringTable.ResolveString(18839729)) And (DateTime.Now < respuesta)
+        Dim limite As DateTime = DateTime.Now.AddSeconds(3)
+        While LatestFolioDescription().StartsWith(StringTable.ResolveString(18839729)) And (DateTime.Now < limite)
             AppHelpers.Wait(0.05)
         End While
 
@@ -165,16 +165,16 @@ Public NotInheritable Class PinpadSerialLink
             Return False
         End If
 
-        Dim res As String = StringTable.ResolveString(18835289) & AppHelpers.AsciiToHex(accion) & StringTable.ResolveString(18814233)
+        Dim tramaDatos As String = StringTable.ResolveString(18835289) & AppHelpers.AsciiToHex(datos) & StringTable.ResolveString(18814233)
         ' The prefix is added after the checksum, so the checksum excludes it. VerifyFrameChecksum
         ' skips it the same way.
-        res = StringTable.ResolveString(18814330) & res & ComputeXorChecksum(res)
+        tramaDatos = StringTable.ResolveString(18814330) & tramaDatos & ComputeXorChecksum(tramaDatos)
 
         'enviamos a pinpad
-        Call WriteRequest(res)
+        Call WriteRequest(tramaDatos)
 
-        respuesta = DateTime.Now.AddSeconds(3)
-        While LatestFolioDescription().StartsWith(StringTable.ResolveString(18839729)) And (DateTime.Now < respuesta)
+        limite = DateTime.Now.AddSeconds(3)
+        While LatestFolioDescription().StartsWith(StringTable.ResolveString(18839729)) And (DateTime.Now < limite)
             AppHelpers.Wait(0.05)
         End While
 
@@ -182,13 +182,13 @@ Public NotInheritable Class PinpadSerialLink
             Return False
         End If
 
-        Dim des As String = StringTable.ResolveString(18835306) & AppHelpers.AsciiToHex(StringTable.ResolveString(18835313)) & StringTable.ResolveString(18814233)
-        des = StringTable.ResolveString(18814330) & des & ComputeXorChecksum(des)
+        Dim tramaFinal As String = StringTable.ResolveString(18835306) & AppHelpers.AsciiToHex(StringTable.ResolveString(18835313)) & StringTable.ResolveString(18814233)
+        tramaFinal = StringTable.ResolveString(18814330) & tramaFinal & ComputeXorChecksum(tramaFinal)
 
-        Call WriteRequest(des)
+        Call WriteRequest(tramaFinal)
 
-        respuesta = DateTime.Now.AddSeconds(3)
-        While LatestFolioDescription().StartsWith(StringTable.ResolveString(18839729)) And (DateTime.Now < respuesta)
+        limite = DateTime.Now.AddSeconds(3)
+        While LatestFolioDescription().StartsWith(StringTable.ResolveString(18839729)) And (DateTime.Now < limite)
             AppHelpers.Wait(0.05)
         End While
 
@@ -225,19 +225,19 @@ Public NotInheritable Class PinpadSerialLink
 
         ' Each byte is formatted with the same format string ComputeXorChecksum uses for its
         ' result, so replies and checksums compare as text.
-        Dim temp As String
+        Dim lectura As String
 
         Try
 
             'setiamos a entero la cadena 
-            temp = String.Empty
+            lectura = String.Empty
 
             'si el puerto esta configurado entonces
             While variablesGlobales.PinPadPort.BytesToRead > 0
 
                 'le pasamos al acumulador Temporal los bytes leidos por el puerto serial para convertirlos 
                 'a string
-                temp = temp + variablesGlobales.PinPadPort.ReadByte().ToString(StringTable.ResolveString(18830405))
+                lectura = lectura + variablesGlobales.PinPadPort.ReadByte().ToString(StringTable.ResolveString(18830405))
 
 
             End While
@@ -246,19 +246,19 @@ Public NotInheritable Class PinpadSerialLink
             ' under the same lock that WriteRequest and the waiting loops take.
             SyncLock ResponseBuffer
                 'Añade a la pila la conversion de los bytes
-                ResponseBuffer.Append(temp)
+                ResponseBuffer.Append(lectura)
 
                 ' Only a non-empty read creates a folio entry, so the waiting loops advance only when
                 ' data arrived.
-                If temp <> String.Empty Then
+                If lectura <> String.Empty Then
 
                     variablesGlobales.CurrentFolio = variablesGlobales.CurrentFolio + 1
                     ' The first byte is dropped from the log entry only. ResponseBuffer keeps the full
                     ' read.
-                    If temp.StartsWith(StringTable.ResolveString(18835282)) = True Then
-                        temp = Mid(temp, 3).ToString()
+                    If lectura.StartsWith(StringTable.ResolveString(18835282)) = True Then
+                        lectura = Mid(lectura, 3).ToString()
                     End If
-                    variablesGlobales.FolioDescriptions.Add(variablesGlobales.CurrentFolio, StringTable.ResolveString(18835200) & temp)
+                    variablesGlobales.FolioDescriptions.Add(variablesGlobales.CurrentFolio, StringTable.ResolveString(18835200) & lectura)
 
                 End If
             End SyncLock
@@ -292,18 +292,18 @@ Public NotInheritable Class PinpadSerialLink
     Public Shared Function FindPinpadPort() As Boolean
 
 
-        For Each Item As String In My.Computer.Ports.SerialPortNames
+        For Each puerto As String In My.Computer.Ports.SerialPortNames
             ' The candidate port name is stored first, because ConfigurePort reads the port name
             ' from this same setting.
-            AppSettings.IniValue(StringTable.ResolveString(18835430), Item)
-            Dim cad As String = SendAndReadResponse(ResourceStrings.PrimaryText)
+            AppSettings.IniValue(StringTable.ResolveString(18835430), puerto)
+            Dim respuestaPinpad As String = SendAndReadResponse(ResourceStrings.PrimaryText)
             Dim datos As String = String.Empty
-            If cad.StartsWith(StringTable.ResolveString(18835444)) = True Then
-                If cad.StartsWith(StringTable.ResolveString(18835351)) = True Then
+            If respuestaPinpad.StartsWith(StringTable.ResolveString(18835444)) = True Then
+                If respuestaPinpad.StartsWith(StringTable.ResolveString(18835351)) = True Then
                     AppHelpers.Wait(1)
                 End If
 
-                datos = AppHelpers.HexToAscii(cad)
+                datos = AppHelpers.HexToAscii(respuestaPinpad)
 
                 If datos.Contains(variablesGlobales.CurrentSession.serie_pinpad) = False Then
 
@@ -461,16 +461,16 @@ Public NotInheritable Class PinpadSerialLink
         Return String.Empty
     End Function
     Public Shared Function ExtractTokenE2(ByVal buffer As String) As Boolean
-        Dim pos, [long] As Integer
+        Dim pos, longitud As Integer
         If buffer.Contains(StringTable.ResolveString(18834509)) = True Then
             pos = InStr(buffer, StringTable.ResolveString(18834509))
             ' The byte count is the two characters just before the tag, combined with the same
             ' prefix HexToDecimalString uses, then doubled because each byte takes two characters.
             ' For example, a count of 12 bytes takes 24 characters. The tag must start at position
             ' 3 or later, because Mid raises an error for a start below 1.
-            [long] = CInt(StringTable.ResolveString(18834530) & Mid(buffer, pos - 2, 2)) * 2
+            longitud = CInt(StringTable.ResolveString(18834530) & Mid(buffer, pos - 2, 2)) * 2
             ' The token is taken from the tag onward, so it includes the tag itself.
-            principal.CurrentTransaction.tokenE2 = Mid(buffer, pos, [long])
+            principal.CurrentTransaction.tokenE2 = Mid(buffer, pos, longitud)
 
             Return True
         End If
@@ -480,11 +480,11 @@ Public NotInheritable Class PinpadSerialLink
     ''' This has the same body as ExtractTokenE2.
     ''' </summary>
     Public Shared Function ExtractTokenE2Fallback(ByVal buffer As String) As Boolean
-        Dim pos, [long] As Integer
+        Dim pos, longitud As Integer
         If buffer.Contains(StringTable.ResolveString(18834509)) = True Then
             pos = InStr(buffer, StringTable.ResolveString(18834509))
-            [long] = CInt(StringTable.ResolveString(18834530) & Mid(buffer, pos - 2, 2)) * 2
-            principal.CurrentTransaction.tokenE2 = Mid(buffer, pos, [long])
+            longitud = CInt(StringTable.ResolveString(18834530) & Mid(buffer, pos - 2, 2)) * 2
+            principal.CurrentTransaction.tokenE2 = Mid(buffer, pos, longitud)
 
             Return True
         End If
@@ -539,10 +539,10 @@ Public NotInheritable Class PinpadSerialLink
         Dim comando As String = StringTable.ResolveString(18834495) & espares & dia & fec & tipo_pago & monto & StringTable.ResolveString(18834636)
         ' The checksum covers the whole command, including its first part.
         comando &= ComputeXorChecksum(comando)
-        Dim reintento As Date = DateTime.Now
+        Dim horaInicio As Date = DateTime.Now
         ' With IntentosLectura at 0 or below, the loop never runs and the default reason after it
         ' is used.
-        For cont As Integer = 1 To variablesGlobales.CurrentSession.IntentosLectura
+        For intento As Integer = 1 To variablesGlobales.CurrentSession.IntentosLectura
             principal.CurrentTransaction.respuestaC51 = ExchangeMessage(comando)
             ' The status is the four hex characters at zero-based offset 8 (characters 9 to 12),
             ' decoded to two ASCII characters. A reply shorter than 12 characters makes Substring
@@ -550,7 +550,7 @@ Public NotInheritable Class PinpadSerialLink
             principal.CurrentTransaction.statusRespuestaC51 = AppHelpers.HexToAscii(principal.CurrentTransaction.respuestaC51.Substring(8, 4))
 
             'Si a los 5 minutos no ha habido respuesta, abortar
-            If DateDiff(DateInterval.Minute, reintento, DateTime.Now) >= 5 Then
+            If DateDiff(DateInterval.Minute, horaInicio, DateTime.Now) >= 5 Then
                 principal.CurrentTransaction.statusRespuestaC51 = StringTable.ResolveString(18830114)
             End If
             Select Case principal.CurrentTransaction.statusRespuestaC51.ToString()
@@ -561,17 +561,17 @@ Public NotInheritable Class PinpadSerialLink
                     ' The two characters 4 places after the tag give a byte count, doubled to a
                     ' character count. The value starts 6 places after the tag. If the tag is
                     ' absent, InStr returns 0, so both reads fall at the start of the reply.
-                    Dim P_pos As Integer = HexToDecimalString(Mid(principal.CurrentTransaction.respuestaC51, InStr(principal.CurrentTransaction.respuestaC51, StringTable.ResolveString(18834621)) + 4, 2)) * 2
-                    Dim P_long As String = Mid(principal.CurrentTransaction.respuestaC51, InStr(principal.CurrentTransaction.respuestaC51, StringTable.ResolveString(18834621)) + 6, P_pos)
+                    Dim longitudEmisor As Integer = HexToDecimalString(Mid(principal.CurrentTransaction.respuestaC51, InStr(principal.CurrentTransaction.respuestaC51, StringTable.ResolveString(18834621)) + 4, 2)) * 2
+                    Dim emisorHex As String = Mid(principal.CurrentTransaction.respuestaC51, InStr(principal.CurrentTransaction.respuestaC51, StringTable.ResolveString(18834621)) + 6, longitudEmisor)
                     ' An empty value at the first tag makes the issuer come from the second tag,
                     ' using offsets 8 and 10 instead.
-                    If P_long <> String.Empty Then
-                        principal.CurrentTransaction.emisor = AppHelpers.HexToAscii(P_long)
+                    If emisorHex <> String.Empty Then
+                        principal.CurrentTransaction.emisor = AppHelpers.HexToAscii(emisorHex)
 
                     Else
-                        Dim E_pos As Integer = HexToDecimalString(Mid(principal.CurrentTransaction.respuestaC51, InStr(principal.CurrentTransaction.respuestaC51, StringTable.ResolveString(18834248)) + 8, 2)) * 2
-                        Dim E_long As String = Mid(principal.CurrentTransaction.respuestaC51, InStr(principal.CurrentTransaction.respuestaC51, StringTable.ResolveString(18834248)) + 10, E_pos)
-                        principal.CurrentTransaction.emisor = AppHelpers.HexToAscii(E_long)
+                        Dim longitudEmisorAlterno As Integer = HexToDecimalString(Mid(principal.CurrentTransaction.respuestaC51, InStr(principal.CurrentTransaction.respuestaC51, StringTable.ResolveString(18834248)) + 8, 2)) * 2
+                        Dim emisorHexAlterno As String = Mid(principal.CurrentTransaction.respuestaC51, InStr(principal.CurrentTransaction.respuestaC51, StringTable.ResolveString(18834248)) + 10, longitudEmisorAlterno)
+                        principal.CurrentTransaction.emisor = AppHelpers.HexToAscii(emisorHexAlterno)
 
                     End If
                     principal.CurrentTransaction.causaDenegada = String.Empty
@@ -606,7 +606,7 @@ Public NotInheritable Class PinpadSerialLink
                     principal.CurrentTransaction.causaDenegada = StringTable.ResolveString(18834358)
                     ' This status is retried on earlier attempts. Only on the last attempt is the
                     ' closing command sent and its reply kept in C54FinalPinPad.
-                    If cont = variablesGlobales.CurrentSession.IntentosLectura Then
+                    If intento = variablesGlobales.CurrentSession.IntentosLectura Then
                         principal.CurrentTransaction.C54FinalPinPad = ExchangeMessage(StringTable.ResolveString(18812160))
                         Return False
                     End If
@@ -720,10 +720,10 @@ Public NotInheritable Class PinpadSerialLink
             Return StringTable.ResolveString(18833573)
         End If
 
-        Dim res As String = StringTable.ResolveString(18837332) & AppHelpers.AsciiToHex(principal.CurrentTransaction.tokenET) & StringTable.ResolveString(18814233)
-        res = StringTable.ResolveString(18814330) & res & ComputeXorChecksum(res)
+        Dim trama As String = StringTable.ResolveString(18837332) & AppHelpers.AsciiToHex(principal.CurrentTransaction.tokenET) & StringTable.ResolveString(18814233)
+        trama = StringTable.ResolveString(18814330) & trama & ComputeXorChecksum(trama)
 
-        Dim lect_pinpad As String = ExchangeMessage(res)
+        Dim lect_pinpad As String = ExchangeMessage(trama)
         If lect_pinpad.Contains(StringTable.ResolveString(18837345)) Then
             Return StringTable.ResolveString(18837366)
 
@@ -741,24 +741,24 @@ Public NotInheritable Class PinpadSerialLink
         ' There are two frame forms. With this prefix, the text starts at position 5. For example,
         ' a 20-character frame gives text at positions 5 to 18 and a checksum at 19 to 20.
         If Lectura_pinpad.ToString.Trim.StartsWith(StringTable.ResolveString(18835282)) Then
-            Dim TEXTO, CONTROL, PATH As String
-            TEXTO = Mid(Lectura_pinpad.ToString.Trim, 5, Lectura_pinpad.ToString.Length - 6)
-            CONTROL = Mid(Lectura_pinpad.ToString.Trim, Lectura_pinpad.ToString.Length - 1, 2)
-            PATH = ComputeXorChecksum(TEXTO)
-            If CONTROL = PATH Then
+            Dim texto, checksumRecibido, checksumCalculado As String
+            texto = Mid(Lectura_pinpad.ToString.Trim, 5, Lectura_pinpad.ToString.Length - 6)
+            checksumRecibido = Mid(Lectura_pinpad.ToString.Trim, Lectura_pinpad.ToString.Length - 1, 2)
+            checksumCalculado = ComputeXorChecksum(texto)
+            If checksumRecibido = checksumCalculado Then
                 Return True
             Else
                 Return False
             End If
 
         ElseIf Lectura_pinpad.ToString.Trim.StartsWith(StringTable.ResolveString(18814330)) Then
-            Dim TEXTO2, CONTROL2, PATH2 As String
+            Dim texto, checksumRecibido, checksumCalculado As String
             ' With this prefix, the text starts at position 3. For example, a 20-character frame
             ' gives text at positions 3 to 18 and a checksum at 19 to 20.
-            TEXTO2 = Mid(Lectura_pinpad.ToString.Trim, 3, Lectura_pinpad.ToString.Length - 4)
-            CONTROL2 = Mid(Lectura_pinpad.ToString.Trim, Lectura_pinpad.ToString.Length - 1, 2)
-            PATH2 = ComputeXorChecksum(TEXTO2)
-            If CONTROL2 = PATH2 Then
+            texto = Mid(Lectura_pinpad.ToString.Trim, 3, Lectura_pinpad.ToString.Length - 4)
+            checksumRecibido = Mid(Lectura_pinpad.ToString.Trim, Lectura_pinpad.ToString.Length - 1, 2)
+            checksumCalculado = ComputeXorChecksum(texto)
+            If checksumRecibido = checksumCalculado Then
                 Return True
             Else
                 Return False
@@ -772,24 +772,24 @@ Public NotInheritable Class PinpadSerialLink
     ''' <summary>
     ''' aplica la funcion xor
     ''' </summary>
-    ''' <param name="bytes">cadena a validar</param>
-    Public Shared Function ComputeXorChecksum(ByVal bytes As String) As String
+    ''' <param name="tramaHex">cadena a validar</param>
+    Public Shared Function ComputeXorChecksum(ByVal tramaHex As String) As String
         Dim validador As Integer = 0
-        Dim val As String = bytes
+        Dim digitos As String = tramaHex
         ' This text is removed before parsing. What remains must have even length, or Substring
         ' throws on the last character.
-        If bytes <> String.Empty Then val = bytes.Replace(StringTable.ResolveString(18823757), String.Empty)
-        Dim etx_checksum As String
-        'get ascci code of bytes
-        For i As Integer = 0 To val.Length - 1 Step 2
+        If tramaHex <> String.Empty Then digitos = tramaHex.Replace(StringTable.ResolveString(18823757), String.Empty)
+        Dim caracteres As String
+        'get ascci code of tramaHex
+        For i As Integer = 0 To digitos.Length - 1 Step 2
             ' Each pair of hex digits becomes one character code from 0 to 255, so Convert.ToByte
             ' below cannot overflow.
-            etx_checksum += Convert.ToChar(Integer.Parse(val.Substring(i, 2), System.Globalization.NumberStyles.HexNumber))
+            caracteres += Convert.ToChar(Integer.Parse(digitos.Substring(i, 2), System.Globalization.NumberStyles.HexNumber))
 
         Next
 
         ' For example, pairs 02, 31 and 03 give 2 Xor 49 Xor 3 = 48.
-        For Each c As Char In etx_checksum
+        For Each c As Char In caracteres
             validador = validador Xor Convert.ToByte(c)
 
         Next
@@ -798,11 +798,11 @@ Public NotInheritable Class PinpadSerialLink
     End Function
 
 
-    Public Shared Function HexToDecimalString(ByVal cad As String) As String
+    Public Shared Function HexToDecimalString(ByVal hexTexto As String) As String
 
-        If cad.Length > 0 Then
+        If hexTexto.Length > 0 Then
             ' The empty case returns an empty string rather than a number.
-            Return CStr(CInt(StringTable.ResolveString(18834530) & cad))
+            Return CStr(CInt(StringTable.ResolveString(18834530) & hexTexto))
         Else
             Return String.Empty
         End If
