@@ -22,7 +22,7 @@ Public NotInheritable Class PinpadSerialLink
         Try
 
             'Si hay un puerto abierto se envia un comando al pinpad
-            If variablesGlobales.CurrentFolio > 0 And variablesGlobales.PinPadPort.IsOpen = True Then WriteRequest(StringTable.ResolveString(18812160))
+            If variablesGlobales.CurrentFolio > 0 And variablesGlobales.PinPadPort.IsOpen Then WriteRequest(StringTable.ResolveString(18812160))
 
             'Verificando puertos activos
             WaitForPinpadPort()
@@ -74,7 +74,7 @@ Public NotInheritable Class PinpadSerialLink
             ' Each AddHandler needs a matching RemoveHandler, or ReadIncomingBytes runs once per
             ' attachment on each event.
             RemoveHandler variablesGlobales.PinPadPort.DataReceived, AddressOf ReadIncomingBytes
-            If variablesGlobales.PinPadPort.IsOpen = True Then
+            If variablesGlobales.PinPadPort.IsOpen Then
                 variablesGlobales.PinPadPort.Close()
             End If
 
@@ -140,7 +140,7 @@ Public NotInheritable Class PinpadSerialLink
         ' acknowledgement.
         If respuestaPinpad.Length > 2 Then WriteRequest(StringTable.ResolveString(18830114))
         ' Mid is 1-based, so starting at 3 drops the first two characters, which is one byte.
-        If respuestaPinpad.StartsWith(StringTable.ResolveString(18835282)) = True Then respuestaPinpad = Mid(respuestaPinpad.ToString(), 3).ToString()
+        If respuestaPinpad.StartsWith(StringTable.ResolveString(18835282)) Then respuestaPinpad = Mid(respuestaPinpad, 3)
         Return respuestaPinpad
     End Function
 
@@ -255,8 +255,8 @@ Public NotInheritable Class PinpadSerialLink
                     variablesGlobales.CurrentFolio = variablesGlobales.CurrentFolio + 1
                     ' The first byte is dropped from the log entry only. ResponseBuffer keeps the full
                     ' read.
-                    If lectura.StartsWith(StringTable.ResolveString(18835282)) = True Then
-                        lectura = Mid(lectura, 3).ToString()
+                    If lectura.StartsWith(StringTable.ResolveString(18835282)) Then
+                        lectura = Mid(lectura, 3)
                     End If
                     variablesGlobales.FolioDescriptions.Add(variablesGlobales.CurrentFolio, StringTable.ResolveString(18835200) & lectura)
 
@@ -298,8 +298,8 @@ Public NotInheritable Class PinpadSerialLink
             AppSettings.IniValue(StringTable.ResolveString(18835430), puerto)
             Dim respuestaPinpad As String = SendAndReadResponse(ResourceStrings.PrimaryText)
             Dim datos As String = String.Empty
-            If respuestaPinpad.StartsWith(StringTable.ResolveString(18835444)) = True Then
-                If respuestaPinpad.StartsWith(StringTable.ResolveString(18835351)) = True Then
+            If respuestaPinpad.StartsWith(StringTable.ResolveString(18835444)) Then
+                If respuestaPinpad.StartsWith(StringTable.ResolveString(18835351)) Then
                     AppHelpers.Wait(1)
                 End If
 
@@ -312,12 +312,12 @@ Public NotInheritable Class PinpadSerialLink
                     ' still succeeds.
                     If variablesGlobales.CurrentSession.id_terminal > variablesGlobales.CurrentSession.terminal_serie_Q8 Then
 
-                        If datos.Contains(StringTable.ResolveString(18835008)) = True Then
+                        If datos.Contains(StringTable.ResolveString(18835008)) Then
 
                             ' Mid(datos, 43, 11) and Mid(datos, 44, 10) both end at position 53.
                             ' They differ only in where the shown serial starts.
                             AppHelpers.SendAlert(StringTable.ResolveString(18835017) & Mid(datos, 43, 11) & StringTable.ResolveString(18835061) & variablesGlobales.CurrentSession.serie_pinpad, StringTable.ResolveString(18822864), StringTable.ResolveString(18822884), StringTable.ResolveString(18818222), StringTable.ResolveString(18811711))
-                        ElseIf datos.Contains(StringTable.ResolveString(18835200)) = True Then
+                        ElseIf datos.Contains(StringTable.ResolveString(18835200)) Then
 
                             AppHelpers.SendAlert(StringTable.ResolveString(18835017) & Mid(datos, 44, 10) & StringTable.ResolveString(18835061) & variablesGlobales.CurrentSession.serie_pinpad, StringTable.ResolveString(18822864), StringTable.ResolveString(18822884), StringTable.ResolveString(18818222), StringTable.ResolveString(18811711))
 
@@ -330,10 +330,10 @@ Public NotInheritable Class PinpadSerialLink
 
                         Application.Exit()
                     Else
-                        If datos.Contains(StringTable.ResolveString(18835008)) = True Then
+                        If datos.Contains(StringTable.ResolveString(18835008)) Then
 
                             AppHelpers.SendAlert(StringTable.ResolveString(18834761) & Mid(datos, 43, 11) & StringTable.ResolveString(18835061) & variablesGlobales.CurrentSession.serie_pinpad, StringTable.ResolveString(18822864), StringTable.ResolveString(18818204), StringTable.ResolveString(18818222), StringTable.ResolveString(18811711))
-                        ElseIf datos.Contains(StringTable.ResolveString(18835200)) = True Then
+                        ElseIf datos.Contains(StringTable.ResolveString(18835200)) Then
 
                             AppHelpers.SendAlert(StringTable.ResolveString(18834761) & Mid(datos, 44, 10) & StringTable.ResolveString(18835061) & variablesGlobales.CurrentSession.serie_pinpad, StringTable.ResolveString(18822864), StringTable.ResolveString(18818204), StringTable.ResolveString(18818222), StringTable.ResolveString(18811711))
 
@@ -373,7 +373,7 @@ Public NotInheritable Class PinpadSerialLink
             If PortScanAttempts >= 1 Then
                 ' During a rescan, bytes already waiting on the port are read before the new
                 ' command is sent.
-                If variablesGlobales.PinPadPort.IsOpen = True Then
+                If variablesGlobales.PinPadPort.IsOpen Then
                     'Limpiamos buffer
                     ReadIncomingBytes()
                     ResponseBuffer.Clear()
@@ -393,7 +393,7 @@ Public NotInheritable Class PinpadSerialLink
                 AppHelpers.Wait(0.2)
             End While
             ' Determine whether the condv event was received
-            If BufferedResponse().StartsWith(StringTable.ResolveString(18834850)) = True Or BufferedResponse().StartsWith(StringTable.ResolveString(18834861)) Then
+            If BufferedResponse().StartsWith(StringTable.ResolveString(18834850)) Or BufferedResponse().StartsWith(StringTable.ResolveString(18834861)) Then
                 ' An acknowledgement is written only when a recognised reply arrived.
                 variablesGlobales.PinPadPort.Write(AppHelpers.HexToAscii(StringTable.ResolveString(18830114)))
 
@@ -403,11 +403,11 @@ Public NotInheritable Class PinpadSerialLink
 
             ' The port is always left closed after a probe, so callers must reopen it through
             ' ConfigurePort.
-            If variablesGlobales.PinPadPort.IsOpen = True Then variablesGlobales.PinPadPort.Close()
+            If variablesGlobales.PinPadPort.IsOpen Then variablesGlobales.PinPadPort.Close()
 
 
-            If BufferedResponse().StartsWith(StringTable.ResolveString(18835282)) = True Then
-                Return Mid(BufferedResponse(), 3).ToString()
+            If BufferedResponse().StartsWith(StringTable.ResolveString(18835282)) Then
+                Return Mid(BufferedResponse(), 3)
             End If
 
             Return BufferedResponse()
@@ -427,7 +427,7 @@ Public NotInheritable Class PinpadSerialLink
             With variablesGlobales.PinPadPort
                 ' SerialPort does not allow PortName to change while open, so the port is closed
                 ' first.
-                If .IsOpen = True Then .Close()
+                If .IsOpen Then .Close()
                 .PortName = AppSettings.IniValue(StringTable.ResolveString(18835430))
                 ' The settings are 19200 baud, 8 data bits, no parity, 1 stop bit and no
                 ' handshake.
@@ -457,12 +457,12 @@ Public NotInheritable Class PinpadSerialLink
         ReadCardSerial = (ExchangeMessage(ResourceStrings.TertiaryText))
         ' Mid is 1-based, so this takes 16 characters starting at position 17, skipping the first
         ' 16.
-        If ReadCardSerial.StartsWith(StringTable.ResolveString(18834878)) = True Then Return Mid(ReadCardSerial, 17, 16)
+        If ReadCardSerial.StartsWith(StringTable.ResolveString(18834878)) Then Return Mid(ReadCardSerial, 17, 16)
         Return String.Empty
     End Function
     Public Shared Function ExtractTokenE2(ByVal buffer As String) As Boolean
         Dim pos, longitud As Integer
-        If buffer.Contains(StringTable.ResolveString(18834509)) = True Then
+        If buffer.Contains(StringTable.ResolveString(18834509)) Then
             pos = InStr(buffer, StringTable.ResolveString(18834509))
             ' The byte count is the two characters just before the tag, combined with the same
             ' prefix HexToDecimalString uses, then doubled because each byte takes two characters.
@@ -481,7 +481,7 @@ Public NotInheritable Class PinpadSerialLink
     ''' </summary>
     Public Shared Function ExtractTokenE2Fallback(ByVal buffer As String) As Boolean
         Dim pos, longitud As Integer
-        If buffer.Contains(StringTable.ResolveString(18834509)) = True Then
+        If buffer.Contains(StringTable.ResolveString(18834509)) Then
             pos = InStr(buffer, StringTable.ResolveString(18834509))
             longitud = CInt(StringTable.ResolveString(18834530) & Mid(buffer, pos - 2, 2)) * 2
             principal.CurrentTransaction.tokenE2 = Mid(buffer, pos, longitud)
@@ -553,7 +553,7 @@ Public NotInheritable Class PinpadSerialLink
             If DateDiff(DateInterval.Minute, horaInicio, DateTime.Now) >= 5 Then
                 principal.CurrentTransaction.statusRespuestaC51 = StringTable.ResolveString(18830114)
             End If
-            Select Case principal.CurrentTransaction.statusRespuestaC51.ToString()
+            Select Case principal.CurrentTransaction.statusRespuestaC51
                 Case StringTable.ResolveString(18814644)
                     'Aprobado
                     principal.CurrentTransaction.ModoLectura = StringTable.ResolveString(18811466)
@@ -619,7 +619,7 @@ Public NotInheritable Class PinpadSerialLink
                 Case StringTable.ResolveString(18838869)
                     principal.CurrentTransaction.ModoLectura = StringTable.ResolveString(18834009)
                     principal.CurrentTransaction.emisor = String.Empty
-                    If principal.CurrentTransaction.respuestaC51.Contains(StringTable.ResolveString(18834021)) = True Then
+                    If principal.CurrentTransaction.respuestaC51.Contains(StringTable.ResolveString(18834021)) Then
                         principal.CurrentTransaction.ModoLectura = StringTable.ResolveString(18811408)
 
                     End If
@@ -716,7 +716,7 @@ Public NotInheritable Class PinpadSerialLink
 
     Public Shared Function ValidateToken() As String
         ' A missing or empty token returns at once without contacting the pinpad.
-        If (IsNothing(principal.CurrentTransaction.tokenET) = True Or principal.CurrentTransaction.tokenET = String.Empty) Then
+        If (IsNothing(principal.CurrentTransaction.tokenET) Or principal.CurrentTransaction.tokenET = String.Empty) Then
             Return StringTable.ResolveString(18833573)
         End If
 
@@ -740,10 +740,10 @@ Public NotInheritable Class PinpadSerialLink
     Public Shared Function VerifyFrameChecksum(ByVal Lectura_pinpad As String) As Boolean
         ' There are two frame forms. With this prefix, the text starts at position 5. For example,
         ' a 20-character frame gives text at positions 5 to 18 and a checksum at 19 to 20.
-        If Lectura_pinpad.ToString.Trim.StartsWith(StringTable.ResolveString(18835282)) Then
+        If Lectura_pinpad.Trim.StartsWith(StringTable.ResolveString(18835282)) Then
             Dim texto, checksumRecibido, checksumCalculado As String
-            texto = Mid(Lectura_pinpad.ToString.Trim, 5, Lectura_pinpad.ToString.Length - 6)
-            checksumRecibido = Mid(Lectura_pinpad.ToString.Trim, Lectura_pinpad.ToString.Length - 1, 2)
+            texto = Mid(Lectura_pinpad.Trim, 5, Lectura_pinpad.Length - 6)
+            checksumRecibido = Mid(Lectura_pinpad.Trim, Lectura_pinpad.Length - 1, 2)
             checksumCalculado = ComputeXorChecksum(texto)
             If checksumRecibido = checksumCalculado Then
                 Return True
@@ -751,12 +751,12 @@ Public NotInheritable Class PinpadSerialLink
                 Return False
             End If
 
-        ElseIf Lectura_pinpad.ToString.Trim.StartsWith(StringTable.ResolveString(18814330)) Then
+        ElseIf Lectura_pinpad.Trim.StartsWith(StringTable.ResolveString(18814330)) Then
             Dim texto, checksumRecibido, checksumCalculado As String
             ' With this prefix, the text starts at position 3. For example, a 20-character frame
             ' gives text at positions 3 to 18 and a checksum at 19 to 20.
-            texto = Mid(Lectura_pinpad.ToString.Trim, 3, Lectura_pinpad.ToString.Length - 4)
-            checksumRecibido = Mid(Lectura_pinpad.ToString.Trim, Lectura_pinpad.ToString.Length - 1, 2)
+            texto = Mid(Lectura_pinpad.Trim, 3, Lectura_pinpad.Length - 4)
+            checksumRecibido = Mid(Lectura_pinpad.Trim, Lectura_pinpad.Length - 1, 2)
             checksumCalculado = ComputeXorChecksum(texto)
             If checksumRecibido = checksumCalculado Then
                 Return True
