@@ -632,8 +632,7 @@ Public NotInheritable Class FieldPacker
         If primaryBits.Substring(fieldNumber - 1, 1) = StringTable.ResolveString(18811711) Then
             position = position + fieldLength
             prefixLength = 3
-            Dim prefixText As String = message.Substring(position, prefixLength)
-            fieldLength = Convert.ToInt16(prefixText)
+            fieldLength = Convert.ToInt16(message.Substring(position, prefixLength))
             position = position + prefixLength
             fields(fieldNumber) = message.Substring(position, fieldLength)
         End If
