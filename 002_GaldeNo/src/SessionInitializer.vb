@@ -9,7 +9,7 @@ Public NotInheritable Class SessionInitializer
     ''' </summary>
     Public Shared Function InitializeSession() As Boolean
         Try
-            Dim respuesta As String, Archivo As String, flexigrid As String, ClaveMD5 As String
+            Dim respuesta As String, Archivo As String, sesionHex As String, ClaveMD5 As String
             My.Forms.principal.StatusLabel.Text = StringTable.ResolveString(18832119)
             variablesGlobales.CurrentSession.usuario = AppSettings.IniValue(StringTable.ResolveString(18833389))
             ' These fields are serialized into the request, so they must be set before
@@ -19,11 +19,11 @@ Public NotInheritable Class SessionInitializer
             variablesGlobales.CurrentSession.cadenaEncriptada = AppHelpers.calcularMD5(variablesGlobales.CurrentSession.usuario & AppSettings.IniValue(StringTable.ResolveString(18818093))).ToString.ToLower
 
             Archivo = AppHelpers.SerializeObject(variablesGlobales.CurrentSession)
-            flexigrid = AppHelpers.AsciiToHex(Archivo)
+            sesionHex = AppHelpers.AsciiToHex(Archivo)
             ClaveMD5 = GetMachineId()
-            respuesta = AppHelpers.SendRequest(StringTable.ResolveString(18818105) & flexigrid & StringTable.ResolveString(18832029) & AppHelpers.AsciiToHex(ClaveMD5), 60, StringTable.ResolveString(18832059))
+            respuesta = AppHelpers.SendRequest(StringTable.ResolveString(18818105) & sesionHex & StringTable.ResolveString(18832029) & AppHelpers.AsciiToHex(ClaveMD5), 60, StringTable.ResolveString(18832059))
             'se obtine el archivo de sesion en 
-            'flexigrid
+            'respuesta
             'Archivo de logeo
             Archivo = AppHelpers.HexToAscii(respuesta)
 
@@ -46,12 +46,12 @@ Public NotInheritable Class SessionInitializer
             If variablesGlobales.ErrorMessages.ContainsKey(CLng(variablesGlobales.CurrentSession.usuario)) = False Then
                 variablesGlobales.ErrorMessages.Add(CLng(variablesGlobales.CurrentSession.usuario), AppSettings.IniValue(StringTable.ResolveString(18818093)))
             End If
-            Dim objStreamReader As System.IO.StringReader
+            Dim lectorXml As System.IO.StringReader
             ' Carga el objeto sesión  desde el documento xml 
-            Dim x As New XmlSerializer(GetType(estructuras.sesionEstructura))
-            objStreamReader = New StringReader(Archivo)
-            variablesGlobales.CurrentSession = CType(x.Deserialize(objStreamReader), estructuras.sesionEstructura)
-            objStreamReader.Close()
+            Dim serializador As New XmlSerializer(GetType(estructuras.sesionEstructura))
+            lectorXml = New StringReader(Archivo)
+            variablesGlobales.CurrentSession = CType(serializador.Deserialize(lectorXml), estructuras.sesionEstructura)
+            lectorXml.Close()
             ' Deserializing replaces CurrentSession as a whole, so clave is restored from settings
             ' afterwards.
             variablesGlobales.CurrentSession.clave = AppSettings.IniValue(StringTable.ResolveString(18818093))
