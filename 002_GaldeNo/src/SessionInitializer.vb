@@ -43,8 +43,8 @@ Public NotInheritable Class SessionInitializer
             End If
             ' CLng throws on a non-numeric user, which the outer Catch shows before returning
             ' False. The key check keeps repeated calls from throwing on a duplicate key.
-            If variablesGlobales.ErrorMessages.ContainsKey(CLng(variablesGlobales.CurrentSession.usuario)) = False Then
-                variablesGlobales.ErrorMessages.Add(CLng(variablesGlobales.CurrentSession.usuario), AppSettings.IniValue(StringTable.ResolveString(18818093)))
+            If variablesGlobales.ClavesPorUsuario.ContainsKey(CLng(variablesGlobales.CurrentSession.usuario)) = False Then
+                variablesGlobales.ClavesPorUsuario.Add(CLng(variablesGlobales.CurrentSession.usuario), AppSettings.IniValue(StringTable.ResolveString(18818093)))
             End If
             Dim lectorXml As System.IO.StringReader
             ' Carga el objeto sesión  desde el documento xml 

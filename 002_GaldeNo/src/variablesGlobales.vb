@@ -58,7 +58,7 @@ Public Module variablesGlobales
         Public diferimiento As String
         Public statusComentario As String
     End Structure
-    Public ErrorMessages As Dictionary(Of Long, String) = New Dictionary(Of Long, String)()
+    Public ClavesPorUsuario As Dictionary(Of Long, String) = New Dictionary(Of Long, String)()
     Public StatusMessages As Dictionary(Of Long, String) = New Dictionary(Of Long, String)()
     ''' <summary>
     ''' This is resolved once, on first access to the module, not on each read.
