@@ -80,49 +80,49 @@ Public NotInheritable Class CancellationHandler
                 Return False
             End If
 
-            Dim EC51() As String
+            Dim respuestaSplit() As String
             ' Needs at least three parts. Mid(..., 3) drops the first two characters of each part.
             ' With fewer parts, the index throws and the method returns False.
-            EC51 = Split(principal.CurrentTransaction.respuestaC51, StringTable.ResolveString(18812152))
+            respuestaSplit = Split(principal.CurrentTransaction.respuestaC51, StringTable.ResolveString(18812152))
 
-            If principal.CurrentTransaction.numTarjeta <> Mid(EC51(1), 3) Then
+            If principal.CurrentTransaction.numTarjeta <> Mid(respuestaSplit(1), 3) Then
                 CardNumberMatches = False
                 principal.CurrentTransaction.causaDenegada = "Tarjeta inválida, no corresponde a TOKENIZACIÓN"
             Else
                 CardNumberMatches = True
             End If
 
-            principal.CurrentTransaction.titularTarjeta = AppHelpers.HexToAscii(Mid(EC51(2), 3))
+            principal.CurrentTransaction.titularTarjeta = AppHelpers.HexToAscii(Mid(respuestaSplit(2), 3))
             principal.CurrentTransaction.titularTarjeta = AppHelpers.ApplyFormat("tin2", principal.CurrentTransaction.titularTarjeta)
 
-            Dim C51aux As String
+            Dim respuestaC51 As String
 
-            C51aux = AppHelpers.HexToAscii(principal.CurrentTransaction.respuestaC51)
+            respuestaC51 = AppHelpers.HexToAscii(principal.CurrentTransaction.respuestaC51)
             ' Takes 70 characters starting at the first "ES" in the decoded reply. If "ES" is
             ' absent, InStr gives 0, Mid throws on a start of 0, and the Catch below makes the
             ' whole read return False.
-            principal.CurrentTransaction.tokenES = Mid$(C51aux, InStr(C51aux, "ES", CompareMethod.Binary), 10 + 60)
+            principal.CurrentTransaction.tokenES = Mid$(respuestaC51, InStr(respuestaC51, "ES", CompareMethod.Binary), 10 + 60)
 
-            If C51aux.Contains("EY") And Not C51aux.Contains("EYA") Then
+            If respuestaC51.Contains("EY") And Not respuestaC51.Contains("EYA") Then
                 principal.CurrentTransaction.tokenEY = "EY"
-            ElseIf C51aux.Contains("EYA") Then
-                Dim idcx As Integer = Mid(C51aux, InStr(C51aux, "EYA", CompareMethod.Binary) + 4, 5)
-                principal.CurrentTransaction.tokenEY = Mid(C51aux, InStr(C51aux, "EYA", CompareMethod.Binary), idcx + 4 + 6)
+            ElseIf respuestaC51.Contains("EYA") Then
+                Dim longitud As Integer = Mid(respuestaC51, InStr(respuestaC51, "EYA", CompareMethod.Binary) + 4, 5)
+                principal.CurrentTransaction.tokenEY = Mid(respuestaC51, InStr(respuestaC51, "EYA", CompareMethod.Binary), longitud + 4 + 6)
             End If
 
-            If C51aux.Contains("EZ") And Not C51aux.Contains("EZA") Then
+            If respuestaC51.Contains("EZ") And Not respuestaC51.Contains("EZA") Then
                 principal.CurrentTransaction.tokenEZ = "EZ"
-            ElseIf C51aux.Contains("EZA") Then
-                Dim idcx As Integer = Mid(C51aux, InStr(C51aux, "EZA", CompareMethod.Binary) + 4, 5)
-                principal.CurrentTransaction.tokenEZ = Mid(C51aux, InStr(C51aux, "EZA", CompareMethod.Binary), idcx + 4 + 6)
+            ElseIf respuestaC51.Contains("EZA") Then
+                Dim longitud As Integer = Mid(respuestaC51, InStr(respuestaC51, "EZA", CompareMethod.Binary) + 4, 5)
+                principal.CurrentTransaction.tokenEZ = Mid(respuestaC51, InStr(respuestaC51, "EZA", CompareMethod.Binary), longitud + 4 + 6)
             End If
 
             AppHelpers.StoreCardData()
 
             If principal.CurrentTransaction.respuestaC51.Contains(StringTable.ResolveString(18811655)) Then
                 ' Reads the two characters just before the tag.
-                Dim dfah As String = Mid(principal.CurrentTransaction.respuestaC51, InStr(principal.CurrentTransaction.respuestaC51, StringTable.ResolveString(18811655), CompareMethod.Binary) - 2, 2)
-                If dfah = StringTable.ResolveString(18814330) Then
+                Dim auxNivelCAT As String = Mid(principal.CurrentTransaction.respuestaC51, InStr(principal.CurrentTransaction.respuestaC51, StringTable.ResolveString(18811655), CompareMethod.Binary) - 2, 2)
+                If auxNivelCAT = StringTable.ResolveString(18814330) Then
                     ' This overrides the level chosen in ConfirmTransaction. BuildTerminalInfo
                     ' reads nivelCAT afterwards, so field 63 carries whichever value was set last.
                     principal.CurrentTransaction.nivelCAT = 1
@@ -180,7 +180,7 @@ Public NotInheritable Class CancellationHandler
     Public Shared Function BuildIsoReversal() As String
         ' Indices are ISO 8583 field numbers, and leading zeros such as 023 are only padding.
         ' Index 129 lies past field 128.
-        Dim dataFields(0 To 129) As String, dctcr As New FieldPacker
+        Dim dataFields(0 To 129) As String, empaquetador As New FieldPacker
 
         If principal.CurrentTransaction.respuestaC51.Contains("DF018") Then
             ' Takes the two characters after the tag and pads them to three digits, so "05"
@@ -211,7 +211,7 @@ Public NotInheritable Class CancellationHandler
         dataFields(049) = constante.cve_mod_moneda
         dataFields(063) = BuildTerminalDataField()
 
-        principal.CurrentTransaction.ISOdevolucion = AppHelpers.AsciiToHex(constante.MesnajeType_5000 & dctcr.Pack(dataFields, StringTable.ResolveString(18811788)))
+        principal.CurrentTransaction.ISOdevolucion = AppHelpers.AsciiToHex(constante.MesnajeType_5000 & empaquetador.Pack(dataFields, StringTable.ResolveString(18811788)))
 
         Return True
 
@@ -236,7 +236,7 @@ Public NotInheritable Class CancellationHandler
 
     Public Shared Function BuildTerminalDataField() As String
 
-        Dim cadena As String, segmento_inicial As String, valE As String, tokenEprime As String
+        Dim cadena As String, segmento_inicial As String, segCount As String, tokenEprime As String
 
         Dim Len_Adicional As String = constante.longitud_5000
 
@@ -262,20 +262,20 @@ Public NotInheritable Class CancellationHandler
         ' The 5-digit count adds 12 to the body length, so a 300-character body is written as
         ' "00312". PadLeft never truncates, so a body of 99988 characters or more produces a
         ' longer count.
-        valE = constante.DatosCadena & tokenEprime & (12 + cadena.Length).ToString.PadLeft(5, "0")
-        cadena = valE & cadena
+        segCount = constante.DatosCadena & tokenEprime & (12 + cadena.Length).ToString.PadLeft(5, "0")
+        cadena = segCount & cadena
 
         Return cadena
 
     End Function
 
     Public Shared Function BuildTerminalInfo() As String
-        Dim SetMonitor5 As String = ""
+        Dim ModoLectura As String = ""
 
         If principal.CurrentTransaction.ModoLectura = "PICC" Then
-            SetMonitor5 = StringTable.ResolveString(18811711)
+            ModoLectura = StringTable.ResolveString(18811711)
         Else
-            SetMonitor5 = StringTable.ResolveString(18812028)
+            ModoLectura = StringTable.ResolveString(18812028)
         End If
 
         Dim SegundoCAT As String
@@ -289,7 +289,7 @@ Public NotInheritable Class CancellationHandler
             SegundoCAT = StringTable.ResolveString(18811557)
         End If
 
-        Dim texto As String = constante.CAT_Monitor5 & principal.CurrentTransaction.terminalAutoAtendida & StringTable.ResolveString(18811202) & SetMonitor5 & principal.CurrentTransaction.nivelCAT & SegundoCAT & CAT
+        Dim texto As String = constante.CAT_Monitor5 & principal.CurrentTransaction.terminalAutoAtendida & StringTable.ResolveString(18811202) & ModoLectura & principal.CurrentTransaction.nivelCAT & SegundoCAT & CAT
 
         Return texto
 
@@ -329,24 +329,24 @@ Public NotInheritable Class CancellationHandler
             DraroDex.ProgressLabel.Text = StringTable.ResolveString(18811335)
             DraroDex.InstructionLabel.Text = "so elnt"
 
-            Dim FinalizarE2 As String = principal.CurrentTransaction.respuestaISOdevolucion
-            FinalizarE2 = AppHelpers.HexToAscii(FinalizarE2)
+            Dim respuestaISO As String = principal.CurrentTransaction.respuestaISOdevolucion
+            respuestaISO = AppHelpers.HexToAscii(respuestaISO)
             ' Skips to 12 characters past the first "DF0" in the decoded reply before unpacking
             ' the fields.
-            FinalizarE2 = Mid(FinalizarE2, InStr(FinalizarE2, "DF0", CompareMethod.Binary) + 12)
+            respuestaISO = Mid(respuestaISO, InStr(respuestaISO, "DF0", CompareMethod.Binary) + 12)
 
-            Dim descifrado51 As New FieldPacker
-            Dim re5001() As String = descifrado51.Unpack(FinalizarE2)
+            Dim unpacker As New FieldPacker
+            Dim unpackedFields() As String = unpacker.Unpack(respuestaISO)
 
-            Dim valor63Ec51481 As String = re5001(129)
+            Dim tipoMensaje As String = unpackedFields(129)
 
-            If Not (IsNothing(re5001(038))) Then
-                principal.CurrentTransaction.numAprobacion = re5001(038)
+            If Not (IsNothing(unpackedFields(038))) Then
+                principal.CurrentTransaction.numAprobacion = unpackedFields(038)
             End If
 
             ' The three key-related codes only set banderaLLaves. Approval handling and field 63
             ' parsing happen only in Case Else.
-            Select Case re5001(039)
+            Select Case unpackedFields(039)
                 Case "EXCV"
                     principal.CurrentTransaction.banderaLLaves = 3
                 Case "NOKY"
@@ -354,48 +354,48 @@ Public NotInheritable Class CancellationHandler
                 Case "NONS"
                     principal.CurrentTransaction.banderaLLaves = 5
                 Case Else
-                    If re5001(039) = constante.AutorizadoBandaOchipPOS Then
+                    If unpackedFields(039) = constante.AutorizadoBandaOchipPOS Then
                         principal.CurrentTransaction.status = constante.Status.Recargando
 
-                        If principal.CurrentTransaction.ModoLectura = "PICC" AndAlso Not (IsNothing(re5001(055))) AndAlso (re5001(055).StartsWith("9F33") Or re5001(055).ToString.StartsWith("5F30")) Then
+                        If principal.CurrentTransaction.ModoLectura = "PICC" AndAlso Not (IsNothing(unpackedFields(055))) AndAlso (unpackedFields(055).StartsWith("9F33") Or unpackedFields(055).ToString.StartsWith("5F30")) Then
                             principal.CurrentTransaction.conSciptEMV = True
                             ' The call performs pin-pad exchanges. Its return value is not used
                             ' here.
-                            Dim respuestaML As String = ParseAuthorizationReply(re5001(55).ToString)
+                            Dim respuestaML As String = ParseAuthorizationReply(unpackedFields(55).ToString)
                         End If
 
                     End If
 
                     ' Calling Contains on a missing field 63 throws, which makes this method
                     ' return False.
-                    If re5001(063).Contains(StringTable.ResolveString(18811294)) Then
+                    If unpackedFields(063).Contains(StringTable.ResolveString(18811294)) Then
                         ' Twelve characters are taken from the tag start. Character 11 is the key
                         ' flag and character 12 is the BIN flag.
-                        Dim DFA As String = Mid(re5001(063).ToString, InStr(re5001(063).ToString, StringTable.ResolveString(18811294), CompareMethod.Binary), 12)
-                        principal.CurrentTransaction.banderaLLaves = Mid(DFA, 11, 1)
-                        principal.CurrentTransaction.banderaBines = Mid(DFA, 12, 1)
-                        If principal.CurrentTransaction.banderaBines = 1 And re5001(063).Contains("EU") Then
+                        Dim banderas As String = Mid(unpackedFields(063).ToString, InStr(unpackedFields(063).ToString, StringTable.ResolveString(18811294), CompareMethod.Binary), 12)
+                        principal.CurrentTransaction.banderaLLaves = Mid(banderas, 11, 1)
+                        principal.CurrentTransaction.banderaBines = Mid(banderas, 12, 1)
+                        If principal.CurrentTransaction.banderaBines = 1 And unpackedFields(063).Contains("EU") Then
                             ' A fixed 376 characters are taken starting at "EU".
-                            principal.CurrentTransaction.tokenET = Mid(re5001(63).ToString, InStr(re5001(63).ToString, "EU", CompareMethod.Binary), 376)
+                            principal.CurrentTransaction.tokenET = Mid(unpackedFields(63).ToString, InStr(unpackedFields(63).ToString, "EU", CompareMethod.Binary), 376)
                         End If
                     End If
             End Select
 
             ' When field 55 is empty, the default sp_ES text is what reaches BuildEcrResponse.
-            Dim strAux As String = constante.sp_ES
+            Dim datosES As String = constante.sp_ES
 
-            If AppHelpers.AsciiToHex(re5001(055)) <> String.Empty Then
-                strAux = AppHelpers.AsciiToHex(re5001(55))
+            If AppHelpers.AsciiToHex(unpackedFields(055)) <> String.Empty Then
+                datosES = AppHelpers.AsciiToHex(unpackedFields(55))
 
                 ' Reads the two hex digits two places after the tag start as a byte count. The 4
                 ' covers the tag and length digits, and each byte takes two hex characters: "1E"
                 ' is 30 bytes, so 4 + 60 = 64 characters are kept.
-                Dim loongh As Integer = PinpadSerialLink.HexToDecimalString(Mid(strAux, InStr(strAux, constante.TagES, CompareMethod.Binary) + 2, 2))
-                strAux = Mid(strAux, InStr(strAux, constante.TagES, CompareMethod.Binary), 4 + (loongh * 2))
+                Dim longitud As Integer = PinpadSerialLink.HexToDecimalString(Mid(datosES, InStr(datosES, constante.TagES, CompareMethod.Binary) + 2, 2))
+                datosES = Mid(datosES, InStr(datosES, constante.TagES, CompareMethod.Binary), 4 + (longitud * 2))
             End If
 
             ' The response code is passed as both the code and its echo.
-            If Not BuildEcrResponse(re5001(039), re5001(039), strAux) Then Return False
+            If Not BuildEcrResponse(unpackedFields(039), unpackedFields(039), datosES) Then Return False
 
             Return True
         Catch ex As Exception
@@ -409,7 +409,7 @@ Public NotInheritable Class CancellationHandler
 
     Public Shared Function ParseAuthorizationReply(ByVal datosML As String) As Object
 
-        Dim idcx As String = 0
+        Dim secuencia As String = 0
         Dim tagML As String = StringTable.ResolveString(18817307)
 
         Dim montoDigitado As String, NumReferencia As String, ReferenciaML As String = Nothing, CodigoRespuesta As String = Nothing
@@ -417,40 +417,40 @@ Public NotInheritable Class CancellationHandler
         ' Layout is 8 hex characters of amount, 8 hex characters of count, then the reference in
         ' hex.
         montoDigitado = Mid(datosML.ToString, 1, 8)
-        idcx = Mid(datosML.ToString, 9, 8)
+        secuencia = Mid(datosML.ToString, 9, 8)
         NumReferencia = Mid(datosML.ToString, 17)
 
         montoDigitado = AppHelpers.HexToNumber(montoDigitado)
         montoDigitado = AppHelpers.AsciiToHex(montoDigitado)
         ' The count is padded to three digits, so "000000FA" becomes "250", which fails the 249
         ' limit below.
-        idcx = AppHelpers.HexToNumber(idcx).ToString.PadLeft(3, "0")
+        secuencia = AppHelpers.HexToNumber(secuencia).ToString.PadLeft(3, "0")
 
         NumReferencia = AppHelpers.HexToAscii(CObj(NumReferencia))
 
-        If idcx <> 0 Then
-            If Convert.ToInt64(idcx) <= 249 Then
-                Dim cadena = constante.Mensaje_ML51_MontoDigitado & montoDigitado & constante.Mensaje_ML51_TagDatosServicio & tagML & AppHelpers.AsciiToHex(idcx) & AppHelpers.AsciiToHex(NumReferencia) & StringTable.ResolveString(18814233)
+        If secuencia <> 0 Then
+            If Convert.ToInt64(secuencia) <= 249 Then
+                Dim paramConsulta = constante.Mensaje_ML51_MontoDigitado & montoDigitado & constante.Mensaje_ML51_TagDatosServicio & tagML & AppHelpers.AsciiToHex(secuencia) & AppHelpers.AsciiToHex(NumReferencia) & StringTable.ResolveString(18814233)
 
-                If CheckHostResponse(cadena) Then
-                    Dim cadenAux As String = constante.QeryParms_TagMontoDigitado & montoDigitado & StringTable.ResolveString(18814233)
+                If CheckHostResponse(paramConsulta) Then
+                    Dim mensajeConsulta As String = constante.QeryParms_TagMontoDigitado & montoDigitado & StringTable.ResolveString(18814233)
 
-                    cadenAux = StringTable.ResolveString(18814330) & cadenAux & PinpadSerialLink.ComputeXorChecksum(cadenAux)
+                    mensajeConsulta = StringTable.ResolveString(18814330) & mensajeConsulta & PinpadSerialLink.ComputeXorChecksum(mensajeConsulta)
 
-                    Dim sendArrayCadena As String = PinpadSerialLink.ExchangeMessage(cadenAux)
+                    Dim respuestaConsulta As String = PinpadSerialLink.ExchangeMessage(mensajeConsulta)
 
                     ' Only replies starting with DFA2 or DFA3 are read. A DFA2 reply loses its
                     ' first two characters, so the offsets below apply to different positions for
                     ' the two tags.
-                    If Not (IsNothing(sendArrayCadena)) AndAlso ((sendArrayCadena.ToString.StartsWith(constante.TagDFA2) Or sendArrayCadena.ToString.StartsWith(constante.TagDFA3))) Then
+                    If Not (IsNothing(respuestaConsulta)) AndAlso ((respuestaConsulta.ToString.StartsWith(constante.TagDFA2) Or respuestaConsulta.ToString.StartsWith(constante.TagDFA3))) Then
 
-                        If sendArrayCadena.ToString.StartsWith(constante.TagDFA2) Then
-                            sendArrayCadena = Mid$(sendArrayCadena, 3).ToString
+                        If respuestaConsulta.ToString.StartsWith(constante.TagDFA2) Then
+                            respuestaConsulta = Mid$(respuestaConsulta, 3).ToString
                         End If
 
-                        CodigoRespuesta = Mid(sendArrayCadena, 9, 4)
-                        tagML = Mid(sendArrayCadena, 13, 4)
-                        ReferenciaML = Mid(sendArrayCadena, 17, 20)
+                        CodigoRespuesta = Mid(respuestaConsulta, 9, 4)
+                        tagML = Mid(respuestaConsulta, 13, 4)
+                        ReferenciaML = Mid(respuestaConsulta, 17, 20)
 
                     End If
 
