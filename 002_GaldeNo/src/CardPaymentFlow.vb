@@ -513,11 +513,11 @@ Public NotInheritable Class CardPaymentFlow
             ' Field 55 is only added when called with the same reason ShowFinalStatus passes.
             If motivo = StringTable.ResolveString(18813979) Then campos(55) = AppHelpers.HexToAscii(AppHelpers.GetTokenE2())
 
-            Dim ModoLectura As String = StringTable.ResolveString(18814404)
+            Dim TipoEntrada As String = StringTable.ResolveString(18814404)
 
-            If principal.CurrentTransaction.terminalAutoAtendida = StringTable.ResolveString(18811711) Then ModoLectura = StringTable.ResolveString(18811604)
+            If principal.CurrentTransaction.terminalAutoAtendida = StringTable.ResolveString(18811711) Then TipoEntrada = StringTable.ResolveString(18811604)
 
-            Dim paramCargo As String = StringTable.ResolveString(18811613) & ModoLectura
+            Dim paramCargo As String = StringTable.ResolveString(18811613) & TipoEntrada
             Dim Cadenaseguridad As String
             Dim bit_map_power As String
 
@@ -593,7 +593,7 @@ Public NotInheritable Class CardPaymentFlow
     End Function
 
 
-    Public Shared Function SendReversal(ByVal fileLines() As String) As Boolean
+    Public Shared Function SendReversal(ByVal camposOriginales() As String) As Boolean
 
         Try
             principal.CurrentTransaction.intentosReverso = principal.CurrentTransaction.intentosReverso + 1
@@ -608,8 +608,8 @@ Public NotInheritable Class CardPaymentFlow
 
             ' Every field except the time and trace fields is copied from the first reversal's
             ' array, so both messages describe the same sale and reason.
-            campos(3) = fileLines(3)
-            campos(4) = fileLines(4)
+            campos(3) = camposOriginales(3)
+            campos(4) = camposOriginales(4)
             campos(7) = fechaReverso.AddHours(-variablesGlobales.CurrentSession.diferenciaHoraria).ToString(StringTable.ResolveString(18811694))
             ' SendReversal has already incremented intentosReverso, so the first retry ends its
             ' trace field in 3 and the sixth in 8. The suffix therefore always stays one digit.
@@ -618,18 +618,18 @@ Public NotInheritable Class CardPaymentFlow
             campos(13) = fechaReverso.ToString(StringTable.ResolveString(18811856))
             campos(15) = fechaReverso.ToString(StringTable.ResolveString(18811856))
             campos(17) = fechaReverso.ToString(StringTable.ResolveString(18811856))
-            campos(22) = fileLines(22)
-            campos(23) = fileLines(23)
-            campos(32) = fileLines(32)
-            campos(37) = fileLines(37)
-            campos(38) = fileLines(38)
-            campos(39) = fileLines(39)
-            campos(41) = fileLines(41)
-            campos(48) = fileLines(48)
-            campos(49) = fileLines(49)
-            campos(55) = fileLines(55)
-            campos(63) = fileLines(63)
-            campos(90) = fileLines(90)
+            campos(22) = camposOriginales(22)
+            campos(23) = camposOriginales(23)
+            campos(32) = camposOriginales(32)
+            campos(37) = camposOriginales(37)
+            campos(38) = camposOriginales(38)
+            campos(39) = camposOriginales(39)
+            campos(41) = camposOriginales(41)
+            campos(48) = camposOriginales(48)
+            campos(49) = camposOriginales(49)
+            campos(55) = camposOriginales(55)
+            campos(63) = camposOriginales(63)
+            campos(90) = camposOriginales(90)
 
             principal.CurrentTransaction.ISOreverso = AppHelpers.AsciiToHex(StringTable.ResolveString(18811816) & empaquetador.Pack(campos, StringTable.ResolveString(18849138)))
             principal.CurrentTransaction.respuestaISOreverso = AppHelpers.SendToHost(StringTable.ResolveString(18811254) & principal.CurrentTransaction.ISOreverso, StringTable.ResolveString(18811138))
@@ -645,7 +645,7 @@ Public NotInheritable Class CardPaymentFlow
     'Descripcion: Extrae el token de la cadena de datos
     'Parametros: cadena de datos, tipo de token a extraer
     '--------------------------------------------------------------------------------------------------------------
-    Public Shared Function ExtractField(ByVal token As String, ByVal tipoToken As String) As String
+    Public Shared Function ExtractField(ByVal cadenaDatos As String, ByVal tipoToken As String) As String
         Dim longitudToken As Integer
         Select Case tipoToken
             Case StringTable.ResolveString(18849145)
@@ -661,7 +661,7 @@ Public NotInheritable Class CardPaymentFlow
             Case StringTable.ResolveString(18849074)
                 longitudToken = 4
         End Select
-        Dim tokenFinal As String = Mid(token, InStr(token, tipoToken & longitudToken.ToString.PadLeft(2, "0"c)), tipoToken.Length + 2 + longitudToken * 2)
+        Dim tokenFinal As String = Mid(cadenaDatos, InStr(cadenaDatos, tipoToken & longitudToken.ToString.PadLeft(2, "0"c)), tipoToken.Length + 2 + longitudToken * 2)
         Return tokenFinal
     End Function
 
@@ -688,7 +688,7 @@ Public NotInheritable Class CardPaymentFlow
             Dim unpacker As New FieldPacker
             Dim unpackedFields() As String = unpacker.Unpack(respuestaISO)
 
-            Dim rh_response_code As String = unpackedFields(129)
+            Dim tipoMensaje As String = unpackedFields(129)
 
             If Not IsNothing(unpackedFields(38)) Then
                 principal.CurrentTransaction.numAprobacion = unpackedFields(38)
@@ -705,9 +705,9 @@ Public NotInheritable Class CardPaymentFlow
                     principal.CurrentTransaction.banderaLLaves = 5
                 Case Else
                     If unpackedFields(39) = StringTable.ResolveString(18814644) Then 'Aprobado
-                        If rh_response_code = StringTable.ResolveString(18817713) Then
+                        If tipoMensaje = StringTable.ResolveString(18817713) Then
                             principal.CurrentTransaction.status = 2
-                        ElseIf rh_response_code = StringTable.ResolveString(18811138) Then
+                        ElseIf tipoMensaje = StringTable.ResolveString(18811138) Then
                             principal.CurrentTransaction.status = 1
                             principal.CurrentTransaction.causaDenegada = StringTable.ResolveString(18849081)
                         End If
@@ -727,10 +727,10 @@ Public NotInheritable Class CardPaymentFlow
                     ' BIN flag at position 12. A non-digit there makes CInt throw, which is caught
                     ' below.
                     If unpackedFields(63).Contains(StringTable.ResolveString(18811294)) Then
-                        Dim codigosDeError As String = Mid(unpackedFields(63).ToString, InStr(unpackedFields(63).ToString, StringTable.ResolveString(18811294)), 12)
+                        Dim banderas As String = Mid(unpackedFields(63).ToString, InStr(unpackedFields(63).ToString, StringTable.ResolveString(18811294)), 12)
 
-                        principal.CurrentTransaction.banderaLLaves = CInt(Mid(codigosDeError, 11, 1))
-                        principal.CurrentTransaction.banderaBines = CInt(Mid(codigosDeError, 12, 1))
+                        principal.CurrentTransaction.banderaLLaves = CInt(Mid(banderas, 11, 1))
+                        principal.CurrentTransaction.banderaBines = CInt(Mid(banderas, 12, 1))
 
                         If principal.CurrentTransaction.banderaBines = 1 And unpackedFields(63).Contains(StringTable.ResolveString(18811301)) Then
                             ' When the BIN flag is 1, tokenET is the 376 characters that start at
@@ -857,11 +857,11 @@ Public NotInheritable Class CardPaymentFlow
     Public Shared Function BuildEcrReply(ByVal mensaje As Object) As String
         mensaje = StringTable.ResolveString(18814330) & mensaje & PinpadSerialLink.ComputeXorChecksum(mensaje)
 
-        Dim Approvedmsg As String = PinpadSerialLink.ExchangeMessage(mensaje)
+        Dim respuesta As String = PinpadSerialLink.ExchangeMessage(mensaje)
 
         ' There is no Try block here, so a Nothing reply throws on ToString and is handled by the
         ' caller's Catch.
-        If Approvedmsg.ToString.StartsWith(StringTable.ResolveString(18817509)) Or Approvedmsg.ToString.StartsWith(StringTable.ResolveString(18817534)) Then
+        If respuesta.ToString.StartsWith(StringTable.ResolveString(18817509)) Or respuesta.ToString.StartsWith(StringTable.ResolveString(18817534)) Then
             Return True
         End If
         Return False
@@ -872,20 +872,20 @@ Public NotInheritable Class CardPaymentFlow
     ''' The first argument picks the reply. In ProcessSale's flow, the second argument is field 39
     ''' and the third is the card mask from field 55.
     ''' </summary>
-    Public Shared Function SetEcrResult(ByVal unpackedFields As Object, ByVal secuencia As Object, ByVal codigoPromoc As Object) As Boolean
+    Public Shared Function SetEcrResult(ByVal unpackedFields As Object, ByVal codigoEco As Object, ByVal codigoPromoc As Object) As Boolean
         Try
             Dim codigo As Object = unpackedFields
 
             If codigo = StringTable.ResolveString(18814644) Then 'Aprobada
-                Dim acv As String = StringTable.ResolveString(18810948) & AppHelpers.AsciiToHex(principal.CurrentTransaction.numAprobacion.ToString.PadLeft(6, "0"c))
-                Dim addv As String = StringTable.ResolveString(18810963) & AppHelpers.AsciiToHex(secuencia.ToString.PadLeft(2, "0"c))
-                Dim det As String = StringTable.ResolveString(18810974) & principal.CurrentTransaction.fecha.ToString(StringTable.ResolveString(18810981))
-                Dim bileu As String = StringTable.ResolveString(18810974) & principal.CurrentTransaction.fecha.ToString(StringTable.ResolveString(18811847))
-                Dim longitud As String = StringTable.ResolveString(18810998) & acv & addv & codigoPromoc & det & bileu & StringTable.ResolveString(18810883)
+                Dim AprobacionTicket As String = StringTable.ResolveString(18810948) & AppHelpers.AsciiToHex(principal.CurrentTransaction.numAprobacion.ToString.PadLeft(6, "0"c))
+                Dim echoTicket As String = StringTable.ResolveString(18810963) & AppHelpers.AsciiToHex(codigoEco.ToString.PadLeft(2, "0"c))
+                Dim FechaTicket As String = StringTable.ResolveString(18810974) & principal.CurrentTransaction.fecha.ToString(StringTable.ResolveString(18810981))
+                Dim FechaHoraTicket As String = StringTable.ResolveString(18810974) & principal.CurrentTransaction.fecha.ToString(StringTable.ResolveString(18811847))
+                Dim cuerpo As String = StringTable.ResolveString(18810998) & AprobacionTicket & echoTicket & codigoPromoc & FechaTicket & FechaHoraTicket & StringTable.ResolveString(18810883)
                 ' The length is counted in hex pairs and written as four hex digits. For example,
                 ' 60 characters gives 30, sent as "001E".
-                Dim bileE1 As String = Hex(longitud.Length / 2).ToString.PadLeft(4, "0"c)
-                principal.CurrentTransaction.C54FinalECR = StringTable.ResolveString(18810916) & bileE1 & longitud & StringTable.ResolveString(18814233)
+                Dim longitud As String = Hex(cuerpo.Length / 2).ToString.PadLeft(4, "0"c)
+                principal.CurrentTransaction.C54FinalECR = StringTable.ResolveString(18810916) & longitud & cuerpo & StringTable.ResolveString(18814233)
 
                 principal.CurrentTransaction.C54FinalECR = principal.CurrentTransaction.C54FinalECR & PinpadSerialLink.ComputeXorChecksum(principal.CurrentTransaction.C54FinalECR)
             ElseIf codigo = StringTable.ResolveString(18814289) Then
@@ -895,13 +895,13 @@ Public NotInheritable Class CardPaymentFlow
             ElseIf codigo = StringTable.ResolveString(18814233) Then
                 principal.CurrentTransaction.C54FinalECR = StringTable.ResolveString(18812160)
             Else
-                Dim abcd As String = StringTable.ResolveString(18817421)
-                Dim addv As String = StringTable.ResolveString(18810963) & AppHelpers.AsciiToHex(secuencia.ToString.PadLeft(2, "0"c))
-                Dim det As String = StringTable.ResolveString(18810974) & principal.CurrentTransaction.fecha.ToString(StringTable.ResolveString(18810981))
-                Dim bileu As String = StringTable.ResolveString(18810974) & principal.CurrentTransaction.fecha.ToString(StringTable.ResolveString(18811847))
-                Dim longitud As String = StringTable.ResolveString(18817432) & abcd & addv & codigoPromoc & det & bileu & StringTable.ResolveString(18810883)
-                Dim bileE1 As String = Hex(longitud.Length / 2).ToString.PadLeft(4, "0"c)
-                principal.CurrentTransaction.C54FinalECR = StringTable.ResolveString(18810916) & bileE1 & longitud & StringTable.ResolveString(18814233)
+                Dim mensaje As String = StringTable.ResolveString(18817421)
+                Dim echoTicket As String = StringTable.ResolveString(18810963) & AppHelpers.AsciiToHex(codigoEco.ToString.PadLeft(2, "0"c))
+                Dim FechaTicket As String = StringTable.ResolveString(18810974) & principal.CurrentTransaction.fecha.ToString(StringTable.ResolveString(18810981))
+                Dim FechaHoraTicket As String = StringTable.ResolveString(18810974) & principal.CurrentTransaction.fecha.ToString(StringTable.ResolveString(18811847))
+                Dim cuerpo As String = StringTable.ResolveString(18817432) & mensaje & echoTicket & codigoPromoc & FechaTicket & FechaHoraTicket & StringTable.ResolveString(18810883)
+                Dim longitud As String = Hex(cuerpo.Length / 2).ToString.PadLeft(4, "0"c)
+                principal.CurrentTransaction.C54FinalECR = StringTable.ResolveString(18810916) & longitud & cuerpo & StringTable.ResolveString(18814233)
 
                 principal.CurrentTransaction.C54FinalECR = principal.CurrentTransaction.C54FinalECR & PinpadSerialLink.ComputeXorChecksum(principal.CurrentTransaction.C54FinalECR)
             End If
@@ -973,9 +973,9 @@ Public NotInheritable Class CardPaymentFlow
                 principal.CurrentTransaction.cadenaEncriptada = (AppHelpers.calcularMD5(principal.CurrentTransaction.terminal & variablesGlobales.TerminalId).ToString.ToLower)
 
                 respuestaISO = AppHelpers.SerializeObject(principal.CurrentTransaction)
-                Dim respuestaISOEncriptada As String = AppHelpers.AsciiToHex(respuestaISO)
-                Dim respuestaEncriptada As String = AppHelpers.SendRequest(StringTable.ResolveString(18823110) & respuestaISOEncriptada, 10, StringTable.ResolveString(18823130))
-                respuestaISO = AppHelpers.HexToAscii(respuestaEncriptada)
+                Dim datosHex As String = AppHelpers.AsciiToHex(respuestaISO)
+                Dim respuestaHex As String = AppHelpers.SendRequest(StringTable.ResolveString(18823110) & datosHex, 10, StringTable.ResolveString(18823130))
+                respuestaISO = AppHelpers.HexToAscii(respuestaHex)
                 If respuestaISO.StartsWith(StringTable.ResolveString(18823152)) Then
                     principal.CurrentTransaction.transaccion_cerrada = True
                     AppHelpers.ClearPendingTransaction()
