@@ -319,7 +319,7 @@ Public NotInheritable Class CardPaymentFlow
                 If PinpadSerialLink.ExtractTokenE2(principal.CurrentTransaction.respuestaC51) Then campos(55) = AppHelpers.HexToAscii(principal.CurrentTransaction.tokenE2)
             End If
 
-            If AppHelpers.WebServiceConnected() And principal.CurrentTransaction.utilizaPuntos = False Then
+            If AppHelpers.WebServiceConnected() And Not principal.CurrentTransaction.utilizaPuntos Then
                 campos(58) = StringTable.ResolveString(18849344)
             ElseIf principal.CurrentTransaction.utilizaPuntos Then
                 ' The redemption request repeats the amount in cents, as 12 digits, exactly like
@@ -348,7 +348,7 @@ Public NotInheritable Class CardPaymentFlow
             campos(41) = principal.CurrentTransaction.terminal.ToString.PadLeft(8, "0"c) & StringTable.ResolveString(18811876)
             ' The affiliation is padded with spaces on the right to 19 characters before the fixed
             ' suffix is added.
-            campos(48) = principal.CurrentTransaction.numAfiliacion.ToString.PadRight(19, " "c) & StringTable.ResolveString(18811895)
+            campos(48) = principal.CurrentTransaction.numAfiliacion.PadRight(19, " "c) & StringTable.ResolveString(18811895)
 
             campos(49) = StringTable.ResolveString(18811782)
             ' BuildRequestFrame reads nivelCAT and the tokens. It must therefore run after
@@ -560,7 +560,7 @@ Public NotInheritable Class CardPaymentFlow
             campos(38) = codigo_autorizacion_venta
             campos(39) = CStr(motivo)
             campos(41) = variablesGlobales.CurrentSession.id_terminal.ToString.PadLeft(8, "0"c) & StringTable.ResolveString(18811876)
-            campos(48) = principal.CurrentTransaction.numAfiliacion.ToString.PadRight(19, " "c) & StringTable.ResolveString(18811895)
+            campos(48) = principal.CurrentTransaction.numAfiliacion.PadRight(19, " "c) & StringTable.ResolveString(18811895)
             campos(49) = StringTable.ResolveString(18811782)
             campos(63) = Cadenaseguridad
 
@@ -713,9 +713,9 @@ Public NotInheritable Class CardPaymentFlow
                         End If
 
                         If principal.CurrentTransaction.ModoLectura = StringTable.ResolveString(18811466) Then
-                            If Not IsNothing(unpackedFields(55)) AndAlso (unpackedFields(55).StartsWith(StringTable.ResolveString(18817365)) Or unpackedFields(55).ToString.StartsWith(StringTable.ResolveString(18817380))) Then
+                            If Not IsNothing(unpackedFields(55)) AndAlso (unpackedFields(55).StartsWith(StringTable.ResolveString(18817365)) Or unpackedFields(55).StartsWith(StringTable.ResolveString(18817380))) Then
                                 principal.CurrentTransaction.conSciptEMV = True
-                                Dim codigoAutorizacion As String = ComputeAuthCode(unpackedFields(55).ToString)
+                                Dim codigoAutorizacion As String = ComputeAuthCode(unpackedFields(55))
                             End If
                         End If
                     Else
@@ -727,7 +727,7 @@ Public NotInheritable Class CardPaymentFlow
                     ' BIN flag at position 12. A non-digit there makes CInt throw, which is caught
                     ' below.
                     If unpackedFields(63).Contains(StringTable.ResolveString(18811294)) Then
-                        Dim banderas As String = Mid(unpackedFields(63).ToString, InStr(unpackedFields(63).ToString, StringTable.ResolveString(18811294)), 12)
+                        Dim banderas As String = Mid(unpackedFields(63), InStr(unpackedFields(63), StringTable.ResolveString(18811294)), 12)
 
                         principal.CurrentTransaction.banderaLLaves = CInt(Mid(banderas, 11, 1))
                         principal.CurrentTransaction.banderaBines = CInt(Mid(banderas, 12, 1))
@@ -735,7 +735,7 @@ Public NotInheritable Class CardPaymentFlow
                         If principal.CurrentTransaction.banderaBines = 1 And unpackedFields(63).Contains(StringTable.ResolveString(18811301)) Then
                             ' When the BIN flag is 1, tokenET is the 376 characters that start at
                             ' its marker.
-                            principal.CurrentTransaction.tokenET = Mid(unpackedFields(63).ToString, InStr(unpackedFields(63).ToString, StringTable.ResolveString(18811301)), 376)
+                            principal.CurrentTransaction.tokenET = Mid(unpackedFields(63), InStr(unpackedFields(63), StringTable.ResolveString(18811301)), 376)
                         End If
                     End If
             End Select
@@ -833,11 +833,11 @@ Public NotInheritable Class CardPaymentFlow
 
                 respuestaConsulta = PinpadSerialLink.ExchangeMessage(mensajeConsulta)
                 If Not IsNothing(respuestaConsulta) Then
-                    If respuestaConsulta.ToString.StartsWith(StringTable.ResolveString(18817477)) Or respuestaConsulta.ToString.StartsWith(StringTable.ResolveString(18817498)) Then
-                        If respuestaConsulta.ToString.StartsWith(StringTable.ResolveString(18817477)) Then
+                    If respuestaConsulta.StartsWith(StringTable.ResolveString(18817477)) Or respuestaConsulta.StartsWith(StringTable.ResolveString(18817498)) Then
+                        If respuestaConsulta.StartsWith(StringTable.ResolveString(18817477)) Then
                             ' Removing two characters here lets both reply forms use the same
                             ' offsets of 9, 13 and 17.
-                            respuestaConsulta = Mid(respuestaConsulta, 3).ToString
+                            respuestaConsulta = Mid(respuestaConsulta, 3)
                         End If
                         aprobacion = Mid(respuestaConsulta, 9, 4)
                         tipoTarjeta = Mid(respuestaConsulta, 13, 4)
@@ -872,19 +872,18 @@ Public NotInheritable Class CardPaymentFlow
     ''' The first argument picks the reply. In ProcessSale's flow, the second argument is field 39
     ''' and the third is the card mask from field 55.
     ''' </summary>
-    Public Shared Function SetEcrResult(ByVal unpackedFields As Object, ByVal codigoEco As Object, ByVal codigoPromoc As Object) As Boolean
+    Public Shared Function SetEcrResult(ByVal codigo As Object, ByVal codigoEco As Object, ByVal codigoPromoc As Object) As Boolean
         Try
-            Dim codigo As Object = unpackedFields
 
             If codigo = StringTable.ResolveString(18814644) Then 'Aprobada
-                Dim AprobacionTicket As String = StringTable.ResolveString(18810948) & AppHelpers.AsciiToHex(principal.CurrentTransaction.numAprobacion.ToString.PadLeft(6, "0"c))
+                Dim AprobacionTicket As String = StringTable.ResolveString(18810948) & AppHelpers.AsciiToHex(principal.CurrentTransaction.numAprobacion.PadLeft(6, "0"c))
                 Dim echoTicket As String = StringTable.ResolveString(18810963) & AppHelpers.AsciiToHex(codigoEco.ToString.PadLeft(2, "0"c))
                 Dim FechaTicket As String = StringTable.ResolveString(18810974) & principal.CurrentTransaction.fecha.ToString(StringTable.ResolveString(18810981))
                 Dim FechaHoraTicket As String = StringTable.ResolveString(18810974) & principal.CurrentTransaction.fecha.ToString(StringTable.ResolveString(18811847))
                 Dim cuerpo As String = StringTable.ResolveString(18810998) & AprobacionTicket & echoTicket & codigoPromoc & FechaTicket & FechaHoraTicket & StringTable.ResolveString(18810883)
                 ' The length is counted in hex pairs and written as four hex digits. For example,
                 ' 60 characters gives 30, sent as "001E".
-                Dim longitud As String = Hex(cuerpo.Length / 2).ToString.PadLeft(4, "0"c)
+                Dim longitud As String = Hex(cuerpo.Length / 2).PadLeft(4, "0"c)
                 principal.CurrentTransaction.C54FinalECR = StringTable.ResolveString(18810916) & longitud & cuerpo & StringTable.ResolveString(18814233)
 
                 principal.CurrentTransaction.C54FinalECR = principal.CurrentTransaction.C54FinalECR & PinpadSerialLink.ComputeXorChecksum(principal.CurrentTransaction.C54FinalECR)
@@ -900,7 +899,7 @@ Public NotInheritable Class CardPaymentFlow
                 Dim FechaTicket As String = StringTable.ResolveString(18810974) & principal.CurrentTransaction.fecha.ToString(StringTable.ResolveString(18810981))
                 Dim FechaHoraTicket As String = StringTable.ResolveString(18810974) & principal.CurrentTransaction.fecha.ToString(StringTable.ResolveString(18811847))
                 Dim cuerpo As String = StringTable.ResolveString(18817432) & mensaje & echoTicket & codigoPromoc & FechaTicket & FechaHoraTicket & StringTable.ResolveString(18810883)
-                Dim longitud As String = Hex(cuerpo.Length / 2).ToString.PadLeft(4, "0"c)
+                Dim longitud As String = Hex(cuerpo.Length / 2).PadLeft(4, "0"c)
                 principal.CurrentTransaction.C54FinalECR = StringTable.ResolveString(18810916) & longitud & cuerpo & StringTable.ResolveString(18814233)
 
                 principal.CurrentTransaction.C54FinalECR = principal.CurrentTransaction.C54FinalECR & PinpadSerialLink.ComputeXorChecksum(principal.CurrentTransaction.C54FinalECR)
@@ -923,7 +922,7 @@ Public NotInheritable Class CardPaymentFlow
             DraroDex.InstructionLabel.Text = AppHelpers.GetCodeName(CInt(principal.CurrentTransaction.status))
             DraroDex.ProgressLabel.Left = (DraroDex.ClientSize.Width / 2) - (DraroDex.ProgressLabel.Width / 2)
 
-            If variablesGlobales.CurrentSession.cat = False Then
+            If Not variablesGlobales.CurrentSession.cat Then
                 DraroDex.TerminalPicture.Image = ImageResources.TerminalImage()
                 DraroDex.TerminalPicture.TabStop = False
                 DraroDex.GifPicture.TabStop = True
@@ -970,7 +969,7 @@ Public NotInheritable Class CardPaymentFlow
 
         While Not principal.CurrentTransaction.transaccion_cerrada
             Try
-                principal.CurrentTransaction.cadenaEncriptada = (AppHelpers.calcularMD5(principal.CurrentTransaction.terminal & variablesGlobales.TerminalId).ToString.ToLower)
+                principal.CurrentTransaction.cadenaEncriptada = AppHelpers.calcularMD5(principal.CurrentTransaction.terminal & variablesGlobales.TerminalId).ToLower
 
                 respuestaISO = AppHelpers.SerializeObject(principal.CurrentTransaction)
                 Dim datosHex As String = AppHelpers.AsciiToHex(respuestaISO)
