@@ -207,7 +207,7 @@ Public NotInheritable Class CancellationHandler
         dataFields(032) = constante.AdquirientePorOmisión
         dataFields(037) = constante.ReferenciaRetrieval12LetrasBlanco & principal.CurrentTransaction.id_transaccion.ToString.PadLeft(11, "0")
         dataFields(041) = principal.CurrentTransaction.terminal.ToString.PadLeft(8, "0") & StringTable.ResolveString(18811876)
-        dataFields(048) = principal.CurrentTransaction.numAfiliacion.ToString.PadRight(19, " ") & StringTable.ResolveString(18811895)
+        dataFields(048) = principal.CurrentTransaction.numAfiliacion.PadRight(19, " ") & StringTable.ResolveString(18811895)
         dataFields(049) = constante.cve_mod_moneda
         dataFields(063) = BuildTerminalDataField()
 
@@ -338,8 +338,6 @@ Public NotInheritable Class CancellationHandler
             Dim unpacker As New FieldPacker
             Dim unpackedFields() As String = unpacker.Unpack(respuestaISO)
 
-            Dim tipoMensaje As String = unpackedFields(129)
-
             If Not (IsNothing(unpackedFields(038))) Then
                 principal.CurrentTransaction.numAprobacion = unpackedFields(038)
             End If
@@ -357,11 +355,11 @@ Public NotInheritable Class CancellationHandler
                     If unpackedFields(039) = constante.AutorizadoBandaOchipPOS Then
                         principal.CurrentTransaction.status = constante.Status.Recargando
 
-                        If principal.CurrentTransaction.ModoLectura = "PICC" AndAlso Not (IsNothing(unpackedFields(055))) AndAlso (unpackedFields(055).StartsWith("9F33") Or unpackedFields(055).ToString.StartsWith("5F30")) Then
+                        If principal.CurrentTransaction.ModoLectura = "PICC" AndAlso Not (IsNothing(unpackedFields(055))) AndAlso (unpackedFields(055).StartsWith("9F33") Or unpackedFields(055).StartsWith("5F30")) Then
                             principal.CurrentTransaction.conSciptEMV = True
                             ' The call performs pin-pad exchanges. Its return value is not used
                             ' here.
-                            Dim respuestaML As String = ParseAuthorizationReply(unpackedFields(55).ToString)
+                            Dim respuestaML As String = ParseAuthorizationReply(unpackedFields(55))
                         End If
 
                     End If
@@ -371,12 +369,12 @@ Public NotInheritable Class CancellationHandler
                     If unpackedFields(063).Contains(StringTable.ResolveString(18811294)) Then
                         ' Twelve characters are taken from the tag start. Character 11 is the key
                         ' flag and character 12 is the BIN flag.
-                        Dim banderas As String = Mid(unpackedFields(063).ToString, InStr(unpackedFields(063).ToString, StringTable.ResolveString(18811294), CompareMethod.Binary), 12)
+                        Dim banderas As String = Mid(unpackedFields(063), InStr(unpackedFields(063), StringTable.ResolveString(18811294), CompareMethod.Binary), 12)
                         principal.CurrentTransaction.banderaLLaves = Mid(banderas, 11, 1)
                         principal.CurrentTransaction.banderaBines = Mid(banderas, 12, 1)
                         If principal.CurrentTransaction.banderaBines = 1 And unpackedFields(063).Contains("EU") Then
                             ' A fixed 376 characters are taken starting at "EU".
-                            principal.CurrentTransaction.tokenET = Mid(unpackedFields(63).ToString, InStr(unpackedFields(63).ToString, "EU", CompareMethod.Binary), 376)
+                            principal.CurrentTransaction.tokenET = Mid(unpackedFields(63), InStr(unpackedFields(63), "EU", CompareMethod.Binary), 376)
                         End If
                     End If
             End Select
@@ -426,7 +424,7 @@ Public NotInheritable Class CancellationHandler
         ' limit below.
         secuencia = AppHelpers.HexToNumber(secuencia).ToString.PadLeft(3, "0")
 
-        NumReferencia = AppHelpers.HexToAscii(CObj(NumReferencia))
+        NumReferencia = AppHelpers.HexToAscii(NumReferencia)
 
         If secuencia <> 0 Then
             If Convert.ToInt64(secuencia) <= 249 Then
@@ -442,10 +440,10 @@ Public NotInheritable Class CancellationHandler
                     ' Only replies starting with DFA2 or DFA3 are read. A DFA2 reply loses its
                     ' first two characters, so the offsets below apply to different positions for
                     ' the two tags.
-                    If Not (IsNothing(respuestaConsulta)) AndAlso ((respuestaConsulta.ToString.StartsWith(constante.TagDFA2) Or respuestaConsulta.ToString.StartsWith(constante.TagDFA3))) Then
+                    If Not (IsNothing(respuestaConsulta)) AndAlso ((respuestaConsulta.StartsWith(constante.TagDFA2) Or respuestaConsulta.StartsWith(constante.TagDFA3))) Then
 
-                        If respuestaConsulta.ToString.StartsWith(constante.TagDFA2) Then
-                            respuestaConsulta = Mid$(respuestaConsulta, 3).ToString
+                        If respuestaConsulta.StartsWith(constante.TagDFA2) Then
+                            respuestaConsulta = Mid$(respuestaConsulta, 3)
                         End If
 
                         CodigoRespuesta = Mid(respuestaConsulta, 9, 4)
@@ -487,7 +485,7 @@ Public NotInheritable Class CancellationHandler
 
                 Case constante.AutorizadoBandaOchipPOS
                     Dim AprobacionTicket, echoTicket, FechaTicket, FechaHoraTicket, json As String
-                    AprobacionTicket = constante.Aprobacion + AppHelpers.AsciiToHex(principal.CurrentTransaction.numAprobacion.ToString.PadLeft(6, "0"))
+                    AprobacionTicket = constante.Aprobacion + AppHelpers.AsciiToHex(principal.CurrentTransaction.numAprobacion.PadLeft(6, "0"))
                     echoTicket = constante.Echo + AppHelpers.AsciiToHex(codigoEco.ToString.PadLeft(2, "0"))
                     FechaTicket = constante.Fecha + principal.CurrentTransaction.fecha.ToString("ddMMyyyy")
                     FechaHoraTicket = constante.Fecha + principal.CurrentTransaction.fecha.ToString("HHmmss")
@@ -496,7 +494,7 @@ Public NotInheritable Class CancellationHandler
                     ' The length counts bytes of the hex json, so 200 hex characters give 100,
                     ' written as "0064". It covers only the json, not the trailing terminator or
                     ' the checksum.
-                    Dim longitudC54_5000 As String = Hex(json.Length / 2).ToString.PadLeft(4, "0")
+                    Dim longitudC54_5000 As String = Hex(json.Length / 2).PadLeft(4, "0")
                     principal.CurrentTransaction.C54FinalECR = constante.SetC54_5000.LlevaJSon_1er_campo_enviar & longitudC54_5000 & json & StringTable.ResolveString(18814233)
                     ' The XOR checksum covers the whole frame including the leading prefix and
                     ' length, so it has to be appended last.
@@ -517,7 +515,7 @@ Public NotInheritable Class CancellationHandler
                     FechaHoraTicket = constante.Fecha + principal.CurrentTransaction.fecha.ToString("HHmmss")
                     json = StringTable.ResolveString(18817432) + Msg & echoTicket & datosES & FechaTicket & FechaHoraTicket & constante.Referencia
 
-                    Dim longitudC54_5000 As String = Hex(json.Length / 2).ToString.PadLeft(4, "0")
+                    Dim longitudC54_5000 As String = Hex(json.Length / 2).PadLeft(4, "0")
 
                     principal.CurrentTransaction.C54FinalECR = constante.SetC54_5000.LlevaJSon_1er_campo_enviar & longitudC54_5000 & json & StringTable.ResolveString(18814233)
                     principal.CurrentTransaction.C54FinalECR &= PinpadSerialLink.ComputeXorChecksum(principal.CurrentTransaction.C54FinalECR)
@@ -567,7 +565,7 @@ Public NotInheritable Class CancellationHandler
         While Not principal.CurrentTransaction.transaccion_cerrada
             Try
                 ' The hash is recomputed on every attempt from the terminal and TerminalId.
-                principal.CurrentTransaction.cadenaEncriptada = AppHelpers.calcularMD5(principal.CurrentTransaction.terminal & variablesGlobales.TerminalId).ToString.ToLower
+                principal.CurrentTransaction.cadenaEncriptada = AppHelpers.calcularMD5(principal.CurrentTransaction.terminal & variablesGlobales.TerminalId).ToLower
 
                 Dim respuesta As String
                 Dim datos As String = AppHelpers.SerializeObject(principal.CurrentTransaction)
