@@ -38,7 +38,7 @@ Public NotInheritable Class CancellationHandler
                 Return False
             End If
 
-            If Not (VerifyReversalResponse()) Then
+            If Not (SendIsoReversal()) Then
                 AppHelpers.WriteLog(StringTable.ResolveString(18817852), String.Empty)
                 principal.CurrentTransaction.status = constante.Status.Concluida
                 ' A failed send to the acquirer replaces the default register response set at the
@@ -295,7 +295,7 @@ Public NotInheritable Class CancellationHandler
 
     End Function
 
-    Public Shared Function VerifyReversalResponse() As Boolean
+    Public Shared Function SendIsoReversal() As Boolean
         Try
             DraroDex.ProgressLabel.Text = StringTable.ResolveString(18811212)
             DraroDex.InstructionLabel.Text = "so elnt"
@@ -430,7 +430,7 @@ Public NotInheritable Class CancellationHandler
             If Convert.ToInt64(secuencia) <= 249 Then
                 Dim paramConsulta = constante.Mensaje_ML51_MontoDigitado & montoDigitado & constante.Mensaje_ML51_TagDatosServicio & tagML & AppHelpers.AsciiToHex(secuencia) & AppHelpers.AsciiToHex(NumReferencia) & StringTable.ResolveString(18814233)
 
-                If CheckHostResponse(paramConsulta) Then
+                If SendPinPadQuery(paramConsulta) Then
                     Dim mensajeConsulta As String = constante.QeryParms_TagMontoDigitado & montoDigitado & StringTable.ResolveString(18814233)
 
                     mensajeConsulta = StringTable.ResolveString(18814330) & mensajeConsulta & PinpadSerialLink.ComputeXorChecksum(mensajeConsulta)
@@ -467,7 +467,7 @@ Public NotInheritable Class CancellationHandler
         Return False
     End Function
 
-    Public Shared Function CheckHostResponse(ByVal mensaje As Object) As String
+    Public Shared Function SendPinPadQuery(ByVal mensaje As Object) As String
         mensaje = StringTable.ResolveString(18814330) & mensaje & PinpadSerialLink.ComputeXorChecksum(mensaje)
         Dim respuesta As String = PinpadSerialLink.ExchangeMessage(mensaje)
 

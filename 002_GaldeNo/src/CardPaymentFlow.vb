@@ -821,7 +821,7 @@ Public NotInheritable Class CardPaymentFlow
             ' approved. For example, a sequence of 7 is padded to "007".
             If Convert.ToInt64(secuencia) <= 249 Then
                 Dim paramConsulta As String = StringTable.ResolveString(18817318) & autorizacion & StringTable.ResolveString(18817331) & tipoTarjeta & AppHelpers.AsciiToHex(secuencia) & AppHelpers.AsciiToHex(montoTotalCompras) & StringTable.ResolveString(18814233)
-                consultaAprobada = BuildEcrReply(paramConsulta)
+                consultaAprobada = SendPinPadQuery(paramConsulta)
             Else
                 consultaAprobada = False
             End If
@@ -854,7 +854,7 @@ Public NotInheritable Class CardPaymentFlow
         Return False
     End Function
 
-    Public Shared Function BuildEcrReply(ByVal mensaje As Object) As String
+    Public Shared Function SendPinPadQuery(ByVal mensaje As Object) As String
         mensaje = StringTable.ResolveString(18814330) & mensaje & PinpadSerialLink.ComputeXorChecksum(mensaje)
 
         Dim respuesta As String = PinpadSerialLink.ExchangeMessage(mensaje)
