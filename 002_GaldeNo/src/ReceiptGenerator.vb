@@ -36,43 +36,43 @@ Public NotInheritable Class ReceiptGenerator
 
         ' Settings are read by name through the string table, so a missing key surfaces inside
         ' IniValue rather than here.
-        Dim caracteres As Array = Split(AppSettings.IniValue(StringTable.ResolveString(18824135)), StringTable.ResolveString(18847422))
+        Dim codigos As Array = Split(AppSettings.IniValue(StringTable.ResolveString(18824135)), StringTable.ResolveString(18847422))
         Spacer = String.Empty
-        For i As Integer = 0 To caracteres.Length - 1
-            If caracteres(i) <> String.Empty Then
-                Spacer = Spacer & Chr(caracteres(i))
+        For i As Integer = 0 To codigos.Length - 1
+            If codigos(i) <> String.Empty Then
+                Spacer = Spacer & Chr(codigos(i))
             End If
         Next
 
-        caracteres = Split(AppSettings.IniValue(StringTable.ResolveString(18824153)), StringTable.ResolveString(18847422))
+        codigos = Split(AppSettings.IniValue(StringTable.ResolveString(18824153)), StringTable.ResolveString(18847422))
         CurrencySuffix = String.Empty
-        For i As Integer = 0 To caracteres.Length - 1
-            If caracteres(i) <> String.Empty Then
-                CurrencySuffix = CurrencySuffix & Chr(caracteres(i))
+        For i As Integer = 0 To codigos.Length - 1
+            If codigos(i) <> String.Empty Then
+                CurrencySuffix = CurrencySuffix & Chr(codigos(i))
             End If
         Next
 
-        caracteres = Split(AppSettings.IniValue(StringTable.ResolveString(18824179)), StringTable.ResolveString(18847422))
+        codigos = Split(AppSettings.IniValue(StringTable.ResolveString(18824179)), StringTable.ResolveString(18847422))
         LineEnd = String.Empty
-        For i As Integer = 0 To caracteres.Length - 1
-            If caracteres(i) <> String.Empty Then
-                LineEnd = LineEnd & Chr(caracteres(i))
+        For i As Integer = 0 To codigos.Length - 1
+            If codigos(i) <> String.Empty Then
+                LineEnd = LineEnd & Chr(codigos(i))
             End If
         Next
 
-        caracteres = Split(AppSettings.IniValue(StringTable.ResolveString(18824074)), StringTable.ResolveString(18847422))
+        codigos = Split(AppSettings.IniValue(StringTable.ResolveString(18824074)), StringTable.ResolveString(18847422))
         Footer = String.Empty
-        For i As Integer = 0 To caracteres.Length - 1
-            If caracteres(i) <> String.Empty Then
-                Footer = Footer & Chr(caracteres(i))
+        For i As Integer = 0 To codigos.Length - 1
+            If codigos(i) <> String.Empty Then
+                Footer = Footer & Chr(codigos(i))
             End If
         Next
 
-        caracteres = Split(AppSettings.IniValue(StringTable.ResolveString(18824095)), StringTable.ResolveString(18847422))
+        codigos = Split(AppSettings.IniValue(StringTable.ResolveString(18824095)), StringTable.ResolveString(18847422))
         Trailer = String.Empty
-        For i As Integer = 0 To caracteres.Length - 1
-            If caracteres(i) <> String.Empty Then
-                Trailer = Trailer & Chr(caracteres(i))
+        For i As Integer = 0 To codigos.Length - 1
+            If codigos(i) <> String.Empty Then
+                Trailer = Trailer & Chr(codigos(i))
             End If
         Next
 
@@ -187,9 +187,9 @@ Public NotInheritable Class ReceiptGenerator
                             principal.CurrentTransaction.tipoPlan = StringTable.ResolveString(18823168)
                             PrintCutStatement()
                         Case StringTable.ResolveString(18823207)
-                            PrintCutStatementAlt()
+                            PrintServiceStatement()
                         Case StringTable.ResolveString(18838993)
-                            PrintPointsStatement()
+                            PrintServiceChargeStatement()
                         Case Else
                             PrintPurchaseReceipt()
                     End Select
@@ -484,54 +484,54 @@ Public NotInheritable Class ReceiptGenerator
 
     End Sub
 
-    Public Shared Sub PrintPointsStatement()
+    Public Shared Sub PrintServiceChargeStatement()
 
         PrintHeader()
         PrintLine(String.Empty)
         PrintLine(StringTable.ResolveString(18836735) & Spacer)
         PrintLine(StringTable.ResolveString(18846883) & principal.CurrentTransaction.fecha.ToString(StringTable.ResolveString(18836439)) & Spacer)
         PrintLine(String.Empty)
-        Dim dtTransactions As DataSet
+        Dim dsRespuesta As DataSet
         Dim dtTrans As DataTable
         Dim totalImporte As Decimal = 0
         Dim totalTrans As Int64
-        Dim strDesc As String
+        Dim grupoActual As String
 
         Dim result As String
 
         Const timeOut As Int32 = 30
-        Dim IDTerminal As String = AppHelpers.SerializeObject(principal.CurrentTransaction)
-        Dim parametros As String = AppHelpers.AsciiToHex(IDTerminal)
+        Dim datoToken As String = AppHelpers.SerializeObject(principal.CurrentTransaction)
+        Dim parametros As String = AppHelpers.AsciiToHex(datoToken)
         Dim nombreProveedor As String
-        Dim nombreServicio As String
-        Dim msgFecha As String
-        Dim formatoFecha As DateTime
+        Dim relleno As String
+        Dim importeTexto As String
+        Dim fecha As DateTime
 
         ' The transaction is serialized, encoded and sent to the 18836638 operation with a
         ' 30-second timeout. The decoded reply is either an error text or XML.
         result = AppHelpers.SendRequest(StringTable.ResolveString(18823110) & parametros, timeOut, StringTable.ResolveString(18836638))
-        IDTerminal = AppHelpers.HexToAscii(result)
-        If IDTerminal.StartsWith(StringTable.ResolveString(18821766)) Then
+        datoToken = AppHelpers.HexToAscii(result)
+        If datoToken.StartsWith(StringTable.ResolveString(18821766)) Then
             AppHelpers.conexion.Close()
             AppHelpers.lector.Close()
-            If IDTerminal = StringTable.ResolveString(18821772) Then
+            If datoToken = StringTable.ResolveString(18821772) Then
                 ' Mid(…, 4) drops the first three characters of the reply before showing it.
-                AppHelpers.ShowMessage(Mid(IDTerminal, 4) & StringTable.ResolveString(18821791), IDTerminal)
+                AppHelpers.ShowMessage(Mid(datoToken, 4) & StringTable.ResolveString(18821791), datoToken)
             Else
-                AppHelpers.ShowMessage(Mid(IDTerminal, 4), IDTerminal)
+                AppHelpers.ShowMessage(Mid(datoToken, 4), datoToken)
             End If
             Return
         End If
-        dtTransactions = New DataSet()
-        Dim dVOX As StringReader = New StringReader(IDTerminal)
+        dsRespuesta = New DataSet()
+        Dim lectorRespuesta As StringReader = New StringReader(datoToken)
         Dim ajustesXml As New XmlReaderSettings()
         ' DTDs are rejected and no resolver is set, so the reply cannot pull in external entities
         ' while loading. Only the first table is used, and a reply without tables throws.
         ajustesXml.DtdProcessing = DtdProcessing.Prohibit
         ajustesXml.XmlResolver = Nothing
-        dtTransactions.ReadXml(XmlReader.Create(dVOX, ajustesXml))
-        dtTrans = dtTransactions.Tables(0)
-        strDesc = String.Empty
+        dsRespuesta.ReadXml(XmlReader.Create(lectorRespuesta, ajustesXml))
+        dtTrans = dsRespuesta.Tables(0)
+        grupoActual = String.Empty
 
         For i As Integer = 0 To dtTrans.Rows.Count - 1
             ' CInt on the provider column throws when the value is not numeric. Rows from other
@@ -544,25 +544,25 @@ Public NotInheritable Class ReceiptGenerator
                 ' Rows must arrive grouped by the 18819767 column. A heading is printed each time
                 ' the value changes from the previous matching row. totalImporte = Nothing and
                 ' totalTrans = Nothing reset both to 0, because these are value types.
-                If strDesc <> dtTrans.Rows.Item(i)(StringTable.ResolveString(18819767)).ToString Then
-                    strDesc = dtTrans.Rows.Item(i)(StringTable.ResolveString(18819767)).ToString
+                If grupoActual <> dtTrans.Rows.Item(i)(StringTable.ResolveString(18819767)).ToString Then
+                    grupoActual = dtTrans.Rows.Item(i)(StringTable.ResolveString(18819767)).ToString
                     totalImporte = Nothing
                     totalTrans = Nothing
                     PrintLine(dtTrans.Rows.Item(i)(StringTable.ResolveString(18819767)).ToString & StringTable.ResolveString(18819370) & dtTrans.Rows.Item(i)(StringTable.ResolveString(18836272)).ToString & Spacer)
                     PrintLine(String.Empty)
                 End If
 
-                nombreServicio = StringTable.ResolveString(18823757) & String.Empty.PadLeft(17 - String.Format(StringTable.ResolveString(18823195), dtTrans.Rows.Item(i)(StringTable.ResolveString(18823177)).ToString).ToString.Length, "."c) & StringTable.ResolveString(18823757)
-                formatoFecha = Convert.ToDateTime(dtTrans.Rows.Item(i)(StringTable.ResolveString(18821378)))
-                msgFecha = dtTrans.Rows.Item(i)(StringTable.ResolveString(18823177)).ToString
+                relleno = StringTable.ResolveString(18823757) & String.Empty.PadLeft(17 - String.Format(StringTable.ResolveString(18823195), dtTrans.Rows.Item(i)(StringTable.ResolveString(18823177)).ToString).ToString.Length, "."c) & StringTable.ResolveString(18823757)
+                fecha = Convert.ToDateTime(dtTrans.Rows.Item(i)(StringTable.ResolveString(18821378)))
+                importeTexto = dtTrans.Rows.Item(i)(StringTable.ResolveString(18823177)).ToString
                 ' Each row prints the 18836477 value, the last four characters of one column, and
                 ' characters 4 to 6 of another in upper case ("abcdefgh" gives "DEF"). The
                 ' formatted date and amount follow.
                 PrintLine(LineEnd & dtTrans.Rows.Item(i)(StringTable.ResolveString(18836477)).ToString & _
                                StringTable.ResolveString(18823757) & Right(dtTrans.Rows.Item(i)(StringTable.ResolveString(18821007)).ToString, 4) & _
                                StringTable.ResolveString(18823757) & Mid(dtTrans.Rows.Item(i)(StringTable.ResolveString(18821598)).ToString.ToUpper, 4, 3) & _
-                               formatoFecha.ToString(StringTable.ResolveString(18846902)) & _
-                               String.Format(StringTable.ResolveString(18823195), msgFecha))
+                               fecha.ToString(StringTable.ResolveString(18846902)) & _
+                               String.Format(StringTable.ResolveString(18823195), importeTexto))
                 ' The amount is parsed with the current culture. A value that does not parse
                 ' throws and leaves a half-printed statement.
                 totalImporte = totalImporte + Convert.ToDecimal(dtTrans.Rows.Item(i)(StringTable.ResolveString(18823177)).ToString)
@@ -578,7 +578,7 @@ Public NotInheritable Class ReceiptGenerator
                     PrintLine(String.Empty)
                     Exit For
                 Else
-                    If strDesc <> dtTrans.Rows.Item(i + 1)(StringTable.ResolveString(18819767)).ToString Then
+                    If grupoActual <> dtTrans.Rows.Item(i + 1)(StringTable.ResolveString(18819767)).ToString Then
                         PrintLine(String.Empty)
                         PrintLine(StringTable.ResolveString(18846528) & totalTrans & Spacer)
                         PrintLine(StringTable.ResolveString(18836316) & String.Format(StringTable.ResolveString(18823195), totalImporte))
@@ -586,7 +586,7 @@ Public NotInheritable Class ReceiptGenerator
                         PrintLine(String.Empty)
                     End If
                 End If
-            ElseIf totalTrans > 0 And strDesc = dtTrans.Rows.Item(i)(StringTable.ResolveString(18819767)).ToString And (i = dtTrans.Rows.Count - 1 OrElse strDesc <> dtTrans.Rows.Item(i + 1)(StringTable.ResolveString(18819767)).ToString) Then
+            ElseIf totalTrans > 0 And grupoActual = dtTrans.Rows.Item(i)(StringTable.ResolveString(18819767)).ToString And (i = dtTrans.Rows.Count - 1 OrElse grupoActual <> dtTrans.Rows.Item(i + 1)(StringTable.ResolveString(18819767)).ToString) Then
                 PrintLine(String.Empty)
                 PrintLine(StringTable.ResolveString(18846528) & totalTrans & Spacer)
                 PrintLine(StringTable.ResolveString(18836316) & String.Format(StringTable.ResolveString(18823195), totalImporte))
@@ -609,47 +609,47 @@ Public NotInheritable Class ReceiptGenerator
         PrintLine(StringTable.ResolveString(18836735) & Spacer)
         PrintLine(StringTable.ResolveString(18846883) & principal.CurrentTransaction.fecha.ToString(StringTable.ResolveString(18836439)) & Spacer)
         PrintLine(String.Empty)
-        Dim dtTransactions As DataSet
+        Dim dsRespuesta As DataSet
         Dim dtTrans As DataTable
         Dim totalImporte As Decimal = 0
         Dim totalTrans As Int64
-        Dim strDesc As String = String.Empty
+        Dim tipoConsulta As String = String.Empty
         ' Only the 18823168 plan adds the extra query value. The other plan sends an empty one
         ' after the 18836396 separator.
         If principal.CurrentTransaction.tipoPlan = StringTable.ResolveString(18823168) Then
-            strDesc = StringTable.ResolveString(18836373)
+            tipoConsulta = StringTable.ResolveString(18836373)
         End If
         Dim result As String
 
         Const timeOut As Int32 = 30
-        Dim IDTerminal As String = AppHelpers.SerializeObject(principal.CurrentTransaction)
-        Dim parametros As String = AppHelpers.AsciiToHex(IDTerminal)
+        Dim datoToken As String = AppHelpers.SerializeObject(principal.CurrentTransaction)
+        Dim parametros As String = AppHelpers.AsciiToHex(datoToken)
         Dim nombreProveedor As String
-        Dim nombreServicio As String
-        Dim formatoFecha As DateTime
+        Dim relleno As String
+        Dim fecha As DateTime
 
-        result = AppHelpers.SendRequest(StringTable.ResolveString(18823110) & parametros & StringTable.ResolveString(18836396) & strDesc, timeOut, StringTable.ResolveString(18846466))
-        IDTerminal = AppHelpers.HexToAscii(result)
+        result = AppHelpers.SendRequest(StringTable.ResolveString(18823110) & parametros & StringTable.ResolveString(18836396) & tipoConsulta, timeOut, StringTable.ResolveString(18846466))
+        datoToken = AppHelpers.HexToAscii(result)
         ' A response that starts with the 18821766 prefix is an error. The shared connection and
         ' reader are closed first. For the one specific error text a message is shown with its
         ' suffix, for any other error the message alone, as in the other two statements.
-        If IDTerminal.StartsWith(StringTable.ResolveString(18821766)) Then
+        If datoToken.StartsWith(StringTable.ResolveString(18821766)) Then
             AppHelpers.conexion.Close()
             AppHelpers.lector.Close()
-            If IDTerminal = StringTable.ResolveString(18821772) Then
-                AppHelpers.ShowMessage(Mid(IDTerminal, 4) & StringTable.ResolveString(18821791), IDTerminal)
+            If datoToken = StringTable.ResolveString(18821772) Then
+                AppHelpers.ShowMessage(Mid(datoToken, 4) & StringTable.ResolveString(18821791), datoToken)
             Else
-                AppHelpers.ShowMessage(Mid(IDTerminal, 4), IDTerminal)
+                AppHelpers.ShowMessage(Mid(datoToken, 4), datoToken)
             End If
             Return
         End If
-        dtTransactions = New DataSet()
-        Dim dVOX As StringReader = New StringReader(IDTerminal)
+        dsRespuesta = New DataSet()
+        Dim lectorRespuesta As StringReader = New StringReader(datoToken)
         Dim ajustesXml As New XmlReaderSettings()
         ajustesXml.DtdProcessing = DtdProcessing.Prohibit
         ajustesXml.XmlResolver = Nothing
-        dtTransactions.ReadXml(XmlReader.Create(dVOX, ajustesXml))
-        dtTrans = dtTransactions.Tables(0)
+        dsRespuesta.ReadXml(XmlReader.Create(lectorRespuesta, ajustesXml))
+        dtTrans = dsRespuesta.Tables(0)
 
         ' The cut id is read from the last row, so the response must hold at least one row. An
         ' empty table makes the row index -1 and throws before anything is printed.
@@ -665,12 +665,12 @@ Public NotInheritable Class ReceiptGenerator
             ' Only these three providers are counted. The totals below cover matching rows only,
             ' and they are 0 when none match.
             If nombreProveedor = StringTable.ResolveString(18830435) Or nombreProveedor = StringTable.ResolveString(18830448) Or nombreProveedor = StringTable.ResolveString(18830336) Then
-                nombreServicio = StringTable.ResolveString(18823757) & String.Empty.PadLeft(17 - String.Format(StringTable.ResolveString(18823195), dtTrans.Rows.Item(i)(StringTable.ResolveString(18823177)).ToString).ToString.Length, "."c) & StringTable.ResolveString(18823757)
-                formatoFecha = Convert.ToDateTime(dtTrans.Rows.Item(i)(StringTable.ResolveString(18821378)))
+                relleno = StringTable.ResolveString(18823757) & String.Empty.PadLeft(17 - String.Format(StringTable.ResolveString(18823195), dtTrans.Rows.Item(i)(StringTable.ResolveString(18823177)).ToString).ToString.Length, "."c) & StringTable.ResolveString(18823757)
+                fecha = Convert.ToDateTime(dtTrans.Rows.Item(i)(StringTable.ResolveString(18821378)))
                 PrintLine(LineEnd & dtTrans.Rows.Item(i)(StringTable.ResolveString(18836477)).ToString & _
                                StringTable.ResolveString(18823757) & Right(dtTrans.Rows.Item(i)(StringTable.ResolveString(18821007)).ToString, 4) & _
                                StringTable.ResolveString(18823757) & Mid(dtTrans.Rows.Item(i)(StringTable.ResolveString(18821598)).ToString.ToUpper, 4, 3) & _
-                               formatoFecha.ToString(StringTable.ResolveString(18846902)) & _
+                               fecha.ToString(StringTable.ResolveString(18846902)) & _
                                String.Format(StringTable.ResolveString(18823195), dtTrans.Rows.Item(i)(StringTable.ResolveString(18823177)).ToString))
 
                 totalImporte = totalImporte + Convert.ToDecimal(dtTrans.Rows.Item(i)(StringTable.ResolveString(18823177)).ToString)
@@ -688,13 +688,13 @@ Public NotInheritable Class ReceiptGenerator
 
     End Sub
 
-    Public Shared Sub PrintCutStatementAlt()
+    Public Shared Sub PrintServiceStatement()
         PrintHeader()
         PrintLine(String.Empty)
         PrintLine(StringTable.ResolveString(18836735) & Spacer)
         PrintLine(StringTable.ResolveString(18846883) & principal.CurrentTransaction.fecha.ToString(StringTable.ResolveString(18836439)) & Spacer)
         PrintLine(String.Empty)
-        Dim dtTransactions As DataSet
+        Dim dsRespuesta As DataSet
         Dim dtTrans As DataTable
         Dim totalImporte As Decimal = 0
         Dim totalTrans As Int64
@@ -702,32 +702,32 @@ Public NotInheritable Class ReceiptGenerator
         Dim result As String
 
         Const timeOut As Int32 = 30
-        Dim IDTerminal As String = AppHelpers.SerializeObject(principal.CurrentTransaction)
-        Dim parametros As String = AppHelpers.AsciiToHex(IDTerminal)
+        Dim datoToken As String = AppHelpers.SerializeObject(principal.CurrentTransaction)
+        Dim parametros As String = AppHelpers.AsciiToHex(datoToken)
         Dim nombreProveedor As String
-        Dim nombreServicio As String
-        Dim formatoFecha As DateTime
+        Dim relleno As String
+        Dim fecha As DateTime
 
         ' This statement calls the 18836761 operation and sends no extra query value.
         result = AppHelpers.SendRequest(StringTable.ResolveString(18823110) & parametros, timeOut, StringTable.ResolveString(18836761))
-        IDTerminal = AppHelpers.HexToAscii(result)
-        If IDTerminal.StartsWith(StringTable.ResolveString(18821766)) Then
+        datoToken = AppHelpers.HexToAscii(result)
+        If datoToken.StartsWith(StringTable.ResolveString(18821766)) Then
             AppHelpers.conexion.Close()
             AppHelpers.lector.Close()
-            If IDTerminal = StringTable.ResolveString(18821772) Then
-                AppHelpers.ShowMessage(Mid(IDTerminal, 4) & StringTable.ResolveString(18821791), IDTerminal)
+            If datoToken = StringTable.ResolveString(18821772) Then
+                AppHelpers.ShowMessage(Mid(datoToken, 4) & StringTable.ResolveString(18821791), datoToken)
             Else
-                AppHelpers.ShowMessage(Mid(IDTerminal, 4), IDTerminal)
+                AppHelpers.ShowMessage(Mid(datoToken, 4), datoToken)
             End If
             Return
         End If
-        dtTransactions = New DataSet()
-        Dim dVOX As StringReader = New StringReader(IDTerminal)
+        dsRespuesta = New DataSet()
+        Dim lectorRespuesta As StringReader = New StringReader(datoToken)
         Dim ajustesXml As New XmlReaderSettings()
         ajustesXml.DtdProcessing = DtdProcessing.Prohibit
         ajustesXml.XmlResolver = Nothing
-        dtTransactions.ReadXml(XmlReader.Create(dVOX, ajustesXml))
-        dtTrans = dtTransactions.Tables(0)
+        dsRespuesta.ReadXml(XmlReader.Create(lectorRespuesta, ajustesXml))
+        dtTrans = dsRespuesta.Tables(0)
 
         principal.CurrentTransaction.id_corte = Convert.ToInt64(dtTrans.Rows.Item(dtTrans.Rows.Count - 1)(StringTable.ResolveString(18821608)).ToString())
         ' Unlike PrintCutStatement, the cut number prints for any plan here whenever it is
@@ -743,12 +743,12 @@ Public NotInheritable Class ReceiptGenerator
 
             ' The third accepted provider differs from the one PrintCutStatement accepts.
             If nombreProveedor = StringTable.ResolveString(18830435) Or nombreProveedor = StringTable.ResolveString(18830448) Or nombreProveedor = StringTable.ResolveString(18836052) Then
-                nombreServicio = StringTable.ResolveString(18823757) & String.Empty.PadLeft(17 - String.Format(StringTable.ResolveString(18823195), dtTrans.Rows.Item(i)(StringTable.ResolveString(18823177)).ToString).ToString.Length, "."c) & StringTable.ResolveString(18823757)
-                formatoFecha = Convert.ToDateTime(dtTrans.Rows.Item(i)(StringTable.ResolveString(18821378)))
+                relleno = StringTable.ResolveString(18823757) & String.Empty.PadLeft(17 - String.Format(StringTable.ResolveString(18823195), dtTrans.Rows.Item(i)(StringTable.ResolveString(18823177)).ToString).ToString.Length, "."c) & StringTable.ResolveString(18823757)
+                fecha = Convert.ToDateTime(dtTrans.Rows.Item(i)(StringTable.ResolveString(18821378)))
                 PrintLine(LineEnd & dtTrans.Rows.Item(i)(StringTable.ResolveString(18836477)).ToString & _
                                StringTable.ResolveString(18823757) & Right(dtTrans.Rows.Item(i)(StringTable.ResolveString(18821007)).ToString, 4) & _
                                StringTable.ResolveString(18823757) & Mid(dtTrans.Rows.Item(i)(StringTable.ResolveString(18821598)).ToString.ToUpper, 4, 3) & _
-                               formatoFecha.ToString(StringTable.ResolveString(18846902)) & _
+                               fecha.ToString(StringTable.ResolveString(18846902)) & _
                                String.Format(StringTable.ResolveString(18823195), dtTrans.Rows.Item(i)(StringTable.ResolveString(18823177)).ToString))
 
                 totalImporte = totalImporte + Convert.ToDecimal(dtTrans.Rows.Item(i)(StringTable.ResolveString(18823177)).ToString)
