@@ -181,10 +181,8 @@ Public NotInheritable Class ReceiptGenerator
                         Case StringTable.ResolveString(18839226)
                             PrintFullReceipt()
                         Case StringTable.ResolveString(18838869)
-                            principal.CurrentTransaction.tipoPlan = StringTable.ResolveString(18838869)
                             PrintCutStatement()
                         Case StringTable.ResolveString(18823168)
-                            principal.CurrentTransaction.tipoPlan = StringTable.ResolveString(18823168)
                             PrintCutStatement()
                         Case StringTable.ResolveString(18823207)
                             PrintServiceStatement()
@@ -277,9 +275,7 @@ Public NotInheritable Class ReceiptGenerator
         PrintLine(principal.CurrentTransaction.direccionLinea1)
         PrintLine(principal.CurrentTransaction.direccionLinea2)
         PrintLine(principal.CurrentTransaction.direccionLinea3)
-        ' Converting the terminal through Int64 drops leading zeros, so "00012345" prints as
-        ' 12345. Text that is not numeric throws a FormatException and stops the receipt.
-        PrintLine(principal.CurrentTransaction.numAfiliacion & StringTable.ResolveString(18832960) & System.Convert.ToInt64(principal.CurrentTransaction.terminal).ToString)
+        PrintLine(principal.CurrentTransaction.numAfiliacion & StringTable.ResolveString(18832960) & principal.CurrentTransaction.terminal.ToString)
         PrintLine(principal.CurrentTransaction.nombreAfiliacion)
         ' For these three plans the cancel date is printed in place of the transaction date.
         If principal.CurrentTransaction.tipoPlan = StringTable.ResolveString(18821890) Or principal.CurrentTransaction.tipoPlan = StringTable.ResolveString(18811871) Or principal.CurrentTransaction.tipoPlan = StringTable.ResolveString(18838869) Then
@@ -542,17 +538,16 @@ Public NotInheritable Class ReceiptGenerator
                 Or nombreProveedor = StringTable.ResolveString(18830487) Or nombreProveedor = StringTable.ResolveString(18836257) Then
 
                 ' Rows must arrive grouped by the 18819767 column. A heading is printed each time
-                ' the value changes from the previous matching row. totalImporte = Nothing and
-                ' totalTrans = Nothing reset both to 0, because these are value types.
+                ' the value changes from the previous matching row, and both totals restart at 0.
                 If grupoActual <> dtTrans.Rows.Item(i)(StringTable.ResolveString(18819767)).ToString Then
                     grupoActual = dtTrans.Rows.Item(i)(StringTable.ResolveString(18819767)).ToString
-                    totalImporte = Nothing
-                    totalTrans = Nothing
+                    totalImporte = 0
+                    totalTrans = 0
                     PrintLine(dtTrans.Rows.Item(i)(StringTable.ResolveString(18819767)).ToString & StringTable.ResolveString(18819370) & dtTrans.Rows.Item(i)(StringTable.ResolveString(18836272)).ToString & Spacer)
                     PrintLine(String.Empty)
                 End If
 
-                relleno = StringTable.ResolveString(18823757) & String.Empty.PadLeft(17 - String.Format(StringTable.ResolveString(18823195), dtTrans.Rows.Item(i)(StringTable.ResolveString(18823177)).ToString).ToString.Length, "."c) & StringTable.ResolveString(18823757)
+                relleno = StringTable.ResolveString(18823757) & String.Empty.PadLeft(17 - String.Format(StringTable.ResolveString(18823195), dtTrans.Rows.Item(i)(StringTable.ResolveString(18823177)).ToString).Length, "."c) & StringTable.ResolveString(18823757)
                 fecha = Convert.ToDateTime(dtTrans.Rows.Item(i)(StringTable.ResolveString(18821378)))
                 importeTexto = dtTrans.Rows.Item(i)(StringTable.ResolveString(18823177)).ToString
                 ' Each row prints the 18836477 value, the last four characters of one column, and
@@ -665,7 +660,7 @@ Public NotInheritable Class ReceiptGenerator
             ' Only these three providers are counted. The totals below cover matching rows only,
             ' and they are 0 when none match.
             If nombreProveedor = StringTable.ResolveString(18830435) Or nombreProveedor = StringTable.ResolveString(18830448) Or nombreProveedor = StringTable.ResolveString(18830336) Then
-                relleno = StringTable.ResolveString(18823757) & String.Empty.PadLeft(17 - String.Format(StringTable.ResolveString(18823195), dtTrans.Rows.Item(i)(StringTable.ResolveString(18823177)).ToString).ToString.Length, "."c) & StringTable.ResolveString(18823757)
+                relleno = StringTable.ResolveString(18823757) & String.Empty.PadLeft(17 - String.Format(StringTable.ResolveString(18823195), dtTrans.Rows.Item(i)(StringTable.ResolveString(18823177)).ToString).Length, "."c) & StringTable.ResolveString(18823757)
                 fecha = Convert.ToDateTime(dtTrans.Rows.Item(i)(StringTable.ResolveString(18821378)))
                 PrintLine(LineEnd & dtTrans.Rows.Item(i)(StringTable.ResolveString(18836477)).ToString & _
                                StringTable.ResolveString(18823757) & Right(dtTrans.Rows.Item(i)(StringTable.ResolveString(18821007)).ToString, 4) & _
@@ -743,7 +738,7 @@ Public NotInheritable Class ReceiptGenerator
 
             ' The third accepted provider differs from the one PrintCutStatement accepts.
             If nombreProveedor = StringTable.ResolveString(18830435) Or nombreProveedor = StringTable.ResolveString(18830448) Or nombreProveedor = StringTable.ResolveString(18836052) Then
-                relleno = StringTable.ResolveString(18823757) & String.Empty.PadLeft(17 - String.Format(StringTable.ResolveString(18823195), dtTrans.Rows.Item(i)(StringTable.ResolveString(18823177)).ToString).ToString.Length, "."c) & StringTable.ResolveString(18823757)
+                relleno = StringTable.ResolveString(18823757) & String.Empty.PadLeft(17 - String.Format(StringTable.ResolveString(18823195), dtTrans.Rows.Item(i)(StringTable.ResolveString(18823177)).ToString).Length, "."c) & StringTable.ResolveString(18823757)
                 fecha = Convert.ToDateTime(dtTrans.Rows.Item(i)(StringTable.ResolveString(18821378)))
                 PrintLine(LineEnd & dtTrans.Rows.Item(i)(StringTable.ResolveString(18836477)).ToString & _
                                StringTable.ResolveString(18823757) & Right(dtTrans.Rows.Item(i)(StringTable.ResolveString(18821007)).ToString, 4) & _
