@@ -168,18 +168,18 @@ Public NotInheritable Class ReceiptGenerator
             ' OperationType is stored before dispatch because the receipt methods read it rather
             ' than taking it as a parameter.
             OperationType = tipoImpresion
-            ' The cancel and reject values win over the plan. Only other operation types look at
+            ' The cut and report values win over the plan. Only other operation types look at
             ' tipoPlan.
             Select Case OperationType
                 Case StringTable.ResolveString(18838486)
-                    PrintCancelReceipt()
+                    PrintGenericCut()
                 Case StringTable.ResolveString(18838019)
-                    PrintRejectNotice()
+                    PrintPartialReport()
                 Case Else
 
                     Select Case principal.CurrentTransaction.tipoPlan
                         Case StringTable.ResolveString(18839226)
-                            PrintFullReceipt()
+                            PrintSaleReceipt()
                         Case StringTable.ResolveString(18838869)
                             PrintCutStatement()
                         Case StringTable.ResolveString(18823168)
@@ -189,7 +189,7 @@ Public NotInheritable Class ReceiptGenerator
                         Case StringTable.ResolveString(18838993)
                             PrintServiceChargeStatement()
                         Case Else
-                            PrintPurchaseReceipt()
+                            PrintTransactionReceipt()
                     End Select
 
             End Select
@@ -201,7 +201,7 @@ Public NotInheritable Class ReceiptGenerator
 
     End Sub
 
-    Public Shared Sub PrintCancelReceipt()
+    Public Shared Sub PrintGenericCut()
 
         PrintLine(StringTable.ResolveString(18847079) & Spacer)
         PrintLine(StringTable.ResolveString(18847100) & Spacer)
@@ -226,7 +226,7 @@ Public NotInheritable Class ReceiptGenerator
 
     End Sub
 
-    Public Shared Sub PrintRejectNotice()
+    Public Shared Sub PrintPartialReport()
 
         PrintLine(StringTable.ResolveString(18847204) & Spacer)
         PrintLine(StringTable.ResolveString(18847393))
@@ -234,7 +234,7 @@ Public NotInheritable Class ReceiptGenerator
 
     End Sub
 
-    Public Shared Sub PrintPurchaseReceipt()
+    Public Shared Sub PrintTransactionReceipt()
 
         PrintHeader()
         PrintLine(String.Empty)
@@ -249,21 +249,21 @@ Public NotInheritable Class ReceiptGenerator
         PrintPlanLine()
         ' A nonzero PesosRedimidos replaces the single amount line with the redemption breakdown.
         If principal.CurrentTransaction.PesosRedimidos <> 0 Then
-            PrintSectionByType(StringTable.ResolveString(18811711))
+            PrintPoints(StringTable.ResolveString(18811711))
         Else
             PrintLine(StringTable.ResolveString(18847114) & String.Format(StringTable.ResolveString(18836008), principal.CurrentTransaction.importe) & CurrencySuffix)
         End If
-        PrintTransactionLine(StringTable.ResolveString(18811711))
+        PrintCardData(StringTable.ResolveString(18811711))
         ' The reference is cut to the session's caracteres_referencia length. Left returns an
         ' empty string for Nothing and throws on a negative length.
         PrintLine(StringTable.ResolveString(18836021) & Left(principal.CurrentTransaction.referencia, variablesGlobales.CurrentSession.caracteres_referencia) & LineEnd)
         PrintAuthorization()
-        PrintTransactionLine(StringTable.ResolveString(18811908))
+        PrintCardData(StringTable.ResolveString(18811908))
         If principal.CurrentTransaction.status <> StringTable.ResolveString(18811711) Then
-            PrintCardDetails()
+            PrintSignature()
             ' The points section needs the 18836606 operation type and a nonzero previous point
             ' balance. It is skipped on the first self-service copy.
-            If OperationType = StringTable.ResolveString(18836606) And principal.CurrentTransaction.PuntosAnterior <> 0 Then PrintSectionByType(StringTable.ResolveString(18811908))
+            If OperationType = StringTable.ResolveString(18836606) And principal.CurrentTransaction.PuntosAnterior <> 0 Then PrintPoints(StringTable.ResolveString(18811908))
         End If
         PrintFooter()
 
@@ -329,7 +329,7 @@ Public NotInheritable Class ReceiptGenerator
 
     End Sub
 
-    Public Shared Sub PrintSectionByType(ByVal tipoImpresion As String)
+    Public Shared Sub PrintPoints(ByVal tipoImpresion As String)
 
         If tipoImpresion = StringTable.ResolveString(18811711) Then
             ' A partial redemption is 0 < PesosRedimidos < importe, and a full one is
@@ -364,7 +364,7 @@ Public NotInheritable Class ReceiptGenerator
 
     End Sub
 
-    Public Shared Sub PrintTransactionLine(ByVal tipoImpresion As String)
+    Public Shared Sub PrintCardData(ByVal tipoImpresion As String)
 
         If tipoImpresion = StringTable.ResolveString(18811711) Then
             Select Case principal.CurrentTransaction.ModoLectura
@@ -408,7 +408,7 @@ Public NotInheritable Class ReceiptGenerator
 
     End Sub
 
-    Public Shared Sub PrintCardDetails()
+    Public Shared Sub PrintSignature()
 
         PrintLine(StringTable.ResolveString(18847046))
         ' Only self-service terminals get anything past the first line. The service-payment case
@@ -448,7 +448,7 @@ Public NotInheritable Class ReceiptGenerator
 
     End Sub
 
-    Public Shared Sub PrintFullReceipt()
+    Public Shared Sub PrintSaleReceipt()
 
         ' Receipt data is prepared before the header, since the header reads the transaction
         ' fields.
@@ -463,18 +463,18 @@ Public NotInheritable Class ReceiptGenerator
         If principal.CurrentTransaction.emisor <> String.Empty Or Not IsNothing(principal.CurrentTransaction.emisor) Then PrintLine(principal.CurrentTransaction.emisor)
         PrintPlanLine()
         If principal.CurrentTransaction.PesosRedimidos <> 0 Then
-            PrintSectionByType(StringTable.ResolveString(18811711))
+            PrintPoints(StringTable.ResolveString(18811711))
         Else
             PrintLine(StringTable.ResolveString(18847114) & String.Format(StringTable.ResolveString(18836008), principal.CurrentTransaction.importe) & CurrencySuffix)
         End If
         PrintLine(String.Empty)
-        PrintTransactionLine(StringTable.ResolveString(18811711))
+        PrintCardData(StringTable.ResolveString(18811711))
         PrintLine(StringTable.ResolveString(18836021) & Left(principal.CurrentTransaction.referencia, variablesGlobales.CurrentSession.caracteres_referencia) & LineEnd)
         PrintAuthorization()
-        PrintTransactionLine(StringTable.ResolveString(18811908))
+        PrintCardData(StringTable.ResolveString(18811908))
         If principal.CurrentTransaction.status <> StringTable.ResolveString(18811711) Then
-            PrintCardDetails()
-            If OperationType = StringTable.ResolveString(18836606) And principal.CurrentTransaction.PuntosAnterior <> 0 Then PrintSectionByType(StringTable.ResolveString(18811908))
+            PrintSignature()
+            If OperationType = StringTable.ResolveString(18836606) And principal.CurrentTransaction.PuntosAnterior <> 0 Then PrintPoints(StringTable.ResolveString(18811908))
         End If
         PrintFooter()
 
