@@ -135,14 +135,14 @@ Public NotInheritable Class ReceiptPrinter
         Return TopY + HeaderHeight + YOffset + LineSpacing
     End Function
 
-    Public Shared Function centrarTexto(ByVal Line As String, ByVal anchoPapelMimimetros As Integer) As String
+    Public Shared Function centrarTexto(ByVal Line As String, ByVal anchoPapel As Integer) As String
         Dim espacio As String = String.Empty
 
         ' The left padding count is the paper width in characters
-        ' (anchoPapelMimimetros×100/FontPercent) minus the text length. Width 30 at FontPercent 100
+        ' (anchoPapel×100/FontPercent) minus the text length. Width 30 at FontPercent 100
         ' with a 10-character line gives 20 copies of the padding string. A negative count means
         ' no padding.
-        Dim espacioBlanco As Integer = CInt(((anchoPapelMimimetros * 100) / variablesGlobales.FontPercent) - Line.Length)
+        Dim espacioBlanco As Integer = CInt(((anchoPapel * 100) / variablesGlobales.FontPercent) - Line.Length)
 
         For j As Integer = 0 To espacioBlanco - 1
 
@@ -159,13 +159,13 @@ Public NotInheritable Class ReceiptPrinter
 
         Return True
     End Function
-    Public Shared Function centrarTextoPorCompleto(ByVal Line As String, ByVal anchoPapelMimimetros As Integer) As String
+    Public Shared Function centrarTextoPorCompleto(ByVal Line As String, ByVal anchoPapel As Integer) As String
         Dim espacio As String = String.Empty
 
         ' Half of the spare count goes on each side. Width 30 at FontPercent 100 with a
         ' 10-character line gives 10 copies before and 10 after. The half is a floating-point
         ' value, so an odd count is rounded to Integer as the For bound.
-        Dim espacioBlanco As Integer = CInt(((anchoPapelMimimetros * 100) / variablesGlobales.FontPercent) - Line.Length)
+        Dim espacioBlanco As Integer = CInt(((anchoPapel * 100) / variablesGlobales.FontPercent) - Line.Length)
 
         For j As Integer = 0 To espacioBlanco / 2 - 1
 
@@ -218,25 +218,25 @@ Public NotInheritable Class ReceiptPrinter
         ' ArgumentException.
         If Logo IsNot Nothing Then Logo.Dispose()
         Logo = ImageResources.ReceiptLogo()
-        Dim nuevoWidht As Integer = CInt(Int(Logo.Width / 100 * variablesGlobales.FontPercent))
-        Dim nuevoHeight As Integer = CInt(Int(Logo.Height / 100 * variablesGlobales.FontPercent))
-        Dim bmp As Bitmap = New Bitmap(nuevoWidht, nuevoHeight)
-        Dim imgfinal As Graphics = Graphics.FromImage(bmp)
+        Dim nuevoAncho As Integer = CInt(Int(Logo.Width / 100 * variablesGlobales.FontPercent))
+        Dim nuevoAlto As Integer = CInt(Int(Logo.Height / 100 * variablesGlobales.FontPercent))
+        Dim bmp As Bitmap = New Bitmap(nuevoAncho, nuevoAlto)
+        Dim lienzo As Graphics = Graphics.FromImage(bmp)
 
         ' Values outside 0–3 leave the Graphics default interpolation.
         Select Case calidad
             Case 0
-                imgfinal.InterpolationMode = Drawing2D.InterpolationMode.Default
+                lienzo.InterpolationMode = Drawing2D.InterpolationMode.Default
             Case 1
-                imgfinal.InterpolationMode = Drawing2D.InterpolationMode.High
+                lienzo.InterpolationMode = Drawing2D.InterpolationMode.High
             Case 2
-                imgfinal.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBilinear
+                lienzo.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBilinear
             Case 3
-                imgfinal.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
+                lienzo.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
         End Select
 
-        imgfinal.DrawImage(Logo, 0, 0, nuevoWidht, nuevoHeight)
-        imgfinal.Dispose()
+        lienzo.DrawImage(Logo, 0, 0, nuevoAncho, nuevoAlto)
+        lienzo.Dispose()
         Logo.Dispose()
         Logo = bmp
     End Function
@@ -327,7 +327,7 @@ Public NotInheritable Class ReceiptPrinter
         End Try
     End Sub
     Public Shared Sub imprimeCobroDeServicio()
-        Dim PrepareReceiptData As DataSet
+        Dim dsRespuesta As DataSet
         Dim dt As DataTable
         Dim operaciones As Long
         Dim strToken As String
@@ -369,13 +369,13 @@ Public NotInheritable Class ReceiptPrinter
             Exit Sub
         End If
 
-        PrepareReceiptData = New DataSet
+        dsRespuesta = New DataSet
         Dim reader As New StringReader(datoToken)
         ' The reply is read as XML into a DataSet and only its first table is used. A reply with
         ' no table throws, and PrintPageHandler shows the exception.
-        PrepareReceiptData.ReadXml(reader)
+        dsRespuesta.ReadXml(reader)
 
-        dt = PrepareReceiptData.Tables(0)
+        dt = dsRespuesta.Tables(0)
 
         grupoActual = String.Empty
 
@@ -438,7 +438,7 @@ Public NotInheritable Class ReceiptPrinter
 
     End Sub
     Public Shared Sub imprimeBilletera()
-        Dim PrepareReceiptData As DataSet
+        Dim dsRespuesta As DataSet
         Dim dt As DataTable
         Dim operaciones As Long
         Dim tipoConsulta As String
@@ -486,11 +486,11 @@ Public NotInheritable Class ReceiptPrinter
             Exit Sub
         End If
 
-        PrepareReceiptData = New DataSet
+        dsRespuesta = New DataSet
         Dim reader As New StringReader(datoToken)
-        PrepareReceiptData.ReadXml(reader)
+        dsRespuesta.ReadXml(reader)
 
-        dt = PrepareReceiptData.Tables(0)
+        dt = dsRespuesta.Tables(0)
 
         ' id_corte is overwritten from the last row, even when that row is filtered out below. It
         ' is read again by impruebaImpresora when building the order-number request. An empty
@@ -536,7 +536,7 @@ Public NotInheritable Class ReceiptPrinter
 
     End Sub
     Public Shared Sub imprimeServicio()
-        Dim PrepareReceiptData As DataSet
+        Dim dsRespuesta As DataSet
         Dim dt As DataTable
         Dim operaciones As Long
         Dim strToken As String
@@ -576,11 +576,11 @@ Public NotInheritable Class ReceiptPrinter
             Exit Sub
         End If
 
-        PrepareReceiptData = New DataSet
+        dsRespuesta = New DataSet
         Dim reader As New StringReader(datoToken)
-        PrepareReceiptData.ReadXml(reader)
+        dsRespuesta.ReadXml(reader)
 
-        dt = PrepareReceiptData.Tables(0)
+        dt = dsRespuesta.Tables(0)
 
         ' As in imprimeBilletera, id_corte comes from the last row; here the cut number prints
         ' whenever it is nonzero, for any plan.
