@@ -194,10 +194,7 @@ Public NotInheritable Class ReceiptPrinter
             Try
                 ' Zeroed first so the logo is drawn at TopY, not below the previous header.
                 HeaderHeight = 0
-                Dim grafico As Graphics = Canvas
-                Dim imagen As Image = Logo
-                Dim punto As Point = New Point(CInt(LeftX), CInt(TopY + HeaderHeight))
-                grafico.DrawImage(imagen, punto)
+                Canvas.DrawImage(Logo, New Point(CInt(LeftX), CInt(TopY + HeaderHeight)))
                 ' Header height below the logo in millimetres is FontPercent/14 rounded, plus 3:
                 ' FontPercent 100 gives 7.14, so 7 + 3 = 10. YOffset is reset so text starts under
                 ' the logo. If drawing throws, HeaderHeight stays 0 and YOffset keeps its old
@@ -299,12 +296,8 @@ Public NotInheritable Class ReceiptPrinter
                         imprimeVentas()
                     Case StringTable.ResolveString(18838869)
 
-                        principal.CurrentTransaction.tipoPlan = StringTable.ResolveString(18838869)
-
                         imprimeBilletera()
                     Case StringTable.ResolveString(18823168)
-
-                        principal.CurrentTransaction.tipoPlan = StringTable.ResolveString(18823168)
 
                         imprimeBilletera()
 
@@ -405,7 +398,7 @@ Public NotInheritable Class ReceiptPrinter
                 ' Dots fill the space between date and amount so amounts end in the same column: a
                 ' 9-character formatted amount gets 8 dots. An amount longer than 17 characters
                 ' makes PadLeft throw.
-                Dim puntos As String = StringTable.ResolveString(18823757) & String.Empty.PadLeft(17 - String.Format(StringTable.ResolveString(18823195), dt.Rows(i)(StringTable.ResolveString(18823177)).ToString()).ToString().Length, "."c) & StringTable.ResolveString(18823757)
+                Dim puntos As String = StringTable.ResolveString(18823757) & String.Empty.PadLeft(17 - String.Format(StringTable.ResolveString(18823195), dt.Rows(i)(StringTable.ResolveString(18823177)).ToString()).Length, "."c) & StringTable.ResolveString(18823757)
 
                 imprimeLinea(dt.Rows(i)(StringTable.ResolveString(18836477)).ToString() & StringTable.ResolveString(18836361) & Right(dt.Rows(i)(StringTable.ResolveString(18821007)).ToString(), 4) & StringTable.ResolveString(18823757) & Mid(dt.Rows(i)(StringTable.ResolveString(18821598)).ToString(), 4) & StringTable.ResolveString(18823757) & id_servicio.ToUpper(), 3, 8, FontStyle.Regular, 39)
 
@@ -512,7 +505,7 @@ Public NotInheritable Class ReceiptPrinter
                 id_servicio = StringTable.ResolveString(18830500) Or
                 id_servicio = StringTable.ResolveString(18830487) Then
 
-                Dim puntos As String = StringTable.ResolveString(18823757) & String.Empty.PadLeft(17 - String.Format(StringTable.ResolveString(18823195), dt.Rows(i)(StringTable.ResolveString(18823177)).ToString()).ToString().Length, "."c) & StringTable.ResolveString(18823757)
+                Dim puntos As String = StringTable.ResolveString(18823757) & String.Empty.PadLeft(17 - String.Format(StringTable.ResolveString(18823195), dt.Rows(i)(StringTable.ResolveString(18823177)).ToString()).Length, "."c) & StringTable.ResolveString(18823757)
 
                 imprimeLinea(dt.Rows(i)(StringTable.ResolveString(18836477)).ToString() & StringTable.ResolveString(18836361) & Right(dt.Rows(i)(StringTable.ResolveString(18821007)).ToString(), 4) & StringTable.ResolveString(18823757) & Mid(dt.Rows(i)(StringTable.ResolveString(18821598)).ToString(), 4) & StringTable.ResolveString(18823757) & id_servicio.ToUpper(), 3, 8, FontStyle.Regular, 39)
 
@@ -598,7 +591,7 @@ Public NotInheritable Class ReceiptPrinter
                 id_servicio = StringTable.ResolveString(18830448) Or
                 id_servicio = StringTable.ResolveString(18836052) Then
 
-                Dim puntos As String = StringTable.ResolveString(18823757) & String.Empty.PadLeft(17 - String.Format(StringTable.ResolveString(18823195), dt.Rows(i)(StringTable.ResolveString(18823177)).ToString()).ToString().Length, "."c) & StringTable.ResolveString(18823757)
+                Dim puntos As String = StringTable.ResolveString(18823757) & String.Empty.PadLeft(17 - String.Format(StringTable.ResolveString(18823195), dt.Rows(i)(StringTable.ResolveString(18823177)).ToString()).Length, "."c) & StringTable.ResolveString(18823757)
 
                 imprimeLinea(dt.Rows(i)(StringTable.ResolveString(18836477)).ToString() & StringTable.ResolveString(18836361) & Right(dt.Rows(i)(StringTable.ResolveString(18821007)).ToString(), 4) & StringTable.ResolveString(18823757) & Mid(dt.Rows(i)(StringTable.ResolveString(18821598)).ToString(), 4) & StringTable.ResolveString(18823757) & id_servicio.ToUpper(), 3, 8, FontStyle.Regular, 39)
 
@@ -628,7 +621,7 @@ Public NotInheritable Class ReceiptPrinter
         ' FontPercent 80 gives 9.6, then a 7.68-point spacer font.
         ponEspacio(espacioArriba * variablesGlobales.FontPercent / 100)
         If CurrentFont IsNot Nothing Then CurrentFont.Dispose()
-        CurrentFont = New Font(FontName, tamanoFuente * Convert.ToInt64(variablesGlobales.FontPercent) / 100, estilo)
+        CurrentFont = New Font(FontName, tamanoFuente * variablesGlobales.FontPercent / 100, estilo)
 
         If Linea.Length > maxCaracteres Then
             Dim conEspacio As Boolean
@@ -717,7 +710,7 @@ Public NotInheritable Class ReceiptPrinter
         ' font is set afterwards.
         ponEspacio(espacioArriba * variablesGlobales.FontPercent / 100)
         If CurrentFont IsNot Nothing Then CurrentFont.Dispose()
-        CurrentFont = New Font(FontName, tamanoFuente * Convert.ToInt64(variablesGlobales.FontPercent) / 100, estilo)
+        CurrentFont = New Font(FontName, tamanoFuente * variablesGlobales.FontPercent / 100, estilo)
 
         If Linea.Length > maxCaracteres Then
             Dim conEspacio As Boolean
@@ -905,7 +898,7 @@ Public NotInheritable Class ReceiptPrinter
         imprimeLineaCentrada(principal.CurrentTransaction.direccionLinea2, 0, 8, FontStyle.Regular, 39)
         imprimeLineaCentrada(principal.CurrentTransaction.direccionLinea3, 0, 8, FontStyle.Regular, 39)
 
-        imprimeLineaCentrada(principal.CurrentTransaction.numAfiliacion & StringTable.ResolveString(18832960) & Convert.ToInt64(principal.CurrentTransaction.terminal).ToString(), 12, 14, FontStyle.Bold, 21)
+        imprimeLineaCentrada(principal.CurrentTransaction.numAfiliacion & StringTable.ResolveString(18832960) & principal.CurrentTransaction.terminal.ToString(), 12, 14, FontStyle.Bold, 21)
         imprimeLineaCentrada(principal.CurrentTransaction.nombreAfiliacion, 0, 8, FontStyle.Regular, 39)
 
         ' Sales with status 18817684 or 18817692, and the listed plans, show fechaCancelacion;
