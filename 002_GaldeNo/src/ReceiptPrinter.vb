@@ -259,12 +259,12 @@ Public NotInheritable Class ReceiptPrinter
             ReceiptType = tipoReporte
             If CurrentFont IsNot Nothing Then CurrentFont.Dispose()
             CurrentFont = New Font(FontName, FontSize, FontStyle.Regular)
-            Dim ImprimeDoc As New System.Drawing.Printing.PrintDocument
-            ImprimeDoc.PrinterSettings.PrinterName = variablesGlobales.PrinterName
-            AddHandler ImprimeDoc.PrintPage, AddressOf PrintPageHandler
+            Dim documento As New System.Drawing.Printing.PrintDocument
+            documento.PrinterSettings.PrinterName = variablesGlobales.PrinterName
+            AddHandler documento.PrintPage, AddressOf PrintPageHandler
             ' Print raises PrintPage on this thread before it returns, so the shared state set
             ' above is still in place when the handler runs.
-            ImprimeDoc.Print()
+            documento.Print()
         Catch ex As Exception
             ' Shows the exception text; errors while drawing a page are reported by the handler
             ' with MsgBox instead.
@@ -374,14 +374,14 @@ Public NotInheritable Class ReceiptPrinter
 
         For i As Integer = 0 To dt.Rows.Count() - 1
 
-            Dim id_servicio As String = AppHelpers.GetCodeName(CInt(dt.Rows(i)(StringTable.ResolveString(18821489)).ToString()))
+            Dim nombreServicio As String = AppHelpers.GetCodeName(CInt(dt.Rows(i)(StringTable.ResolveString(18821489)).ToString()))
 
-            If id_servicio = StringTable.ResolveString(18830435) Or
-                id_servicio = StringTable.ResolveString(18830448) Or
-                id_servicio = StringTable.ResolveString(18830336) Or
-                id_servicio = StringTable.ResolveString(18836237) Or
-                id_servicio = StringTable.ResolveString(18830487) Or
-                id_servicio = StringTable.ResolveString(18836257) Then
+            If nombreServicio = StringTable.ResolveString(18830435) Or
+                nombreServicio = StringTable.ResolveString(18830448) Or
+                nombreServicio = StringTable.ResolveString(18830336) Or
+                nombreServicio = StringTable.ResolveString(18836237) Or
+                nombreServicio = StringTable.ResolveString(18830487) Or
+                nombreServicio = StringTable.ResolveString(18836257) Then
 
                 ' A header prints when the group column changes, and the count and total restart.
                 ' Rows must therefore arrive sorted by group for each group to print once.
@@ -400,7 +400,7 @@ Public NotInheritable Class ReceiptPrinter
                 ' makes PadLeft throw.
                 Dim puntos As String = StringTable.ResolveString(18823757) & String.Empty.PadLeft(17 - String.Format(StringTable.ResolveString(18823195), dt.Rows(i)(StringTable.ResolveString(18823177)).ToString()).Length, "."c) & StringTable.ResolveString(18823757)
 
-                imprimeLinea(dt.Rows(i)(StringTable.ResolveString(18836477)).ToString() & StringTable.ResolveString(18836361) & Right(dt.Rows(i)(StringTable.ResolveString(18821007)).ToString(), 4) & StringTable.ResolveString(18823757) & Mid(dt.Rows(i)(StringTable.ResolveString(18821598)).ToString(), 4) & StringTable.ResolveString(18823757) & id_servicio.ToUpper(), 3, 8, FontStyle.Regular, 39)
+                imprimeLinea(dt.Rows(i)(StringTable.ResolveString(18836477)).ToString() & StringTable.ResolveString(18836361) & Right(dt.Rows(i)(StringTable.ResolveString(18821007)).ToString(), 4) & StringTable.ResolveString(18823757) & Mid(dt.Rows(i)(StringTable.ResolveString(18821598)).ToString(), 4) & StringTable.ResolveString(18823757) & nombreServicio.ToUpper(), 3, 8, FontStyle.Regular, 39)
 
                 Dim fecha As Date = Convert.ToDateTime(dt.Rows(i)(StringTable.ResolveString(18821378)))
 
@@ -496,18 +496,18 @@ Public NotInheritable Class ReceiptPrinter
 
         For i As Integer = 0 To dt.Rows.Count() - 1
 
-            Dim id_servicio As String = AppHelpers.GetCodeName(CInt(dt.Rows(i)(StringTable.ResolveString(18821489)).ToString()))
+            Dim nombreServicio As String = AppHelpers.GetCodeName(CInt(dt.Rows(i)(StringTable.ResolveString(18821489)).ToString()))
 
             ' Rows whose mapped service id is not in this list are neither printed nor counted.
-            If id_servicio = StringTable.ResolveString(18830435) Or
-                id_servicio = StringTable.ResolveString(18830448) Or
-                id_servicio = StringTable.ResolveString(18830336) Or
-                id_servicio = StringTable.ResolveString(18830500) Or
-                id_servicio = StringTable.ResolveString(18830487) Then
+            If nombreServicio = StringTable.ResolveString(18830435) Or
+                nombreServicio = StringTable.ResolveString(18830448) Or
+                nombreServicio = StringTable.ResolveString(18830336) Or
+                nombreServicio = StringTable.ResolveString(18830500) Or
+                nombreServicio = StringTable.ResolveString(18830487) Then
 
                 Dim puntos As String = StringTable.ResolveString(18823757) & String.Empty.PadLeft(17 - String.Format(StringTable.ResolveString(18823195), dt.Rows(i)(StringTable.ResolveString(18823177)).ToString()).Length, "."c) & StringTable.ResolveString(18823757)
 
-                imprimeLinea(dt.Rows(i)(StringTable.ResolveString(18836477)).ToString() & StringTable.ResolveString(18836361) & Right(dt.Rows(i)(StringTable.ResolveString(18821007)).ToString(), 4) & StringTable.ResolveString(18823757) & Mid(dt.Rows(i)(StringTable.ResolveString(18821598)).ToString(), 4) & StringTable.ResolveString(18823757) & id_servicio.ToUpper(), 3, 8, FontStyle.Regular, 39)
+                imprimeLinea(dt.Rows(i)(StringTable.ResolveString(18836477)).ToString() & StringTable.ResolveString(18836361) & Right(dt.Rows(i)(StringTable.ResolveString(18821007)).ToString(), 4) & StringTable.ResolveString(18823757) & Mid(dt.Rows(i)(StringTable.ResolveString(18821598)).ToString(), 4) & StringTable.ResolveString(18823757) & nombreServicio.ToUpper(), 3, 8, FontStyle.Regular, 39)
 
                 Dim fecha As Date = Convert.ToDateTime(dt.Rows(i)(StringTable.ResolveString(18821378)))
 
@@ -585,15 +585,15 @@ Public NotInheritable Class ReceiptPrinter
 
         For i As Integer = 0 To dt.Rows.Count() - 1
 
-            Dim id_servicio As String = AppHelpers.GetCodeName(CInt(dt.Rows(i)(StringTable.ResolveString(18821489)).ToString()))
+            Dim nombreServicio As String = AppHelpers.GetCodeName(CInt(dt.Rows(i)(StringTable.ResolveString(18821489)).ToString()))
 
-            If id_servicio = StringTable.ResolveString(18830435) Or
-                id_servicio = StringTable.ResolveString(18830448) Or
-                id_servicio = StringTable.ResolveString(18836052) Then
+            If nombreServicio = StringTable.ResolveString(18830435) Or
+                nombreServicio = StringTable.ResolveString(18830448) Or
+                nombreServicio = StringTable.ResolveString(18836052) Then
 
                 Dim puntos As String = StringTable.ResolveString(18823757) & String.Empty.PadLeft(17 - String.Format(StringTable.ResolveString(18823195), dt.Rows(i)(StringTable.ResolveString(18823177)).ToString()).Length, "."c) & StringTable.ResolveString(18823757)
 
-                imprimeLinea(dt.Rows(i)(StringTable.ResolveString(18836477)).ToString() & StringTable.ResolveString(18836361) & Right(dt.Rows(i)(StringTable.ResolveString(18821007)).ToString(), 4) & StringTable.ResolveString(18823757) & Mid(dt.Rows(i)(StringTable.ResolveString(18821598)).ToString(), 4) & StringTable.ResolveString(18823757) & id_servicio.ToUpper(), 3, 8, FontStyle.Regular, 39)
+                imprimeLinea(dt.Rows(i)(StringTable.ResolveString(18836477)).ToString() & StringTable.ResolveString(18836361) & Right(dt.Rows(i)(StringTable.ResolveString(18821007)).ToString(), 4) & StringTable.ResolveString(18823757) & Mid(dt.Rows(i)(StringTable.ResolveString(18821598)).ToString(), 4) & StringTable.ResolveString(18823757) & nombreServicio.ToUpper(), 3, 8, FontStyle.Regular, 39)
 
                 Dim fecha As Date = Convert.ToDateTime(dt.Rows(i)(StringTable.ResolveString(18821378)))
 
