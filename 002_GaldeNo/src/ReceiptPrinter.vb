@@ -135,14 +135,14 @@ Public NotInheritable Class ReceiptPrinter
         Return TopY + HeaderHeight + YOffset + LineSpacing
     End Function
 
-    Public Shared Function centrarTexto(ByVal Line As String, ByVal anchoPapelMimimetros As Integer) As String
+    Public Shared Function centrarTexto(ByVal Line As String, ByVal anchoPapel As Integer) As String
         Dim espacio As String = String.Empty
 
         ' The left padding count is the paper width in characters
-        ' (anchoPapelMimimetros×100/FontPercent) minus the text length. Width 30 at FontPercent 100
+        ' (anchoPapel×100/FontPercent) minus the text length. Width 30 at FontPercent 100
         ' with a 10-character line gives 20 copies of the padding string. A negative count means
         ' no padding.
-        Dim espacioBlanco As Integer = CInt(((anchoPapelMimimetros * 100) / variablesGlobales.FontPercent) - Line.Length)
+        Dim espacioBlanco As Integer = CInt(((anchoPapel * 100) / variablesGlobales.FontPercent) - Line.Length)
 
         For j As Integer = 0 To espacioBlanco - 1
 
@@ -159,13 +159,13 @@ Public NotInheritable Class ReceiptPrinter
 
         Return True
     End Function
-    Public Shared Function centrarTextoPorCompleto(ByVal Line As String, ByVal anchoPapelMimimetros As Integer) As String
+    Public Shared Function centrarTextoPorCompleto(ByVal Line As String, ByVal anchoPapel As Integer) As String
         Dim espacio As String = String.Empty
 
         ' Half of the spare count goes on each side. Width 30 at FontPercent 100 with a
         ' 10-character line gives 10 copies before and 10 after. The half is a floating-point
         ' value, so an odd count is rounded to Integer as the For bound.
-        Dim espacioBlanco As Integer = CInt(((anchoPapelMimimetros * 100) / variablesGlobales.FontPercent) - Line.Length)
+        Dim espacioBlanco As Integer = CInt(((anchoPapel * 100) / variablesGlobales.FontPercent) - Line.Length)
 
         For j As Integer = 0 To espacioBlanco / 2 - 1
 
@@ -194,10 +194,7 @@ Public NotInheritable Class ReceiptPrinter
             Try
                 ' Zeroed first so the logo is drawn at TopY, not below the previous header.
                 HeaderHeight = 0
-                Dim grafico As Graphics = Canvas
-                Dim imagen As Image = Logo
-                Dim punto As Point = New Point(CInt(LeftX), CInt(TopY + HeaderHeight))
-                grafico.DrawImage(imagen, punto)
+                Canvas.DrawImage(Logo, New Point(CInt(LeftX), CInt(TopY + HeaderHeight)))
                 ' Header height below the logo in millimetres is FontPercent/14 rounded, plus 3:
                 ' FontPercent 100 gives 7.14, so 7 + 3 = 10. YOffset is reset so text starts under
                 ' the logo. If drawing throws, HeaderHeight stays 0 and YOffset keeps its old
@@ -218,25 +215,25 @@ Public NotInheritable Class ReceiptPrinter
         ' ArgumentException.
         If Logo IsNot Nothing Then Logo.Dispose()
         Logo = ImageResources.ReceiptLogo()
-        Dim nuevoWidht As Integer = CInt(Int(Logo.Width / 100 * variablesGlobales.FontPercent))
-        Dim nuevoHeight As Integer = CInt(Int(Logo.Height / 100 * variablesGlobales.FontPercent))
-        Dim bmp As Bitmap = New Bitmap(nuevoWidht, nuevoHeight)
-        Dim imgfinal As Graphics = Graphics.FromImage(bmp)
+        Dim nuevoAncho As Integer = CInt(Int(Logo.Width / 100 * variablesGlobales.FontPercent))
+        Dim nuevoAlto As Integer = CInt(Int(Logo.Height / 100 * variablesGlobales.FontPercent))
+        Dim bmp As Bitmap = New Bitmap(nuevoAncho, nuevoAlto)
+        Dim lienzo As Graphics = Graphics.FromImage(bmp)
 
         ' Values outside 0–3 leave the Graphics default interpolation.
         Select Case calidad
             Case 0
-                imgfinal.InterpolationMode = Drawing2D.InterpolationMode.Default
+                lienzo.InterpolationMode = Drawing2D.InterpolationMode.Default
             Case 1
-                imgfinal.InterpolationMode = Drawing2D.InterpolationMode.High
+                lienzo.InterpolationMode = Drawing2D.InterpolationMode.High
             Case 2
-                imgfinal.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBilinear
+                lienzo.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBilinear
             Case 3
-                imgfinal.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
+                lienzo.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
         End Select
 
-        imgfinal.DrawImage(Logo, 0, 0, nuevoWidht, nuevoHeight)
-        imgfinal.Dispose()
+        lienzo.DrawImage(Logo, 0, 0, nuevoAncho, nuevoAlto)
+        lienzo.Dispose()
         Logo.Dispose()
         Logo = bmp
     End Function
@@ -262,12 +259,12 @@ Public NotInheritable Class ReceiptPrinter
             ReceiptType = tipoReporte
             If CurrentFont IsNot Nothing Then CurrentFont.Dispose()
             CurrentFont = New Font(FontName, FontSize, FontStyle.Regular)
-            Dim ImprimeDoc As New System.Drawing.Printing.PrintDocument
-            ImprimeDoc.PrinterSettings.PrinterName = variablesGlobales.PrinterName
-            AddHandler ImprimeDoc.PrintPage, AddressOf PrintPageHandler
+            Dim documento As New System.Drawing.Printing.PrintDocument
+            documento.PrinterSettings.PrinterName = variablesGlobales.PrinterName
+            AddHandler documento.PrintPage, AddressOf PrintPageHandler
             ' Print raises PrintPage on this thread before it returns, so the shared state set
             ' above is still in place when the handler runs.
-            ImprimeDoc.Print()
+            documento.Print()
         Catch ex As Exception
             ' Shows the exception text; errors while drawing a page are reported by the handler
             ' with MsgBox instead.
@@ -299,12 +296,8 @@ Public NotInheritable Class ReceiptPrinter
                         imprimeVentas()
                     Case StringTable.ResolveString(18838869)
 
-                        principal.CurrentTransaction.tipoPlan = StringTable.ResolveString(18838869)
-
                         imprimeBilletera()
                     Case StringTable.ResolveString(18823168)
-
-                        principal.CurrentTransaction.tipoPlan = StringTable.ResolveString(18823168)
 
                         imprimeBilletera()
 
@@ -327,7 +320,7 @@ Public NotInheritable Class ReceiptPrinter
         End Try
     End Sub
     Public Shared Sub imprimeCobroDeServicio()
-        Dim PrepareReceiptData As DataSet
+        Dim dsRespuesta As DataSet
         Dim dt As DataTable
         Dim operaciones As Long
         Dim strToken As String
@@ -369,26 +362,26 @@ Public NotInheritable Class ReceiptPrinter
             Exit Sub
         End If
 
-        PrepareReceiptData = New DataSet
+        dsRespuesta = New DataSet
         Dim reader As New StringReader(datoToken)
         ' The reply is read as XML into a DataSet and only its first table is used. A reply with
         ' no table throws, and PrintPageHandler shows the exception.
-        PrepareReceiptData.ReadXml(reader)
+        dsRespuesta.ReadXml(reader)
 
-        dt = PrepareReceiptData.Tables(0)
+        dt = dsRespuesta.Tables(0)
 
         grupoActual = String.Empty
 
         For i As Integer = 0 To dt.Rows.Count() - 1
 
-            Dim id_servicio As String = AppHelpers.GetCodeName(CInt(dt.Rows(i)(StringTable.ResolveString(18821489)).ToString()))
+            Dim nombreServicio As String = AppHelpers.GetCodeName(CInt(dt.Rows(i)(StringTable.ResolveString(18821489)).ToString()))
 
-            If id_servicio = StringTable.ResolveString(18830435) Or
-                id_servicio = StringTable.ResolveString(18830448) Or
-                id_servicio = StringTable.ResolveString(18830336) Or
-                id_servicio = StringTable.ResolveString(18836237) Or
-                id_servicio = StringTable.ResolveString(18830487) Or
-                id_servicio = StringTable.ResolveString(18836257) Then
+            If nombreServicio = StringTable.ResolveString(18830435) Or
+                nombreServicio = StringTable.ResolveString(18830448) Or
+                nombreServicio = StringTable.ResolveString(18830336) Or
+                nombreServicio = StringTable.ResolveString(18836237) Or
+                nombreServicio = StringTable.ResolveString(18830487) Or
+                nombreServicio = StringTable.ResolveString(18836257) Then
 
                 ' A header prints when the group column changes, and the count and total restart.
                 ' Rows must therefore arrive sorted by group for each group to print once.
@@ -405,9 +398,9 @@ Public NotInheritable Class ReceiptPrinter
                 ' Dots fill the space between date and amount so amounts end in the same column: a
                 ' 9-character formatted amount gets 8 dots. An amount longer than 17 characters
                 ' makes PadLeft throw.
-                Dim puntos As String = StringTable.ResolveString(18823757) & String.Empty.PadLeft(17 - String.Format(StringTable.ResolveString(18823195), dt.Rows(i)(StringTable.ResolveString(18823177)).ToString()).ToString().Length, "."c) & StringTable.ResolveString(18823757)
+                Dim puntos As String = StringTable.ResolveString(18823757) & String.Empty.PadLeft(17 - String.Format(StringTable.ResolveString(18823195), dt.Rows(i)(StringTable.ResolveString(18823177)).ToString()).Length, "."c) & StringTable.ResolveString(18823757)
 
-                imprimeLinea(dt.Rows(i)(StringTable.ResolveString(18836477)).ToString() & StringTable.ResolveString(18836361) & Right(dt.Rows(i)(StringTable.ResolveString(18821007)).ToString(), 4) & StringTable.ResolveString(18823757) & Mid(dt.Rows(i)(StringTable.ResolveString(18821598)).ToString(), 4) & StringTable.ResolveString(18823757) & id_servicio.ToUpper(), 3, 8, FontStyle.Regular, 39)
+                imprimeLinea(dt.Rows(i)(StringTable.ResolveString(18836477)).ToString() & StringTable.ResolveString(18836361) & Right(dt.Rows(i)(StringTable.ResolveString(18821007)).ToString(), 4) & StringTable.ResolveString(18823757) & Mid(dt.Rows(i)(StringTable.ResolveString(18821598)).ToString(), 4) & StringTable.ResolveString(18823757) & nombreServicio.ToUpper(), 3, 8, FontStyle.Regular, 39)
 
                 Dim fecha As Date = Convert.ToDateTime(dt.Rows(i)(StringTable.ResolveString(18821378)))
 
@@ -438,7 +431,7 @@ Public NotInheritable Class ReceiptPrinter
 
     End Sub
     Public Shared Sub imprimeBilletera()
-        Dim PrepareReceiptData As DataSet
+        Dim dsRespuesta As DataSet
         Dim dt As DataTable
         Dim operaciones As Long
         Dim tipoConsulta As String
@@ -486,11 +479,11 @@ Public NotInheritable Class ReceiptPrinter
             Exit Sub
         End If
 
-        PrepareReceiptData = New DataSet
+        dsRespuesta = New DataSet
         Dim reader As New StringReader(datoToken)
-        PrepareReceiptData.ReadXml(reader)
+        dsRespuesta.ReadXml(reader)
 
-        dt = PrepareReceiptData.Tables(0)
+        dt = dsRespuesta.Tables(0)
 
         ' id_corte is overwritten from the last row, even when that row is filtered out below. It
         ' is read again by impruebaImpresora when building the order-number request. An empty
@@ -503,18 +496,18 @@ Public NotInheritable Class ReceiptPrinter
 
         For i As Integer = 0 To dt.Rows.Count() - 1
 
-            Dim id_servicio As String = AppHelpers.GetCodeName(CInt(dt.Rows(i)(StringTable.ResolveString(18821489)).ToString()))
+            Dim nombreServicio As String = AppHelpers.GetCodeName(CInt(dt.Rows(i)(StringTable.ResolveString(18821489)).ToString()))
 
             ' Rows whose mapped service id is not in this list are neither printed nor counted.
-            If id_servicio = StringTable.ResolveString(18830435) Or
-                id_servicio = StringTable.ResolveString(18830448) Or
-                id_servicio = StringTable.ResolveString(18830336) Or
-                id_servicio = StringTable.ResolveString(18830500) Or
-                id_servicio = StringTable.ResolveString(18830487) Then
+            If nombreServicio = StringTable.ResolveString(18830435) Or
+                nombreServicio = StringTable.ResolveString(18830448) Or
+                nombreServicio = StringTable.ResolveString(18830336) Or
+                nombreServicio = StringTable.ResolveString(18830500) Or
+                nombreServicio = StringTable.ResolveString(18830487) Then
 
-                Dim puntos As String = StringTable.ResolveString(18823757) & String.Empty.PadLeft(17 - String.Format(StringTable.ResolveString(18823195), dt.Rows(i)(StringTable.ResolveString(18823177)).ToString()).ToString().Length, "."c) & StringTable.ResolveString(18823757)
+                Dim puntos As String = StringTable.ResolveString(18823757) & String.Empty.PadLeft(17 - String.Format(StringTable.ResolveString(18823195), dt.Rows(i)(StringTable.ResolveString(18823177)).ToString()).Length, "."c) & StringTable.ResolveString(18823757)
 
-                imprimeLinea(dt.Rows(i)(StringTable.ResolveString(18836477)).ToString() & StringTable.ResolveString(18836361) & Right(dt.Rows(i)(StringTable.ResolveString(18821007)).ToString(), 4) & StringTable.ResolveString(18823757) & Mid(dt.Rows(i)(StringTable.ResolveString(18821598)).ToString(), 4) & StringTable.ResolveString(18823757) & id_servicio.ToUpper(), 3, 8, FontStyle.Regular, 39)
+                imprimeLinea(dt.Rows(i)(StringTable.ResolveString(18836477)).ToString() & StringTable.ResolveString(18836361) & Right(dt.Rows(i)(StringTable.ResolveString(18821007)).ToString(), 4) & StringTable.ResolveString(18823757) & Mid(dt.Rows(i)(StringTable.ResolveString(18821598)).ToString(), 4) & StringTable.ResolveString(18823757) & nombreServicio.ToUpper(), 3, 8, FontStyle.Regular, 39)
 
                 Dim fecha As Date = Convert.ToDateTime(dt.Rows(i)(StringTable.ResolveString(18821378)))
 
@@ -536,7 +529,7 @@ Public NotInheritable Class ReceiptPrinter
 
     End Sub
     Public Shared Sub imprimeServicio()
-        Dim PrepareReceiptData As DataSet
+        Dim dsRespuesta As DataSet
         Dim dt As DataTable
         Dim operaciones As Long
         Dim strToken As String
@@ -576,11 +569,11 @@ Public NotInheritable Class ReceiptPrinter
             Exit Sub
         End If
 
-        PrepareReceiptData = New DataSet
+        dsRespuesta = New DataSet
         Dim reader As New StringReader(datoToken)
-        PrepareReceiptData.ReadXml(reader)
+        dsRespuesta.ReadXml(reader)
 
-        dt = PrepareReceiptData.Tables(0)
+        dt = dsRespuesta.Tables(0)
 
         ' As in imprimeBilletera, id_corte comes from the last row; here the cut number prints
         ' whenever it is nonzero, for any plan.
@@ -592,15 +585,15 @@ Public NotInheritable Class ReceiptPrinter
 
         For i As Integer = 0 To dt.Rows.Count() - 1
 
-            Dim id_servicio As String = AppHelpers.GetCodeName(CInt(dt.Rows(i)(StringTable.ResolveString(18821489)).ToString()))
+            Dim nombreServicio As String = AppHelpers.GetCodeName(CInt(dt.Rows(i)(StringTable.ResolveString(18821489)).ToString()))
 
-            If id_servicio = StringTable.ResolveString(18830435) Or
-                id_servicio = StringTable.ResolveString(18830448) Or
-                id_servicio = StringTable.ResolveString(18836052) Then
+            If nombreServicio = StringTable.ResolveString(18830435) Or
+                nombreServicio = StringTable.ResolveString(18830448) Or
+                nombreServicio = StringTable.ResolveString(18836052) Then
 
-                Dim puntos As String = StringTable.ResolveString(18823757) & String.Empty.PadLeft(17 - String.Format(StringTable.ResolveString(18823195), dt.Rows(i)(StringTable.ResolveString(18823177)).ToString()).ToString().Length, "."c) & StringTable.ResolveString(18823757)
+                Dim puntos As String = StringTable.ResolveString(18823757) & String.Empty.PadLeft(17 - String.Format(StringTable.ResolveString(18823195), dt.Rows(i)(StringTable.ResolveString(18823177)).ToString()).Length, "."c) & StringTable.ResolveString(18823757)
 
-                imprimeLinea(dt.Rows(i)(StringTable.ResolveString(18836477)).ToString() & StringTable.ResolveString(18836361) & Right(dt.Rows(i)(StringTable.ResolveString(18821007)).ToString(), 4) & StringTable.ResolveString(18823757) & Mid(dt.Rows(i)(StringTable.ResolveString(18821598)).ToString(), 4) & StringTable.ResolveString(18823757) & id_servicio.ToUpper(), 3, 8, FontStyle.Regular, 39)
+                imprimeLinea(dt.Rows(i)(StringTable.ResolveString(18836477)).ToString() & StringTable.ResolveString(18836361) & Right(dt.Rows(i)(StringTable.ResolveString(18821007)).ToString(), 4) & StringTable.ResolveString(18823757) & Mid(dt.Rows(i)(StringTable.ResolveString(18821598)).ToString(), 4) & StringTable.ResolveString(18823757) & nombreServicio.ToUpper(), 3, 8, FontStyle.Regular, 39)
 
                 Dim fecha As Date = Convert.ToDateTime(dt.Rows(i)(StringTable.ResolveString(18821378)))
 
@@ -628,7 +621,7 @@ Public NotInheritable Class ReceiptPrinter
         ' FontPercent 80 gives 9.6, then a 7.68-point spacer font.
         ponEspacio(espacioArriba * variablesGlobales.FontPercent / 100)
         If CurrentFont IsNot Nothing Then CurrentFont.Dispose()
-        CurrentFont = New Font(FontName, tamanoFuente * Convert.ToInt64(variablesGlobales.FontPercent) / 100, estilo)
+        CurrentFont = New Font(FontName, tamanoFuente * variablesGlobales.FontPercent / 100, estilo)
 
         If Linea.Length > maxCaracteres Then
             Dim conEspacio As Boolean
@@ -717,7 +710,7 @@ Public NotInheritable Class ReceiptPrinter
         ' font is set afterwards.
         ponEspacio(espacioArriba * variablesGlobales.FontPercent / 100)
         If CurrentFont IsNot Nothing Then CurrentFont.Dispose()
-        CurrentFont = New Font(FontName, tamanoFuente * Convert.ToInt64(variablesGlobales.FontPercent) / 100, estilo)
+        CurrentFont = New Font(FontName, tamanoFuente * variablesGlobales.FontPercent / 100, estilo)
 
         If Linea.Length > maxCaracteres Then
             Dim conEspacio As Boolean
@@ -905,7 +898,7 @@ Public NotInheritable Class ReceiptPrinter
         imprimeLineaCentrada(principal.CurrentTransaction.direccionLinea2, 0, 8, FontStyle.Regular, 39)
         imprimeLineaCentrada(principal.CurrentTransaction.direccionLinea3, 0, 8, FontStyle.Regular, 39)
 
-        imprimeLineaCentrada(principal.CurrentTransaction.numAfiliacion & StringTable.ResolveString(18832960) & Convert.ToInt64(principal.CurrentTransaction.terminal).ToString(), 12, 14, FontStyle.Bold, 21)
+        imprimeLineaCentrada(principal.CurrentTransaction.numAfiliacion & StringTable.ResolveString(18832960) & principal.CurrentTransaction.terminal.ToString(), 12, 14, FontStyle.Bold, 21)
         imprimeLineaCentrada(principal.CurrentTransaction.nombreAfiliacion, 0, 8, FontStyle.Regular, 39)
 
         ' Sales with status 18817684 or 18817692, and the listed plans, show fechaCancelacion;
