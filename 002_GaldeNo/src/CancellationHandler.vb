@@ -1,6 +1,6 @@
 Public NotInheritable Class CancellationHandler
     ''' <summary>
-    ''' Set only in ReadHostResponse and read by ProcessCancellation. If ReadHostResponse fails
+    ''' Set only in ParseCardResponse and read by ProcessCancellation. If ParseCardResponse fails
     ''' before setting it, the value left from an earlier card remains, but ProcessCancellation has
     ''' already returned by then.
     ''' </summary>
@@ -24,7 +24,7 @@ Public NotInheritable Class CancellationHandler
             Return False
         End If
 
-        If Not (ReadHostResponse()) Then
+        If Not (ParseCardResponse()) Then
             principal.CurrentTransaction.status = constante.Status.Concluida
             PinpadSerialLink.SendTransactionData(StringTable.ResolveString(18812393))
             Return False
@@ -65,7 +65,7 @@ Public NotInheritable Class CancellationHandler
         Return False
     End Function
 
-    Public Shared Function ReadHostResponse() As Boolean
+    Public Shared Function ParseCardResponse() As Boolean
         Try
             DraroDex.ProgressLabel.Text = StringTable.ResolveString(18811916)
 

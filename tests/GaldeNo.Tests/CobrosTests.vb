@@ -175,7 +175,7 @@ Public Class CobrosTests
         Dim sep = StringTable.ResolveString(18812152)
         principal.CurrentTransaction = New estructuras.TransaccionEstructura With {.numTarjeta = "4111"}
         principal.CurrentTransaction.respuestaC51 = "00" & sep & "004111" & sep & "00" & AppHelpers.AsciiToHex("ANA") & sep & AppHelpers.AsciiToHex("ES" & New String("0"c, 68) & "EYA 00004 ABCDEZA 00002 XY")
-        Assert.True(CancellationHandler.ReadHostResponse())
+        Assert.True(CancellationHandler.ParseCardResponse())
         Assert.Equal("EYA 00004 ABCD", principal.CurrentTransaction.tokenEY)
         Assert.Equal("EZA 00002 XY", principal.CurrentTransaction.tokenEZ)
     End Sub
