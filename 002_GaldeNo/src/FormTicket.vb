@@ -35,22 +35,22 @@ Public Class FormTicket
     ''' <summary>
     ''' método enviar
     ''' </summary>
-    Private Sub B_verificar_imprimir_NO_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NoButton.Click
+    Private Sub NoButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NoButton.Click
         Try
             'Construir cadena para enviar
 
             Dim xmlSerialized = AppHelpers.SerializeObject(principal.CurrentTransaction)
-            Dim cadenaEncriptada = AppHelpers.AsciiToHex(xmlSerialized)
+            Dim cadenaHex = AppHelpers.AsciiToHex(xmlSerialized)
 
-            Dim xmlRecibido = AppHelpers.enviar("edc=" + cadenaEncriptada, 10, "http://Application.CrearOrden.acep")
+            Dim respuestaHex = AppHelpers.enviar("edc=" + cadenaHex, 10, "http://Application.CrearOrden.acep")
 
-            Dim xmlIso = AppHelpers.HexToAscii(xmlRecibido)
+            Dim xmlRespuesta = AppHelpers.HexToAscii(respuestaHex)
 
-            If xmlIso.StartsWith(StringTable.ResolveString(18821766)) Then
-                If xmlIso = StringTable.ResolveString(18821772) Then
-                    AppHelpers.ShowError(Mid(xmlIso, 4) + StringTable.ResolveString(18821791), xmlIso)
+            If xmlRespuesta.StartsWith(StringTable.ResolveString(18821766)) Then
+                If xmlRespuesta = StringTable.ResolveString(18821772) Then
+                    AppHelpers.ShowError(Mid(xmlRespuesta, 4) + StringTable.ResolveString(18821791), xmlRespuesta)
                 Else
-                    AppHelpers.ShowError(Mid(xmlIso, 4), xmlIso)
+                    AppHelpers.ShowError(Mid(xmlRespuesta, 4), xmlRespuesta)
                 End If
 
                 variablesGlobales.LastDialogResult = DialogResult.No
@@ -59,7 +59,7 @@ Public Class FormTicket
                 Exit Sub
             End If
 
-            AppHelpers.ShowError(Mid(xmlIso, 4), String.Empty)
+            AppHelpers.ShowError(Mid(xmlRespuesta, 4), String.Empty)
             variablesGlobales.LastDialogResult = DialogResult.No
             Me.Close()
 
@@ -71,7 +71,7 @@ Public Class FormTicket
     ''' <summary>
     ''' método imprimir
     ''' </summary>
-    Private Sub B_verificar_imprimir_si_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintYesButton.Click
+    Private Sub PrintYesButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintYesButton.Click
 
         Try
 
@@ -127,22 +127,22 @@ Public Class FormTicket
             'actualizamos la transaccion inicial
             AppHelpers.resetear_transaccion()
             principal.CurrentTransaction.id_transaccion = idTrans
-            principal.CurrentTransaction.cadenaEncriptada = AppHelpers.calcularMD5(principal.CurrentTransaction.terminal & principal.CurrentTransaction.id_transaccion & variablesGlobales.TerminalId).ToString.ToLower()
+            principal.CurrentTransaction.cadenaEncriptada = AppHelpers.calcularMD5(principal.CurrentTransaction.terminal & principal.CurrentTransaction.id_transaccion & variablesGlobales.TerminalId)
 
             'Construir cadena para enviar
             Dim xmlSerialized = AppHelpers.SerializeObject(principal.CurrentTransaction)
-            Dim cadenaEncriptada = AppHelpers.AsciiToHex(xmlSerialized)
+            Dim cadenaHex = AppHelpers.AsciiToHex(xmlSerialized)
 
-            Dim xmlRecibido = AppHelpers.enviar("edc=" + cadenaEncriptada, 10, "http://Application.CrearOrden.acep")
+            Dim respuestaHex = AppHelpers.enviar("edc=" + cadenaHex, 10, "http://Application.CrearOrden.acep")
 
             'Procesamos el resultado de la transaccion
-            Dim xmlIso = AppHelpers.HexToAscii(xmlRecibido)
+            Dim xmlRespuesta = AppHelpers.HexToAscii(respuestaHex)
 
-            If xmlIso.StartsWith(StringTable.ResolveString(18821766)) Then
-                If xmlIso = StringTable.ResolveString(18821772) Then
-                    AppHelpers.ShowError(Mid(xmlIso, 4) + StringTable.ResolveString(18821791), xmlIso)
+            If xmlRespuesta.StartsWith(StringTable.ResolveString(18821766)) Then
+                If xmlRespuesta = StringTable.ResolveString(18821772) Then
+                    AppHelpers.ShowError(Mid(xmlRespuesta, 4) + StringTable.ResolveString(18821791), xmlRespuesta)
                 Else
-                    AppHelpers.ShowError(Mid(xmlIso, 4), xmlIso)
+                    AppHelpers.ShowError(Mid(xmlRespuesta, 4), xmlRespuesta)
                 End If
                 variablesGlobales.LastDialogResult = DialogResult.No
                 Me.Close()
@@ -151,11 +151,11 @@ Public Class FormTicket
 
             'deserializamos el resultado y lo pasamos a un objeto en memoria de la clase TransaccionEstructura
             Dim serializador As New XmlSerializer(GetType(estructuras.TransaccionEstructura))
-            Dim leer_texto_pantalla As New StringReader(xmlIso)
-            principal.CurrentTransaction = DirectCast(serializador.Deserialize(leer_texto_pantalla), estructuras.TransaccionEstructura)
+            Dim lectorXml As New StringReader(xmlRespuesta)
+            principal.CurrentTransaction = DirectCast(serializador.Deserialize(lectorXml), estructuras.TransaccionEstructura)
 
             'calcular md5
-            principal.CurrentTransaction.cadenaEncriptada = AppHelpers.calcularMD5(principal.CurrentTransaction.id_transaccion & variablesGlobales.TerminalId).ToString.ToLower()
+            principal.CurrentTransaction.cadenaEncriptada = AppHelpers.calcularMD5(principal.CurrentTransaction.id_transaccion & variablesGlobales.TerminalId)
 
             Dim enviarResultado = StringTable.ResolveString(18820362) & AppHelpers.AsciiToHex(CStr(principal.CurrentTransaction.id_transaccion)) & "&idc=" & AppHelpers.AsciiToHex(CStr(variablesGlobales.CurrentSession.id_terminal)) & "&em=" & principal.CurrentTransaction.cadenaEncriptada
             AppHelpers.enviar(enviarResultado, 10, "http://Application.EnviarResultado.acep")
@@ -222,11 +222,11 @@ Public Class FormTicket
 
             Dim contenido As Byte() = File.ReadAllBytes(StringTable.ResolveString(18820295) & nombreArchivo)
             Dim carpeta As String = StringTable.ResolveString(18820322) & variablesGlobales.CurrentSession.id_terminal
-            Dim firma As String = AppHelpers.calcularMD5(variablesGlobales.CurrentSession.id_terminal & nombreArchivo & variablesGlobales.CurrentSession.clave).ToString.ToLower()
+            Dim firma As String = AppHelpers.calcularMD5(variablesGlobales.CurrentSession.id_terminal & nombreArchivo & variablesGlobales.CurrentSession.clave)
 
             'enviamos el documento al servicio
             Dim servicio As New mx_velraren.ws_documentos()
-            Dim guardado As Boolean = servicio.guardar(nombreArchivo, contenido.ToArray(), StringTable.ResolveString(18812028), tipo, principal.CurrentTransaction.id_transaccion, carpeta, variablesGlobales.CurrentSession.id_terminal, firma)
+            Dim guardado As Boolean = servicio.guardar(nombreArchivo, contenido, StringTable.ResolveString(18812028), tipo, principal.CurrentTransaction.id_transaccion, carpeta, variablesGlobales.CurrentSession.id_terminal, firma)
 
             If File.Exists(StringTable.ResolveString(18820136) & nombreArchivo) Then
                 File.Delete(StringTable.ResolveString(18820136) & nombreArchivo)
@@ -261,14 +261,14 @@ Public Class FormTicket
     ''' de archivos
     ''' </summary>
     Private Sub ExamineButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExamineButton.Click
-        Dim file As New OpenFileDialog()
-        file.InitialDirectory = My.Computer.FileSystem.SpecialDirectories.MyDocuments
+        Dim dialogo As New OpenFileDialog()
+        dialogo.InitialDirectory = My.Computer.FileSystem.SpecialDirectories.MyDocuments
         'Archivos de imagen y documentos
-        file.Filter = "Archivos *.jpg;*.pdf |*.jpg;*.pdf"
-        file.Multiselect = True
+        dialogo.Filter = "Archivos *.jpg;*.pdf |*.jpg;*.pdf"
+        dialogo.Multiselect = True
 
-        If file.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
-            Me.FileTextBox.Text = file.FileName.ToString
+        If dialogo.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
+            Me.FileTextBox.Text = dialogo.FileName
 
         End If
 
@@ -282,7 +282,7 @@ Public Class FormTicket
     ''' mismo hace visible el botón 
     ''' subir
     ''' </summary>
-    Private Sub tbArchivo_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FileTextBox.TextChanged
+    Private Sub FileTextBox_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FileTextBox.TextChanged
         If Me.FileTextBox.Text <> String.Empty And Me.TypeComboBox.Text <> String.Empty Then Me.UploadButton.Visible = True
     End Sub
     ''' <summary>
@@ -291,14 +291,14 @@ Public Class FormTicket
     ''' el indice seleccionado en el
     ''' combobox de tipos de archivos
     ''' </summary>
-    Private Sub cbTipo_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TypeComboBox.SelectedIndexChanged
+    Private Sub TypeComboBox_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TypeComboBox.SelectedIndexChanged
         If Me.FileTextBox.Text <> String.Empty And Me.TypeComboBox.Text <> String.Empty Then Me.UploadButton.Visible = True
     End Sub
     ''' <summary>
     ''' método que envía el resultado
     ''' sin imprimir
     ''' </summary>
-    Private Sub b_imprimir_si_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintNoButton.Click
+    Private Sub PrintNoButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintNoButton.Click
         Try
             'desactivamos los objetos usados en
             'esta pantalla
@@ -321,7 +321,7 @@ Public Class FormTicket
 
             Me.Visible = True
             'ACTUALIZAR LA ENCRIPTACION DE LA TRANSACCION
-            principal.CurrentTransaction.cadenaEncriptada = AppHelpers.calcularMD5(principal.CurrentTransaction.id_transaccion & variablesGlobales.TerminalId).ToString.ToLower()
+            principal.CurrentTransaction.cadenaEncriptada = AppHelpers.calcularMD5(principal.CurrentTransaction.id_transaccion & variablesGlobales.TerminalId)
 
             Dim enviarResultado = StringTable.ResolveString(18820362) & AppHelpers.AsciiToHex(CStr(principal.CurrentTransaction.id_transaccion)) & "&idc=" & AppHelpers.AsciiToHex(CStr(variablesGlobales.CurrentSession.id_terminal)) & "&em=" & principal.CurrentTransaction.cadenaEncriptada
             AppHelpers.enviar(enviarResultado, 10, "http://Application.EnviarResultado.acep")
