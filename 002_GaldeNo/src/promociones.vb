@@ -8,7 +8,7 @@ Public Class promociones
     ''' KeyDown runs before the text box handles Ctrl+V, so a paste finds an empty clipboard; this
     ''' also empties the clipboard for every other program.
     ''' </summary>
-    Private Sub cbnoCopy(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles AmountBox.KeyDown
+    Private Sub AmountBox_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles AmountBox.KeyDown
         Clipboard.Clear()
     End Sub
 #End Region
@@ -90,7 +90,7 @@ Public Class promociones
     ''' The four input boxes share one location and size, so each of these handlers shows one box
     ''' and must hide the other three.
     ''' </summary>
-    Private Sub referencia_trx(ByVal sender As Object, ByVal e As EventArgs) Handles AddConceptButton.Click
+    Private Sub AddConceptButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles AddConceptButton.Click
         MessageLabel.Text = "REFERENCIA DE TRX"
         MessageLabel.Visible = True
         ConceptBox.Visible = True
@@ -105,7 +105,7 @@ Public Class promociones
 #End Region
 
 #Region "METODO PARA CONCEPTO DE PAGO"
-    Private Sub concepto_trx(ByVal sender As Object, ByVal e As EventArgs) Handles AddReferenceButton.Click
+    Private Sub AddReferenceButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles AddReferenceButton.Click
         MessageLabel.Text = "REFERENCIA"
         MessageLabel.Visible = True
         ReferenceBox.Visible = True
@@ -136,8 +136,8 @@ Public Class promociones
 
     Public Sub llenar_CBPromocion()
         ' When IsWebServiceConnected is False the minimums are copied from the current session; otherwise they
-        ' are fetched by posting the encrypted, serialized session to the web service.
-        If variablesGlobales.IsWebServiceConnected = False Then
+        ' are fetched by posting the hex-encoded, serialized transaction to the web service.
+        If Not variablesGlobales.IsWebServiceConnected Then
             principal.CurrentTransaction.minimo3MSIVM = variablesGlobales.CurrentSession.minimo3MSIVM  'solo se utiliza para limitar los cobros NO PARA TRANSACCIONAR CON PROMOCIONES, LAS PROMOCIONES VIAJAN EN EL MAPEO
             principal.CurrentTransaction.minimo6MSIVM = variablesGlobales.CurrentSession.minimo6MSIVM
             principal.CurrentTransaction.minimo9MSIVM = variablesGlobales.CurrentSession.minimo9MSIVM
@@ -147,34 +147,34 @@ Public Class promociones
             principal.CurrentTransaction.minimo24MSIVM = variablesGlobales.CurrentSession.minimo24MSIVM
         Else
             Dim cs_serializado As String
-            Dim cs_encriptado As String
-            Dim utf8 As String
-            Dim PrepareReceiptData As DataSet
-            Dim tr As StringReader
+            Dim cs_hex As String
+            Dim respuestaServicio As String
+            Dim datosMinimos As DataSet
+            Dim lectorXml As StringReader
             Dim dt As DataTable
 
             cs_serializado = AppHelpers.SerializeObject(principal.CurrentTransaction)
 
-            cs_encriptado = AppHelpers.AsciiToHex(cs_serializado)
+            cs_hex = AppHelpers.AsciiToHex(cs_serializado)
 
-            utf8 = AppHelpers.SendRequest(wb_parametro + cs_encriptado, 10, "0")
-            utf8 = AppHelpers.HexToAscii(utf8)
-            ' A reply starting with "10-" is an error text, and Mid(utf8, 4) drops that prefix, so
+            respuestaServicio = AppHelpers.SendRequest(wb_parametro + cs_hex, 10, "0")
+            respuestaServicio = AppHelpers.HexToAscii(respuestaServicio)
+            ' A reply starting with "10-" is an error text, and Mid(respuestaServicio, 4) drops that prefix, so
             ' "10-abc" shows "abc"; both branches exit before the combo is filled, leaving it
             ' empty.
-            If utf8.StartsWith("10-") Then
-                If utf8 = "10-Código de oper" Then
-                    AppHelpers.ShowMessage(Mid(utf8, 4) & ". No afiliado a Banco Ejemplo", utf8)
+            If respuestaServicio.StartsWith("10-") Then
+                If respuestaServicio = "10-Código de oper" Then
+                    AppHelpers.ShowMessage(Mid(respuestaServicio, 4) & ". No afiliado a Banco Ejemplo", respuestaServicio)
                     Exit Sub
                 Else
-                    AppHelpers.ShowMessage(Mid(utf8, 4), utf8)
+                    AppHelpers.ShowMessage(Mid(respuestaServicio, 4), respuestaServicio)
                     Exit Sub
                 End If
             Else
-                PrepareReceiptData = New DataSet()
-                tr = New StringReader(utf8)
-                PrepareReceiptData.ReadXml(tr)
-                dt = PrepareReceiptData.Tables(0)
+                datosMinimos = New DataSet()
+                lectorXml = New StringReader(respuestaServicio)
+                datosMinimos.ReadXml(lectorXml)
+                dt = datosMinimos.Tables(0)
                 ' Every row overwrites the same session fields, so only the last row's minimums
                 ' remain; an empty table leaves the previous values untouched.
                 For index = 0 To dt.Rows.Count - 1
@@ -230,7 +230,7 @@ Public Class promociones
 
         If e.KeyCode = Keys.F9 Then
             PromotionCombo.Focus()
-            If PromotionCombo.DroppedDown = True Then PromotionCombo.DroppedDown = False Else PromotionCombo.DroppedDown = True
+            If PromotionCombo.DroppedDown Then PromotionCombo.DroppedDown = False Else PromotionCombo.DroppedDown = True
             Exit Sub
         ElseIf e.KeyCode = Keys.F5 Then
             AmountBox.Focus()
@@ -247,17 +247,17 @@ Public Class promociones
         ElseIf e.KeyCode = Keys.F12 Then
             AddEmailButton.PerformClick()
             Exit Sub
-        ElseIf PromotionCombo.DroppedDown = True And e.KeyCode = Keys.Return Then
+        ElseIf PromotionCombo.DroppedDown And e.KeyCode = Keys.Return Then
             PromotionCombo.DroppedDown = False
             AmountBox.Focus()
             Exit Sub
-        ElseIf PromotionCombo.DroppedDown = False And e.KeyCode = Keys.Return Then
+        ElseIf Not PromotionCombo.DroppedDown And e.KeyCode = Keys.Return Then
             PayPromoButton.PerformClick()
             Exit Sub
         End If
     End Sub
 
-    Private Sub tb_importe_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles AmountBox.KeyUp
+    Private Sub AmountBox_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles AmountBox.KeyUp
         Const cs_inicio As String = "0.00"
         Try
             If AmountBox.Text = String.Empty Then Exit Sub
@@ -277,7 +277,7 @@ Public Class promociones
 
             ' A formatted zero longer than "0.00", such as "00.00", is also selected so it gets
             ' replaced.
-            If (AmountBox.Text.Length > 4) And Convert.ToDouble(Convert.ToDecimal(AmountBox.Text)) = 0 Then
+            If (AmountBox.Text.Length > 4) And Convert.ToDecimal(AmountBox.Text) = 0 Then
                 AmountBox.SelectAll()
             End If
 
@@ -290,15 +290,15 @@ Public Class promociones
 
 #Region "VALIDACIONES SOBRE EL SOLO NUMEROS"
 
-    Private Sub tb_importe_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles AmountBox.KeyPress
+    Private Sub AmountBox_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles AmountBox.KeyPress
         'Verificar si es un punto decimal y si existe previamente un punto decimal que ya este en el textbox
-        Dim pd As String = Application.CurrentCulture.NumberFormat.NumberDecimalSeparator
+        Dim separadorDecimal As String = Application.CurrentCulture.NumberFormat.NumberDecimalSeparator
         ' A second decimal separator is refused once the text already holds one.
-        If (e.KeyChar = pd Or e.KeyChar = ".") And (AmountBox.Text.Contains(pd) Or AmountBox.Text.Contains(".")) Then
+        If (e.KeyChar = separadorDecimal Or e.KeyChar = ".") And (AmountBox.Text.Contains(separadorDecimal) Or AmountBox.Text.Contains(".")) Then
             e.Handled = True
             Exit Sub
 
-        ElseIf Char.IsDigit(e.KeyChar) Or e.KeyChar = pd Or e.KeyChar = "." Then 'permite solo digitos, separador decimal y punto decimal
+        ElseIf Char.IsDigit(e.KeyChar) Or e.KeyChar = separadorDecimal Or e.KeyChar = "." Then 'permite solo digitos, separador decimal y punto decimal
             e.Handled = False
         ElseIf Char.IsControl(e.KeyChar) Then
             e.Handled = False
