@@ -3,8 +3,8 @@ Public Class configImpresora
 
     Private Sub configImpresora_Load(sender As System.Object, e As System.EventArgs) Handles Me.Load
         PrinterComboBox.Items.Clear()
-        For Each strPrinter As String In PrinterSettings.InstalledPrinters
-            PrinterComboBox.Items.Add(strPrinter)
+        For Each nombreImpresora As String In PrinterSettings.InstalledPrinters
+            PrinterComboBox.Items.Add(nombreImpresora)
         Next
         If AppSettings.IniValue("Impresora") <> String.Empty Then
             ' The saved name becomes the global name even when the printer is not installed.
@@ -67,8 +67,8 @@ Public Class configImpresora
             AppHelpers.ShowNotification("Debes de seleccionar una impresora para configurar lo demas", "Debes elegir un porcentaje a la fuente", ToolTipIcon.Info, 3)
             Exit Sub
         End If
-        Dim Number As Integer
-        If Not Integer.TryParse(PercentageBox.Text, Number) Then
+        Dim porcentaje As Integer
+        If Not Integer.TryParse(PercentageBox.Text, porcentaje) Then
             AppHelpers.ShowNotification("Debes de seleccionar una impresora para configurar lo demas", "Debes elegir un porcentaje a la fuente", ToolTipIcon.Info, 3)
             Exit Sub
         End If

@@ -24,15 +24,15 @@ Public Class datos_comercio
             variablesGlobales.CurrentSession.direccionLinea2 = AddressLine2TextBox.Text
             variablesGlobales.CurrentSession.direccionLinea3 = AddressLine3TextBox.Text
 
-            variablesGlobales.CurrentSession.cadenaEncriptada = AppHelpers.calcularMD5(variablesGlobales.CurrentSession.usuario & AppSettings.IniValue("Md9")).ToString.ToLower
+            variablesGlobales.CurrentSession.cadenaEncriptada = AppHelpers.calcularMD5(variablesGlobales.CurrentSession.usuario & AppSettings.IniValue("Md9"))
 
-            Dim ObjectoTemp = AppHelpers.SerializeObject(variablesGlobales.CurrentSession)
-            Dim _temp = AppHelpers.AsciiToHex(ObjectoTemp)
+            Dim xmlSesion = AppHelpers.SerializeObject(variablesGlobales.CurrentSession)
+            Dim sesionHex = AppHelpers.AsciiToHex(xmlSesion)
 
-            Dim xml_serializado = AppHelpers.SendRequest("http://terminales.example/tr/xmlterminal.aspx?xml=" & _temp, 10, True)
-            Dim _data_xml_return = AppHelpers.HexToAscii(xml_serializado)
+            Dim respuestaHex = AppHelpers.SendRequest("http://terminales.example/tr/xmlterminal.aspx?xml=" & sesionHex, 10, True)
+            Dim xmlRespuesta = AppHelpers.HexToAscii(respuestaHex)
 
-            If _data_xml_return.StartsWith("<T_terminal>") Then
+            If xmlRespuesta.StartsWith("<T_terminal>") Then
             End If
             Me.Dispose()
             Me.Close()
@@ -56,15 +56,15 @@ Public Class datos_comercio
     ''' Clearing the clipboard on every key press in this field leaves Ctrl+V nothing to paste. It
     ''' also empties the clipboard for every other program.
     ''' </summary>
-    Private Sub datos_comercio_keyDown2(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles BranchNameTextBox.KeyDown ' Añadido desde la pagina
+    Private Sub BranchNameTextBox_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles BranchNameTextBox.KeyDown ' Añadido desde la pagina
         Clipboard.Clear() ' Borra el contenido del portapapeles
     End Sub
-    Private Sub datos_comercio_keyPress2(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles BranchNameTextBox.KeyPress ' Añadido desde la pagina
-        Dim charsNoPermitidos As String = "+-.0123456789"
+    Private Sub BranchNameTextBox_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles BranchNameTextBox.KeyPress ' Añadido desde la pagina
+        Dim charsPermitidos As String = "+-.0123456789"
 
         ' InStr returns the 1-based position or 0, and a nonzero result counts as True. For "5" it
         ' returns 9 and the key passes; letters and spaces pass too, and for "*" the key is dropped.
-        If InStr(charsNoPermitidos, e.KeyChar) Or Char.IsLetter(e.KeyChar) Or Char.IsSeparator(e.KeyChar) Then
+        If InStr(charsPermitidos, e.KeyChar) Or Char.IsLetter(e.KeyChar) Or Char.IsSeparator(e.KeyChar) Then
             ' Si esta incluido en los permitidos lo dejaremos pasar
             e.Handled = False
         Else
@@ -81,16 +81,16 @@ Public Class datos_comercio
     ''' <summary>
     ''' Same clipboard clearing as for the branch field.
     ''' </summary>
-    Private Sub datos_comercio_keyDown3(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles AddressLine1TextBox.KeyDown ' Añadido desde la pagina
+    Private Sub AddressLine1TextBox_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles AddressLine1TextBox.KeyDown ' Añadido desde la pagina
         Clipboard.Clear() ' Borra el contenido del portapapeles
     End Sub
     ''' <summary>
     ''' Same key filter as for the branch field.
     ''' </summary>
-    Private Sub datos_comercio_keyPress3(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles AddressLine1TextBox.KeyPress ' Añadido desde la pagina
-        Dim charsNoPermitidos As String = "+-.0123456789"
+    Private Sub AddressLine1TextBox_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles AddressLine1TextBox.KeyPress ' Añadido desde la pagina
+        Dim charsPermitidos As String = "+-.0123456789"
 
-        If InStr(charsNoPermitidos, e.KeyChar) Or Char.IsLetter(e.KeyChar) Or Char.IsSeparator(e.KeyChar) Then
+        If InStr(charsPermitidos, e.KeyChar) Or Char.IsLetter(e.KeyChar) Or Char.IsSeparator(e.KeyChar) Then
             ' Si esta incluido en los permitidos lo dejaremos pasar
             e.Handled = False
         Else
@@ -103,17 +103,13 @@ Public Class datos_comercio
             End If
         End If
     End Sub
-    ''' <summary>
-    ''' Handlers numbered 4 belong to the third address line, and those numbered 5 belong to the
-    ''' second.
-    ''' </summary>
-    Private Sub datos_comercio_keyDown4(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles AddressLine3TextBox.KeyDown ' Añadido desde la pagina
+    Private Sub AddressLine3TextBox_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles AddressLine3TextBox.KeyDown ' Añadido desde la pagina
         Clipboard.Clear() ' Borra el contenido del portapapeles
     End Sub
-    Private Sub datos_comercio_keyPress4(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles AddressLine3TextBox.KeyPress ' Añadido desde la pagina
-        Dim charsNoPermitidos As String = "+-.0123456789"
+    Private Sub AddressLine3TextBox_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles AddressLine3TextBox.KeyPress ' Añadido desde la pagina
+        Dim charsPermitidos As String = "+-.0123456789"
 
-        If InStr(charsNoPermitidos, e.KeyChar) Or Char.IsLetter(e.KeyChar) Or Char.IsSeparator(e.KeyChar) Then
+        If InStr(charsPermitidos, e.KeyChar) Or Char.IsLetter(e.KeyChar) Or Char.IsSeparator(e.KeyChar) Then
             ' Si esta incluido en los permitidos lo dejaremos pasar
             e.Handled = False
         Else
@@ -126,13 +122,13 @@ Public Class datos_comercio
             End If
         End If
     End Sub
-    Private Sub datos_comercio_keyDown5(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles AddressLine2TextBox.KeyDown ' Añadido desde la pagina
+    Private Sub AddressLine2TextBox_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles AddressLine2TextBox.KeyDown ' Añadido desde la pagina
         Clipboard.Clear() ' Borra el contenido del portapapeles
     End Sub
-    Private Sub datos_comercio_keyPress5(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles AddressLine2TextBox.KeyPress ' Añadido desde la pagina
-        Dim charsNoPermitidos As String = "+-.0123456789"
+    Private Sub AddressLine2TextBox_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles AddressLine2TextBox.KeyPress ' Añadido desde la pagina
+        Dim charsPermitidos As String = "+-.0123456789"
 
-        If InStr(charsNoPermitidos, e.KeyChar) Or Char.IsLetter(e.KeyChar) Or Char.IsSeparator(e.KeyChar) Then
+        If InStr(charsPermitidos, e.KeyChar) Or Char.IsLetter(e.KeyChar) Or Char.IsSeparator(e.KeyChar) Then
             ' Si esta incluido en los permitidos lo dejaremos pasar
             e.Handled = False
         Else
