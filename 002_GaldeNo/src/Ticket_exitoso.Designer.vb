@@ -22,28 +22,28 @@ Partial Class Ticket_exitoso
     'No lo modifique con el editor de código.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.LcantidadsG = New System.Windows.Forms.Label
-        Me.obtMonto = New System.Windows.Forms.Label
+        Me.Ltitulo = New System.Windows.Forms.Label
+        Me.Lmonto = New System.Windows.Forms.Label
         Me.Monto_subgiro = New System.Windows.Forms.Label
         Me.SuspendLayout()
         '
-        'LcantidadsG
+        'Ltitulo
         '
-        Me.LcantidadsG.Font = New System.Drawing.Font("Verdana", 10.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.LcantidadsG.Location = New System.Drawing.Point(12, 12)
-        Me.LcantidadsG.Name = "LcantidadsG"
-        Me.LcantidadsG.Size = New System.Drawing.Size(257, 20)
-        Me.LcantidadsG.TabIndex = 0
-        Me.LcantidadsG.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Me.Ltitulo.Font = New System.Drawing.Font("Verdana", 10.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Ltitulo.Location = New System.Drawing.Point(12, 12)
+        Me.Ltitulo.Name = "LcantidadsG"
+        Me.Ltitulo.Size = New System.Drawing.Size(257, 20)
+        Me.Ltitulo.TabIndex = 0
+        Me.Ltitulo.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         '
-        'obtMonto
+        'Lmonto
         '
-        Me.obtMonto.Font = New System.Drawing.Font("Verdana", 10.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.obtMonto.Location = New System.Drawing.Point(12, 42)
-        Me.obtMonto.Name = "obtMonto"
-        Me.obtMonto.Size = New System.Drawing.Size(257, 20)
-        Me.obtMonto.TabIndex = 1
-        Me.obtMonto.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Me.Lmonto.Font = New System.Drawing.Font("Verdana", 10.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Lmonto.Location = New System.Drawing.Point(12, 42)
+        Me.Lmonto.Name = "obtMonto"
+        Me.Lmonto.Size = New System.Drawing.Size(257, 20)
+        Me.Lmonto.TabIndex = 1
+        Me.Lmonto.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         '
         'Monto_subgiro
         '
@@ -61,8 +61,8 @@ Partial Class Ticket_exitoso
         Me.BackColor = System.Drawing.SystemColors.ButtonHighlight
         Me.ClientSize = New System.Drawing.Size(281, 106)
         Me.Controls.Add(Me.Monto_subgiro)
-        Me.Controls.Add(Me.obtMonto)
-        Me.Controls.Add(Me.LcantidadsG)
+        Me.Controls.Add(Me.Lmonto)
+        Me.Controls.Add(Me.Ltitulo)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
         Me.Name = "Ticket_exitoso"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
@@ -71,7 +71,7 @@ Partial Class Ticket_exitoso
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents LcantidadsG As System.Windows.Forms.Label
-    Friend WithEvents obtMonto As System.Windows.Forms.Label
+    Friend WithEvents Ltitulo As System.Windows.Forms.Label
+    Friend WithEvents Lmonto As System.Windows.Forms.Label
     Friend WithEvents Monto_subgiro As System.Windows.Forms.Label
 End Class

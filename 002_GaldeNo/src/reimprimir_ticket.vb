@@ -16,7 +16,7 @@ Public Class reimprimir_ticket
 
     Private Sub TBfolio_KeyDown(sender As Object, e As KeyEventArgs) Handles TBfolio.KeyDown
         If e.KeyCode = Keys.Enter Then
-            If IsNumeric(TBfolio.Text) = False Or TBfolio.Text = String.Empty Then
+            If Not IsNumeric(TBfolio.Text) Or TBfolio.Text = String.Empty Then
                 AppHelpers.ShowMessage("DEBE CAPTURAR UN FOLIO VALIDO", String.Empty)
                 TBfolio.Text = String.Empty
                 TBfolio.Focus()
@@ -24,7 +24,7 @@ Public Class reimprimir_ticket
             Else
                 VerificationCard = String.Empty
                 principal.CurrentTransaction.id_transaccion = TBfolio.Text
-                If solicitarT() Then
+                If solicitarTicket() Then
                     Me.Close()
                 End If
             End If
@@ -38,15 +38,15 @@ Public Class reimprimir_ticket
     ''' or a reply that is not a transaction, and Nothing, which callers read as False, while a
     ''' request is in progress.
     ''' </summary>
-    Public Function solicitarT()
+    Public Function solicitarTicket()
         ' IsOperationRunning acts as a busy flag here. It is set before the request and cleared on every
         ' return path, so a repeated Enter or click does not send a second request.
         If IsOperationRunning Then
             Exit Function
         End If
         IsOperationRunning = True
-        Dim A As Xml.Serialization.XmlSerializer
-        Dim R As StringReader
+        Dim serializador As Xml.Serialization.XmlSerializer
+        Dim lectorXml As StringReader
         principal.CurrentTransaction.tipoPlan = "SOLICITAR_TICKET"
         creditodebito.Close()
         AppHelpers.Wait(0.01)
@@ -61,21 +61,21 @@ Public Class reimprimir_ticket
             IsOperationRunning = False
             Return False
         Else
-            A = New XmlSerializer(GetType(estructuras.TransaccionEstructura))
-            R = New StringReader(mensaje)
+            serializador = New XmlSerializer(GetType(estructuras.TransaccionEstructura))
+            lectorXml = New StringReader(mensaje)
             ' The server reply replaces the whole session, so importe and the later fields come
             ' from it. A reply that is not a transaction is shown as an error and clears the flag.
             Try
-                principal.CurrentTransaction = A.Deserialize(R)
+                principal.CurrentTransaction = serializador.Deserialize(lectorXml)
             Catch ex As Exception
                 AppHelpers.ShowError(String.Empty, ex.ToString)
                 IsOperationRunning = False
                 Return False
             End Try
             Ticket_exitoso.Show()
-            Ticket_exitoso.obtMonto.Text = String.Format("TOTAL: ${0:n2}", principal.CurrentTransaction.importe) + " "
-            Ticket_exitoso.LcantidadsG.Text = "DISPUESTOS"
-            Ticket_exitoso.obtMonto.Text = String.Empty
+            Ticket_exitoso.Lmonto.Text = String.Format("TOTAL: ${0:n2}", principal.CurrentTransaction.importe) + " "
+            Ticket_exitoso.Ltitulo.Text = "DISPUESTOS"
+            Ticket_exitoso.Lmonto.Text = String.Empty
             Ticket_exitoso.Monto_subgiro.Text = "  ESPERANDO IMPRIMIR "
             AppHelpers.Wait(0.01)
             ReceiptPrinter.impruebaImpresora()
@@ -94,10 +94,10 @@ Public Class reimprimir_ticket
     End Sub
 
     ''' <summary>
-    ''' Handles the print button click despite its name. An empty box fails IsNumeric.
+    ''' An empty box fails IsNumeric.
     ''' </summary>
-    Private Sub TBfolio_KeyDown(sender As Object, e As EventArgs) Handles Bimprimir.Click
-        If IsNumeric(TBfolio.Text) = False Then
+    Private Sub Bimprimir_Click(sender As Object, e As EventArgs) Handles Bimprimir.Click
+        If Not IsNumeric(TBfolio.Text) Then
             AppHelpers.ShowMessage("DEBE CAPTURAR UN FOLIO VALIDO", String.Empty)
             TBfolio.Text = String.Empty
             TBfolio.Focus()
@@ -105,7 +105,7 @@ Public Class reimprimir_ticket
         Else
             VerificationCard = String.Empty
             principal.CurrentTransaction.id_transaccion = TBfolio.Text
-            If solicitarT() Then
+            If solicitarTicket() Then
                 Me.Close()
             End If
         End If
@@ -114,7 +114,7 @@ Public Class reimprimir_ticket
     Private Sub B_imp_Click(sender As Object, e As EventArgs) Handles B_imp.Click
         ' Id zero asks for the last transaction instead of a typed folio.
         principal.CurrentTransaction.id_transaccion = 0
-        If solicitarT() Then
+        If solicitarTicket() Then
             Me.Close()
         End If
     End Sub
