@@ -18,9 +18,9 @@ Public Class creditodebito
     ''' </summary>
     Private Sub ImporteTextBox_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ImporteTextBox.KeyPress
         ' Captura punto decimal de la configuración regional de Windows
-        Dim decimalX As String = System.Windows.Forms.Application.CurrentCulture.NumberFormat.NumberDecimalSeparator
+        Dim separadorDecimal As String = System.Windows.Forms.Application.CurrentCulture.NumberFormat.NumberDecimalSeparator
         ' tambien acepta el punto al ser pulsado
-        If (e.KeyChar = decimalX Or e.KeyChar = ".") And (ImporteTextBox.Text.Contains(decimalX) Or ImporteTextBox.Text.Contains(".")) Then
+        If (e.KeyChar = separadorDecimal Or e.KeyChar = ".") And (ImporteTextBox.Text.Contains(separadorDecimal) Or ImporteTextBox.Text.Contains(".")) Then
             ' Handled = True drops the key, so a second decimal point never reaches the text once
             ' the regional separator or a point is present.
             e.Handled = True
@@ -28,7 +28,7 @@ Public Class creditodebito
         End If
 
         ' Digitos permitidos
-        If Char.IsDigit(e.KeyChar) Or e.KeyChar = decimalX Or e.KeyChar = "." Then
+        If Char.IsDigit(e.KeyChar) Or e.KeyChar = separadorDecimal Or e.KeyChar = "." Then
             ' Acepta Digitos
             e.Handled = False
         ElseIf Char.IsControl(e.KeyChar) Then
@@ -78,7 +78,7 @@ Public Class creditodebito
         AppHelpers.ConectarsuWS()
         ' The version check runs only when IsWebServiceConnected is set.
         If variablesGlobales.IsWebServiceConnected Then
-            If AppHelpers.versiones("Debes actualizar el sistema para continuar.") = False Then
+            If Not AppHelpers.versiones("Debes actualizar el sistema para continuar.") Then
                 ImporteTextBox.Focus()
                 variablesGlobales.IsOperationRunning = False
                 Exit Sub
@@ -90,19 +90,19 @@ Public Class creditodebito
         principal.CurrentTransaction.importe = Convert.ToDecimal(ImporteTextBox.Text)
         principal.CurrentTransaction.concepto = ConceptTextBox.Text
         principal.CurrentTransaction.nombre = NameTextBox.Text
-        Dim sDato As String = ""
+        Dim referencia As String = ""
 
         ' The reference text gets a space and the time as dd-MM-yy HHmmss appended, so an empty
         ' reference still stores a leading space plus the timestamp.
-        sDato = ReferenceTextBox.Text + " " + DateTime.Now.ToString("dd-MM-yy HHmmss")
-        principal.CurrentTransaction.referencia = sDato
+        referencia = ReferenceTextBox.Text + " " + DateTime.Now.ToString("dd-MM-yy HHmmss")
+        principal.CurrentTransaction.referencia = referencia
         principal.CurrentTransaction.terminalPuente = variablesGlobales.CurrentSession.id_terminal
 
         principal.CurrentTransaction.correo = EmailTextBox.Text
         ' An empty e-mail skips validation. The session fields above are already written when this
         ' check fails.
         If principal.CurrentTransaction.correo <> String.Empty And Not IsNothing(principal.CurrentTransaction.correo) Then
-            If AppHelpers.ValidarCorreo(principal.CurrentTransaction.correo) = False Then
+            If Not AppHelpers.ValidarCorreo(principal.CurrentTransaction.correo) Then
                 AppHelpers.efMsgBoxIcono("Esa dirección de correo no es valida.", String.Empty)
                 EmailTextBox.Focus()
                 variablesGlobales.IsOperationRunning = False

@@ -26,16 +26,16 @@ Partial Class servicios
         Me.ReferenceBackdrop = New System.Windows.Forms.PictureBox()
         Me.ChargeButton = New System.Windows.Forms.Button()
         Me.AmountSignLabel = New System.Windows.Forms.Label()
-        Me.AmountCaptionLabel2 = New System.Windows.Forms.Label()
+        Me.AmountCaptionLabel = New System.Windows.Forms.Label()
         Me.AmountTextBox = New System.Windows.Forms.TextBox()
         Me.AmountBackdrop = New System.Windows.Forms.PictureBox()
-        Me.ReferenceLabel2 = New System.Windows.Forms.Label()
+        Me.ReferenceLabel = New System.Windows.Forms.Label()
         Me.PanelBackdrop = New System.Windows.Forms.PictureBox()
-        Me.ServiceLabel2 = New System.Windows.Forms.Label()
-        Me.ServiceComboBox2 = New System.Windows.Forms.ComboBox()
+        Me.ServiceLabel = New System.Windows.Forms.Label()
+        Me.ServiceComboBox = New System.Windows.Forms.ComboBox()
         Me.AvailableBalanceLabel2 = New System.Windows.Forms.Label()
-        Me.BalanceCaptionLabel2 = New System.Windows.Forms.Label()
-        Me.PesoSignLabel2 = New System.Windows.Forms.Label()
+        Me.BalanceCaptionLabel = New System.Windows.Forms.Label()
+        Me.PesoSignLabel = New System.Windows.Forms.Label()
         Me.AmountValueLabel2 = New System.Windows.Forms.Label()
         Me.BalanceBackdrop = New System.Windows.Forms.PictureBox()
         Me.ServiceGroupBox = New System.Windows.Forms.GroupBox()
@@ -99,17 +99,17 @@ Partial Class servicios
         Me.AmountSignLabel.TabIndex = 207
         Me.AmountSignLabel.Text = "$"
         '
-        'AmountCaptionLabel2
+        'AmountCaptionLabel
         '
-        Me.AmountCaptionLabel2.AutoSize = True
-        Me.AmountCaptionLabel2.BackColor = System.Drawing.Color.FromArgb(CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer))
-        Me.AmountCaptionLabel2.Font = New System.Drawing.Font(My.Computer.Audio.GetType.Name, 11.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.AmountCaptionLabel2.ForeColor = System.Drawing.Color.FromArgb(CType(CType(107, Byte), Integer), CType(CType(107, Byte), Integer), CType(CType(107, Byte), Integer))
-        Me.AmountCaptionLabel2.Location = New System.Drawing.Point(37, 176)
-        Me.AmountCaptionLabel2.Name = "Label6"
-        Me.AmountCaptionLabel2.Size = New System.Drawing.Size(62, 18)
-        Me.AmountCaptionLabel2.TabIndex = 206
-        Me.AmountCaptionLabel2.Text = "Importe"
+        Me.AmountCaptionLabel.AutoSize = True
+        Me.AmountCaptionLabel.BackColor = System.Drawing.Color.FromArgb(CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer))
+        Me.AmountCaptionLabel.Font = New System.Drawing.Font(My.Computer.Audio.GetType.Name, 11.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.AmountCaptionLabel.ForeColor = System.Drawing.Color.FromArgb(CType(CType(107, Byte), Integer), CType(CType(107, Byte), Integer), CType(CType(107, Byte), Integer))
+        Me.AmountCaptionLabel.Location = New System.Drawing.Point(37, 176)
+        Me.AmountCaptionLabel.Name = "Label6"
+        Me.AmountCaptionLabel.Size = New System.Drawing.Size(62, 18)
+        Me.AmountCaptionLabel.TabIndex = 206
+        Me.AmountCaptionLabel.Text = "Importe"
         '
         'AmountTextBox
         '
@@ -134,17 +134,17 @@ Partial Class servicios
         Me.AmountBackdrop.TabIndex = 208
         Me.AmountBackdrop.TabStop = False
         '
-        'ReferenceLabel2
+        'ReferenceLabel
         '
-        Me.ReferenceLabel2.AutoSize = True
-        Me.ReferenceLabel2.BackColor = System.Drawing.Color.FromArgb(CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer))
-        Me.ReferenceLabel2.Font = New System.Drawing.Font(My.Computer.Audio.GetType.Name, 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.ReferenceLabel2.ForeColor = System.Drawing.Color.FromArgb(CType(CType(72, Byte), Integer), CType(CType(72, Byte), Integer), CType(CType(72, Byte), Integer))
-        Me.ReferenceLabel2.Location = New System.Drawing.Point(36, 28)
-        Me.ReferenceLabel2.Name = "Lreferencia"
-        Me.ReferenceLabel2.Size = New System.Drawing.Size(83, 19)
-        Me.ReferenceLabel2.TabIndex = 203
-        Me.ReferenceLabel2.Text = "Referencia"
+        Me.ReferenceLabel.AutoSize = True
+        Me.ReferenceLabel.BackColor = System.Drawing.Color.FromArgb(CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer))
+        Me.ReferenceLabel.Font = New System.Drawing.Font(My.Computer.Audio.GetType.Name, 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.ReferenceLabel.ForeColor = System.Drawing.Color.FromArgb(CType(CType(72, Byte), Integer), CType(CType(72, Byte), Integer), CType(CType(72, Byte), Integer))
+        Me.ReferenceLabel.Location = New System.Drawing.Point(36, 28)
+        Me.ReferenceLabel.Name = "Lreferencia"
+        Me.ReferenceLabel.Size = New System.Drawing.Size(83, 19)
+        Me.ReferenceLabel.TabIndex = 203
+        Me.ReferenceLabel.Text = "Referencia"
         '
         'PanelBackdrop
         '
@@ -155,27 +155,27 @@ Partial Class servicios
         Me.PanelBackdrop.TabIndex = 202
         Me.PanelBackdrop.TabStop = False
         '
-        'ServiceLabel2
+        'ServiceLabel
         '
-        Me.ServiceLabel2.AutoSize = True
-        Me.ServiceLabel2.Font = New System.Drawing.Font(My.Computer.Audio.GetType.Name, 11.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.ServiceLabel2.ForeColor = System.Drawing.Color.FromArgb(CType(CType(107, Byte), Integer), CType(CType(107, Byte), Integer), CType(CType(107, Byte), Integer))
-        Me.ServiceLabel2.Location = New System.Drawing.Point(38, 44)
-        Me.ServiceLabel2.Name = "Label3"
-        Me.ServiceLabel2.Size = New System.Drawing.Size(145, 18)
-        Me.ServiceLabel2.TabIndex = 200
-        Me.ServiceLabel2.Text = "Proveedor de servicio"
+        Me.ServiceLabel.AutoSize = True
+        Me.ServiceLabel.Font = New System.Drawing.Font(My.Computer.Audio.GetType.Name, 11.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.ServiceLabel.ForeColor = System.Drawing.Color.FromArgb(CType(CType(107, Byte), Integer), CType(CType(107, Byte), Integer), CType(CType(107, Byte), Integer))
+        Me.ServiceLabel.Location = New System.Drawing.Point(38, 44)
+        Me.ServiceLabel.Name = "Label3"
+        Me.ServiceLabel.Size = New System.Drawing.Size(145, 18)
+        Me.ServiceLabel.TabIndex = 200
+        Me.ServiceLabel.Text = "Proveedor de servicio"
         '
-        'ServiceComboBox2
+        'ServiceComboBox
         '
-        Me.ServiceComboBox2.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.ServiceComboBox2.Font = New System.Drawing.Font(My.Computer.Audio.GetType.Name, 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.ServiceComboBox2.FormattingEnabled = True
-        Me.ServiceComboBox2.Items.AddRange(New Object() {"CFE"})
-        Me.ServiceComboBox2.Location = New System.Drawing.Point(41, 69)
-        Me.ServiceComboBox2.Name = "CBservicios"
-        Me.ServiceComboBox2.Size = New System.Drawing.Size(263, 27)
-        Me.ServiceComboBox2.TabIndex = 199
+        Me.ServiceComboBox.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.ServiceComboBox.Font = New System.Drawing.Font(My.Computer.Audio.GetType.Name, 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.ServiceComboBox.FormattingEnabled = True
+        Me.ServiceComboBox.Items.AddRange(New Object() {"CFE"})
+        Me.ServiceComboBox.Location = New System.Drawing.Point(41, 69)
+        Me.ServiceComboBox.Name = "CBservicios"
+        Me.ServiceComboBox.Size = New System.Drawing.Size(263, 27)
+        Me.ServiceComboBox.TabIndex = 199
         '
         'AvailableBalanceLabel2
         '
@@ -189,27 +189,27 @@ Partial Class servicios
         Me.AvailableBalanceLabel2.TabIndex = 198
         Me.AvailableBalanceLabel2.Text = "1000"
         '
-        'BalanceCaptionLabel2
+        'BalanceCaptionLabel
         '
-        Me.BalanceCaptionLabel2.AutoSize = True
-        Me.BalanceCaptionLabel2.Font = New System.Drawing.Font(My.Computer.Audio.GetType.Name, 11.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.BalanceCaptionLabel2.ForeColor = System.Drawing.Color.FromArgb(CType(CType(107, Byte), Integer), CType(CType(107, Byte), Integer), CType(CType(107, Byte), Integer))
-        Me.BalanceCaptionLabel2.Location = New System.Drawing.Point(330, 79)
-        Me.BalanceCaptionLabel2.Name = "Label1"
-        Me.BalanceCaptionLabel2.Size = New System.Drawing.Size(78, 18)
-        Me.BalanceCaptionLabel2.TabIndex = 197
-        Me.BalanceCaptionLabel2.Text = "Disponible"
+        Me.BalanceCaptionLabel.AutoSize = True
+        Me.BalanceCaptionLabel.Font = New System.Drawing.Font(My.Computer.Audio.GetType.Name, 11.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.BalanceCaptionLabel.ForeColor = System.Drawing.Color.FromArgb(CType(CType(107, Byte), Integer), CType(CType(107, Byte), Integer), CType(CType(107, Byte), Integer))
+        Me.BalanceCaptionLabel.Location = New System.Drawing.Point(330, 79)
+        Me.BalanceCaptionLabel.Name = "Label1"
+        Me.BalanceCaptionLabel.Size = New System.Drawing.Size(78, 18)
+        Me.BalanceCaptionLabel.TabIndex = 197
+        Me.BalanceCaptionLabel.Text = "Disponible"
         '
-        'PesoSignLabel2
+        'PesoSignLabel
         '
-        Me.PesoSignLabel2.AutoSize = True
-        Me.PesoSignLabel2.Font = New System.Drawing.Font(My.Computer.Audio.GetType.Name, 24.0!)
-        Me.PesoSignLabel2.ForeColor = System.Drawing.Color.FromArgb(CType(CType(107, Byte), Integer), CType(CType(107, Byte), Integer), CType(CType(107, Byte), Integer))
-        Me.PesoSignLabel2.Location = New System.Drawing.Point(403, 58)
-        Me.PesoSignLabel2.Name = "LsignoPeso"
-        Me.PesoSignLabel2.Size = New System.Drawing.Size(33, 39)
-        Me.PesoSignLabel2.TabIndex = 195
-        Me.PesoSignLabel2.Text = "$"
+        Me.PesoSignLabel.AutoSize = True
+        Me.PesoSignLabel.Font = New System.Drawing.Font(My.Computer.Audio.GetType.Name, 24.0!)
+        Me.PesoSignLabel.ForeColor = System.Drawing.Color.FromArgb(CType(CType(107, Byte), Integer), CType(CType(107, Byte), Integer), CType(CType(107, Byte), Integer))
+        Me.PesoSignLabel.Location = New System.Drawing.Point(403, 58)
+        Me.PesoSignLabel.Name = "LsignoPeso"
+        Me.PesoSignLabel.Size = New System.Drawing.Size(33, 39)
+        Me.PesoSignLabel.TabIndex = 195
+        Me.PesoSignLabel.Text = "$"
         '
         'AmountValueLabel2
         '
@@ -237,10 +237,10 @@ Partial Class servicios
         '
         Me.ServiceGroupBox.Controls.Add(Me.AmountTextBox)
         Me.ServiceGroupBox.Controls.Add(Me.ReferenceTextBox2)
-        Me.ServiceGroupBox.Controls.Add(Me.ReferenceLabel2)
+        Me.ServiceGroupBox.Controls.Add(Me.ReferenceLabel)
         Me.ServiceGroupBox.Controls.Add(Me.ReferenceBackdrop)
         Me.ServiceGroupBox.Controls.Add(Me.AmountSignLabel)
-        Me.ServiceGroupBox.Controls.Add(Me.AmountCaptionLabel2)
+        Me.ServiceGroupBox.Controls.Add(Me.AmountCaptionLabel)
         Me.ServiceGroupBox.Controls.Add(Me.AmountBackdrop)
         Me.ServiceGroupBox.Controls.Add(Me.ChargeButton)
         Me.ServiceGroupBox.Controls.Add(Me.PanelBackdrop)
@@ -258,11 +258,11 @@ Partial Class servicios
         Me.BackColor = System.Drawing.Color.FromArgb(CType(CType(252, Byte), Integer), CType(CType(252, Byte), Integer), CType(CType(252, Byte), Integer))
         Me.ClientSize = New System.Drawing.Size(634, 426)
         Me.Controls.Add(Me.ServiceGroupBox)
-        Me.Controls.Add(Me.ServiceLabel2)
-        Me.Controls.Add(Me.ServiceComboBox2)
+        Me.Controls.Add(Me.ServiceLabel)
+        Me.Controls.Add(Me.ServiceComboBox)
         Me.Controls.Add(Me.AvailableBalanceLabel2)
-        Me.Controls.Add(Me.BalanceCaptionLabel2)
-        Me.Controls.Add(Me.PesoSignLabel2)
+        Me.Controls.Add(Me.BalanceCaptionLabel)
+        Me.Controls.Add(Me.PesoSignLabel)
         Me.Controls.Add(Me.AmountValueLabel2)
         Me.Controls.Add(Me.BalanceBackdrop)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
@@ -282,16 +282,16 @@ Partial Class servicios
     Friend WithEvents ReferenceBackdrop As System.Windows.Forms.PictureBox
     Friend WithEvents ChargeButton As System.Windows.Forms.Button
     Friend WithEvents AmountSignLabel As System.Windows.Forms.Label
-    Friend WithEvents AmountCaptionLabel2 As System.Windows.Forms.Label
+    Friend WithEvents AmountCaptionLabel As System.Windows.Forms.Label
     Friend WithEvents AmountTextBox As System.Windows.Forms.TextBox
     Friend WithEvents AmountBackdrop As System.Windows.Forms.PictureBox
-    Friend WithEvents ReferenceLabel2 As System.Windows.Forms.Label
+    Friend WithEvents ReferenceLabel As System.Windows.Forms.Label
     Friend WithEvents PanelBackdrop As System.Windows.Forms.PictureBox
-    Friend WithEvents ServiceLabel2 As System.Windows.Forms.Label
-    Friend WithEvents ServiceComboBox2 As System.Windows.Forms.ComboBox
+    Friend WithEvents ServiceLabel As System.Windows.Forms.Label
+    Friend WithEvents ServiceComboBox As System.Windows.Forms.ComboBox
     Friend WithEvents AvailableBalanceLabel2 As System.Windows.Forms.Label
-    Friend WithEvents BalanceCaptionLabel2 As System.Windows.Forms.Label
-    Friend WithEvents PesoSignLabel2 As System.Windows.Forms.Label
+    Friend WithEvents BalanceCaptionLabel As System.Windows.Forms.Label
+    Friend WithEvents PesoSignLabel As System.Windows.Forms.Label
     Friend WithEvents AmountValueLabel2 As System.Windows.Forms.Label
     Friend WithEvents BalanceBackdrop As System.Windows.Forms.PictureBox
     Friend WithEvents ServiceGroupBox As System.Windows.Forms.GroupBox

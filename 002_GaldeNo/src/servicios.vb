@@ -2,7 +2,7 @@ Public Class servicios
     Private importeDisponible As Decimal = 0
 
     Private Sub servicios_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
-        ServiceComboBox2.SelectedItem = "CFE"
+        ServiceComboBox.SelectedItem = "CFE"
         importeDisponible = 0
         importeDisponible = AppHelpers.obtenerImporteDisponible("SELECT (saldo+credito) FROM clientes WHERE id_cliente=" & variablesGlobales.CurrentSession.id_cliente, 10, "pay")
         Me.AvailableBalanceLabel2.Text = importeDisponible
@@ -36,23 +36,23 @@ Public Class servicios
             Exit Sub
         End If
 
-        Dim imp As Decimal = Convert.ToDecimal(AmountTextBox.Text)
+        Dim importe As Decimal = Convert.ToDecimal(AmountTextBox.Text)
         AppHelpers.resetear_transaccion()
 
-        Dim c As String
+        Dim referencia As String
         ' The designer lists only "CFE", so "otro" is reached only if other items are added.
-        Select Case ServiceComboBox2.SelectedItem
+        Select Case ServiceComboBox.SelectedItem
             Case "CFE"
                 principal.CurrentTransaction.proveedor_de_servicio = "CFE"
             Case Else
                 principal.CurrentTransaction.proveedor_de_servicio = "otro"
         End Select
         principal.CurrentTransaction.tipoPlan = "ElectroBanco"
-        principal.CurrentTransaction.importe = imp
+        principal.CurrentTransaction.importe = importe
         ' The stored reference gets " --> " plus today's short date in the current culture's
         ' format, while referencia2 keeps the operator's text unchanged.
-        c = ReferenceTextBox2.Text + " --> " + System.DateTime.Now.ToString("d")
-        principal.CurrentTransaction.referencia = c
+        referencia = ReferenceTextBox2.Text + " --> " + System.DateTime.Now.ToString("d")
+        principal.CurrentTransaction.referencia = referencia
         principal.CurrentTransaction.referencia2 = ReferenceTextBox2.Text
         ' Every Session field is set before this form closes and processing starts.
         Me.Close()

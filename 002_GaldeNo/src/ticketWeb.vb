@@ -8,10 +8,10 @@ Public Class ticketWeb
         anularSolicitud()
     End Sub
 
-    Function solicitarTW()
+    Function solicitarTicketWeb()
         ' Acts as a one-shot guard: while a request is pending, a second Enter returns Nothing,
         ' which If reads as False, so the form stays open.
-        If IsOperationRunning = True Then : Exit Function : Else : IsOperationRunning = True : End If
+        If IsOperationRunning Then : Exit Function : Else : IsOperationRunning = True : End If
         ' MaxLength is 10, so at most 9999999999, which CLng fits in a Long. The guard is cleared
         ' here so the clerk can retry.
         If Not IsNumeric(Me.TBfolio.Text) Then : ShowMessage("El folio de la solicitud es inválido.", String.Empty) : Me.TBfolio.Text = String.Empty : Me.Label2.Text = "Verificar folio." : IsOperationRunning = False : Return False : End If
@@ -54,14 +54,14 @@ Public Class ticketWeb
 
     Private Sub TBfolio_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TBfolio.KeyDown
         If e.KeyCode = Keys.Enter Then
-            If solicitarTW() Then : Me.Close() : End If
+            If solicitarTicketWeb() Then : Me.Close() : End If
         End If
         If e.KeyCode = Keys.Escape Then : Me.Close() : End If
     End Sub
 
     Private Sub TBfolio_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TBfolio.KeyPress
         ' Control characters pass so Backspace still works.
-        If Char.IsNumber(e.KeyChar) = False And Char.IsControl(e.KeyChar) = False Then
+        If Not Char.IsNumber(e.KeyChar) And Not Char.IsControl(e.KeyChar) Then
             e.Handled = True
         End If
     End Sub
