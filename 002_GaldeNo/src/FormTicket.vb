@@ -160,7 +160,7 @@ Public Class FormTicket
             Dim enviarResultado = StringTable.ResolveString(18820362) & AppHelpers.AsciiToHex(CStr(principal.CurrentTransaction.id_transaccion)) & "&idc=" & AppHelpers.AsciiToHex(CStr(variablesGlobales.CurrentSession.id_terminal)) & "&em=" & principal.CurrentTransaction.cadenaEncriptada
             AppHelpers.enviar(enviarResultado, 10, "http://Application.EnviarResultado.acep")
 
-            'le asignamos el valor OK a la variable de cancelo
+            'le asignamos Yes a LastDialogResult
 
             variablesGlobales.LastDialogResult = DialogResult.Yes
             Me.Close()
