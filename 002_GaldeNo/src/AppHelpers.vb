@@ -11,7 +11,7 @@ Public Module AppHelpers
     Public Sub ShowMessage(texto As String, detalle As String)
         Aviso(texto, detalle, MsgBoxStyle.OkOnly)
     End Sub
-    Public Sub efMsgBoxIcono(texto As String, detalle As String)
+    Public Sub ShowWarning(texto As String, detalle As String)
         Aviso(texto, detalle, MsgBoxStyle.Exclamation)
     End Sub
     Public Sub ShowError(texto As String, detalle As String)

@@ -24,7 +24,7 @@ Partial Class Ticket_exitoso
     Private Sub InitializeComponent()
         Me.Ltitulo = New System.Windows.Forms.Label
         Me.Lmonto = New System.Windows.Forms.Label
-        Me.Monto_subgiro = New System.Windows.Forms.Label
+        Me.Lestado = New System.Windows.Forms.Label
         Me.SuspendLayout()
         '
         'Ltitulo
@@ -47,12 +47,12 @@ Partial Class Ticket_exitoso
         '
         'Monto_subgiro
         '
-        Me.Monto_subgiro.Font = New System.Drawing.Font("Verdana", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.Monto_subgiro.Location = New System.Drawing.Point(12, 74)
-        Me.Monto_subgiro.Name = "Monto_subgiro"
-        Me.Monto_subgiro.Size = New System.Drawing.Size(257, 20)
-        Me.Monto_subgiro.TabIndex = 2
-        Me.Monto_subgiro.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Me.Lestado.Font = New System.Drawing.Font("Verdana", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Lestado.Location = New System.Drawing.Point(12, 74)
+        Me.Lestado.Name = "Monto_subgiro"
+        Me.Lestado.Size = New System.Drawing.Size(257, 20)
+        Me.Lestado.TabIndex = 2
+        Me.Lestado.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         '
         'Ticket_exitoso
         '
@@ -60,7 +60,7 @@ Partial Class Ticket_exitoso
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.BackColor = System.Drawing.SystemColors.ButtonHighlight
         Me.ClientSize = New System.Drawing.Size(281, 106)
-        Me.Controls.Add(Me.Monto_subgiro)
+        Me.Controls.Add(Me.Lestado)
         Me.Controls.Add(Me.Lmonto)
         Me.Controls.Add(Me.Ltitulo)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
@@ -73,5 +73,5 @@ Partial Class Ticket_exitoso
     End Sub
     Friend WithEvents Ltitulo As System.Windows.Forms.Label
     Friend WithEvents Lmonto As System.Windows.Forms.Label
-    Friend WithEvents Monto_subgiro As System.Windows.Forms.Label
+    Friend WithEvents Lestado As System.Windows.Forms.Label
 End Class

@@ -61,14 +61,14 @@ Public Class creditodebito
 
         'VALIDACIONES
         If ImporteTextBox.Text = String.Empty Or Not Decimal.TryParse(ImporteTextBox.Text, Nothing) Then
-            AppHelpers.efMsgBoxIcono("Ingresa cantidad correcta", String.Empty)
+            AppHelpers.ShowWarning("Ingresa cantidad correcta", String.Empty)
             ImporteTextBox.Focus()
             variablesGlobales.IsOperationRunning = False
             Exit Sub
         End If
         ' Blocks amounts such as "0.00" that parse to zero.
         If Convert.ToDecimal(ImporteTextBox.Text) = 0 Then
-            AppHelpers.efMsgBoxIcono("Disculpe, el importe no puede ser 0", String.Empty)
+            AppHelpers.ShowWarning("Disculpe, el importe no puede ser 0", String.Empty)
             ImporteTextBox.Focus()
             variablesGlobales.IsOperationRunning = False
             Exit Sub
@@ -103,7 +103,7 @@ Public Class creditodebito
         ' check fails.
         If principal.CurrentTransaction.correo <> String.Empty And Not IsNothing(principal.CurrentTransaction.correo) Then
             If Not AppHelpers.ValidarCorreo(principal.CurrentTransaction.correo) Then
-                AppHelpers.efMsgBoxIcono("Esa dirección de correo no es valida.", String.Empty)
+                AppHelpers.ShowWarning("Esa dirección de correo no es valida.", String.Empty)
                 EmailTextBox.Focus()
                 variablesGlobales.IsOperationRunning = False
                 Exit Sub

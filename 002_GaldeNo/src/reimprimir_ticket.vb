@@ -76,7 +76,7 @@ Public Class reimprimir_ticket
             Ticket_exitoso.Lmonto.Text = String.Format("TOTAL: ${0:n2}", principal.CurrentTransaction.importe) + " "
             Ticket_exitoso.Ltitulo.Text = "DISPUESTOS"
             Ticket_exitoso.Lmonto.Text = String.Empty
-            Ticket_exitoso.Monto_subgiro.Text = "  ESPERANDO IMPRIMIR "
+            Ticket_exitoso.Lestado.Text = "  ESPERANDO IMPRIMIR "
             AppHelpers.Wait(0.01)
             ReceiptPrinter.impruebaImpresora()
             Ticket_exitoso.Hide()

@@ -22,7 +22,7 @@ Partial Class servicios
     'No lo modifique con el editor de código.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.ReferenceTextBox2 = New System.Windows.Forms.TextBox()
+        Me.ReferenceTextBox = New System.Windows.Forms.TextBox()
         Me.ReferenceBackdrop = New System.Windows.Forms.PictureBox()
         Me.ChargeButton = New System.Windows.Forms.Button()
         Me.AmountSignLabel = New System.Windows.Forms.Label()
@@ -33,7 +33,7 @@ Partial Class servicios
         Me.PanelBackdrop = New System.Windows.Forms.PictureBox()
         Me.ServiceLabel = New System.Windows.Forms.Label()
         Me.ServiceComboBox = New System.Windows.Forms.ComboBox()
-        Me.AvailableBalanceLabel2 = New System.Windows.Forms.Label()
+        Me.AvailableBalanceLabel = New System.Windows.Forms.Label()
         Me.BalanceCaptionLabel = New System.Windows.Forms.Label()
         Me.PesoSignLabel = New System.Windows.Forms.Label()
         Me.AmountValueLabel2 = New System.Windows.Forms.Label()
@@ -46,19 +46,19 @@ Partial Class servicios
         Me.ServiceGroupBox.SuspendLayout()
         Me.SuspendLayout()
         '
-        'ReferenceTextBox2
+        'ReferenceTextBox
         '
-        Me.ReferenceTextBox2.BackColor = System.Drawing.Color.FromArgb(CType(CType(234, Byte), Integer), CType(CType(234, Byte), Integer), CType(CType(234, Byte), Integer))
-        Me.ReferenceTextBox2.BorderStyle = System.Windows.Forms.BorderStyle.None
-        Me.ReferenceTextBox2.Font = New System.Drawing.Font(My.Computer.Audio.GetType.Name, 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.ReferenceTextBox2.ForeColor = System.Drawing.Color.FromArgb(CType(CType(64, Byte), Integer), CType(CType(64, Byte), Integer), CType(CType(64, Byte), Integer))
-        Me.ReferenceTextBox2.Location = New System.Drawing.Point(40, 58)
-        Me.ReferenceTextBox2.MaxLength = 100
-        Me.ReferenceTextBox2.Multiline = True
-        Me.ReferenceTextBox2.Name = "TBreferencia"
-        Me.ReferenceTextBox2.Size = New System.Drawing.Size(523, 69)
-        Me.ReferenceTextBox2.TabIndex = 201
-        Me.ReferenceTextBox2.Text = "Pago de recibos electricos"
+        Me.ReferenceTextBox.BackColor = System.Drawing.Color.FromArgb(CType(CType(234, Byte), Integer), CType(CType(234, Byte), Integer), CType(CType(234, Byte), Integer))
+        Me.ReferenceTextBox.BorderStyle = System.Windows.Forms.BorderStyle.None
+        Me.ReferenceTextBox.Font = New System.Drawing.Font(My.Computer.Audio.GetType.Name, 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.ReferenceTextBox.ForeColor = System.Drawing.Color.FromArgb(CType(CType(64, Byte), Integer), CType(CType(64, Byte), Integer), CType(CType(64, Byte), Integer))
+        Me.ReferenceTextBox.Location = New System.Drawing.Point(40, 58)
+        Me.ReferenceTextBox.MaxLength = 100
+        Me.ReferenceTextBox.Multiline = True
+        Me.ReferenceTextBox.Name = "TBreferencia"
+        Me.ReferenceTextBox.Size = New System.Drawing.Size(523, 69)
+        Me.ReferenceTextBox.TabIndex = 201
+        Me.ReferenceTextBox.Text = "Pago de recibos electricos"
         '
         'ReferenceBackdrop
         '
@@ -177,17 +177,17 @@ Partial Class servicios
         Me.ServiceComboBox.Size = New System.Drawing.Size(263, 27)
         Me.ServiceComboBox.TabIndex = 199
         '
-        'AvailableBalanceLabel2
+        'AvailableBalanceLabel
         '
-        Me.AvailableBalanceLabel2.AutoSize = True
-        Me.AvailableBalanceLabel2.BackColor = System.Drawing.Color.FromArgb(CType(CType(8, Byte), Integer), CType(CType(111, Byte), Integer), CType(CType(143, Byte), Integer))
-        Me.AvailableBalanceLabel2.Font = New System.Drawing.Font(My.Computer.Audio.GetType.Name, 24.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.AvailableBalanceLabel2.ForeColor = System.Drawing.Color.White
-        Me.AvailableBalanceLabel2.Location = New System.Drawing.Point(442, 58)
-        Me.AvailableBalanceLabel2.Name = "LimporteDisponible"
-        Me.AvailableBalanceLabel2.Size = New System.Drawing.Size(73, 39)
-        Me.AvailableBalanceLabel2.TabIndex = 198
-        Me.AvailableBalanceLabel2.Text = "1000"
+        Me.AvailableBalanceLabel.AutoSize = True
+        Me.AvailableBalanceLabel.BackColor = System.Drawing.Color.FromArgb(CType(CType(8, Byte), Integer), CType(CType(111, Byte), Integer), CType(CType(143, Byte), Integer))
+        Me.AvailableBalanceLabel.Font = New System.Drawing.Font(My.Computer.Audio.GetType.Name, 24.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.AvailableBalanceLabel.ForeColor = System.Drawing.Color.White
+        Me.AvailableBalanceLabel.Location = New System.Drawing.Point(442, 58)
+        Me.AvailableBalanceLabel.Name = "LimporteDisponible"
+        Me.AvailableBalanceLabel.Size = New System.Drawing.Size(73, 39)
+        Me.AvailableBalanceLabel.TabIndex = 198
+        Me.AvailableBalanceLabel.Text = "1000"
         '
         'BalanceCaptionLabel
         '
@@ -236,7 +236,7 @@ Partial Class servicios
         'ServiceGroupBox
         '
         Me.ServiceGroupBox.Controls.Add(Me.AmountTextBox)
-        Me.ServiceGroupBox.Controls.Add(Me.ReferenceTextBox2)
+        Me.ServiceGroupBox.Controls.Add(Me.ReferenceTextBox)
         Me.ServiceGroupBox.Controls.Add(Me.ReferenceLabel)
         Me.ServiceGroupBox.Controls.Add(Me.ReferenceBackdrop)
         Me.ServiceGroupBox.Controls.Add(Me.AmountSignLabel)
@@ -260,7 +260,7 @@ Partial Class servicios
         Me.Controls.Add(Me.ServiceGroupBox)
         Me.Controls.Add(Me.ServiceLabel)
         Me.Controls.Add(Me.ServiceComboBox)
-        Me.Controls.Add(Me.AvailableBalanceLabel2)
+        Me.Controls.Add(Me.AvailableBalanceLabel)
         Me.Controls.Add(Me.BalanceCaptionLabel)
         Me.Controls.Add(Me.PesoSignLabel)
         Me.Controls.Add(Me.AmountValueLabel2)
@@ -278,7 +278,7 @@ Partial Class servicios
         Me.PerformLayout()
 
     End Sub
-    Friend WithEvents ReferenceTextBox2 As System.Windows.Forms.TextBox
+    Friend WithEvents ReferenceTextBox As System.Windows.Forms.TextBox
     Friend WithEvents ReferenceBackdrop As System.Windows.Forms.PictureBox
     Friend WithEvents ChargeButton As System.Windows.Forms.Button
     Friend WithEvents AmountSignLabel As System.Windows.Forms.Label
@@ -289,7 +289,7 @@ Partial Class servicios
     Friend WithEvents PanelBackdrop As System.Windows.Forms.PictureBox
     Friend WithEvents ServiceLabel As System.Windows.Forms.Label
     Friend WithEvents ServiceComboBox As System.Windows.Forms.ComboBox
-    Friend WithEvents AvailableBalanceLabel2 As System.Windows.Forms.Label
+    Friend WithEvents AvailableBalanceLabel As System.Windows.Forms.Label
     Friend WithEvents BalanceCaptionLabel As System.Windows.Forms.Label
     Friend WithEvents PesoSignLabel As System.Windows.Forms.Label
     Friend WithEvents AmountValueLabel2 As System.Windows.Forms.Label

@@ -5,14 +5,14 @@ Public Class servicios
         ServiceComboBox.SelectedItem = "CFE"
         importeDisponible = 0
         importeDisponible = AppHelpers.obtenerImporteDisponible("SELECT (saldo+credito) FROM clientes WHERE id_cliente=" & variablesGlobales.CurrentSession.id_cliente, 10, "pay")
-        Me.AvailableBalanceLabel2.Text = importeDisponible
+        Me.AvailableBalanceLabel.Text = importeDisponible
     End Sub
 
     Private Sub ChargeButton_Click(sender As System.Object, e As System.EventArgs) Handles ChargeButton.Click
         ' Only a completely empty reference is rejected; whitespace passes.
-        If ReferenceTextBox2.Text = String.Empty Then
+        If ReferenceTextBox.Text = String.Empty Then
             MsgBox("Debe de ingresar un valor en el campo de referencia para continuar")
-            ReferenceTextBox2.Focus()
+            ReferenceTextBox.Focus()
             Exit Sub
         End If
 
@@ -51,9 +51,9 @@ Public Class servicios
         principal.CurrentTransaction.importe = importe
         ' The stored reference gets " --> " plus today's short date in the current culture's
         ' format, while referencia2 keeps the operator's text unchanged.
-        referencia = ReferenceTextBox2.Text + " --> " + System.DateTime.Now.ToString("d")
+        referencia = ReferenceTextBox.Text + " --> " + System.DateTime.Now.ToString("d")
         principal.CurrentTransaction.referencia = referencia
-        principal.CurrentTransaction.referencia2 = ReferenceTextBox2.Text
+        principal.CurrentTransaction.referencia2 = ReferenceTextBox.Text
         ' Every Session field is set before this form closes and processing starts.
         Me.Close()
         principal.iniciarOperaciones()

@@ -23,7 +23,7 @@ Partial Class ticketWeb
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(ticketWeb))
-        Me.Label2 = New System.Windows.Forms.Label
+        Me.Laviso = New System.Windows.Forms.Label
         Me.TBfolio = New System.Windows.Forms.TextBox
         Me.Label1 = New System.Windows.Forms.Label
         Me.Ltitulo = New System.Windows.Forms.Label
@@ -31,13 +31,13 @@ Partial Class ticketWeb
         '
         'Label2
         '
-        Me.Label2.AutoSize = True
-        Me.Label2.Font = New System.Drawing.Font("Verdana", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.Label2.ForeColor = System.Drawing.Color.Red
-        Me.Label2.Location = New System.Drawing.Point(71, 84)
-        Me.Label2.Name = "Label2"
-        Me.Label2.Size = New System.Drawing.Size(0, 14)
-        Me.Label2.TabIndex = 19
+        Me.Laviso.AutoSize = True
+        Me.Laviso.Font = New System.Drawing.Font("Verdana", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Laviso.ForeColor = System.Drawing.Color.Red
+        Me.Laviso.Location = New System.Drawing.Point(71, 84)
+        Me.Laviso.Name = "Label2"
+        Me.Laviso.Size = New System.Drawing.Size(0, 14)
+        Me.Laviso.TabIndex = 19
         '
         'TBfolio
         '
@@ -76,7 +76,7 @@ Partial Class ticketWeb
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.BackColor = System.Drawing.SystemColors.ActiveCaption
         Me.ClientSize = New System.Drawing.Size(281, 111)
-        Me.Controls.Add(Me.Label2)
+        Me.Controls.Add(Me.Laviso)
         Me.Controls.Add(Me.TBfolio)
         Me.Controls.Add(Me.Label1)
         Me.Controls.Add(Me.Ltitulo)
@@ -90,7 +90,7 @@ Partial Class ticketWeb
         Me.PerformLayout()
 
     End Sub
-    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Laviso As System.Windows.Forms.Label
     Friend WithEvents TBfolio As System.Windows.Forms.TextBox
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents Ltitulo As System.Windows.Forms.Label

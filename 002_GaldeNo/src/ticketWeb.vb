@@ -2,7 +2,7 @@ Public Class ticketWeb
 
     Private Sub ticketWeb_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.TBfolio.Text = String.Empty
-        Me.Label2.Text = String.Empty
+        Me.Laviso.Text = String.Empty
         Me.TBfolio.Focus()
         ReceiptText = "ticketWeb"
         anularSolicitud()
@@ -14,8 +14,8 @@ Public Class ticketWeb
         If IsOperationRunning Then : Exit Function : Else : IsOperationRunning = True : End If
         ' MaxLength is 10, so at most 9999999999, which CLng fits in a Long. The guard is cleared
         ' here so the clerk can retry.
-        If Not IsNumeric(Me.TBfolio.Text) Then : ShowMessage("El folio de la solicitud es inválido.", String.Empty) : Me.TBfolio.Text = String.Empty : Me.Label2.Text = "Verificar folio." : IsOperationRunning = False : Return False : End If
-        Me.Label2.Text = String.Empty
+        If Not IsNumeric(Me.TBfolio.Text) Then : ShowMessage("El folio de la solicitud es inválido.", String.Empty) : Me.TBfolio.Text = String.Empty : Me.Laviso.Text = "Verificar folio." : IsOperationRunning = False : Return False : End If
+        Me.Laviso.Text = String.Empty
         VerificationCard = String.Empty
         principal.CurrentTransaction.tipoPlan = MovimientosVelraren.TicketWeb
         principal.CurrentTransaction.id_transaccion = CLng(Me.TBfolio.Text)

@@ -74,13 +74,13 @@ Public Class ServiciosTests
                 variablesGlobales.CurrentSession.id_cliente = id
                 Dim f As New servicios()
                 Assert.Empty(Dialogos.Responder(Sub() f.Show()))
-                Assert.Equal(120.75D, CDec(f.AvailableBalanceLabel2.Text))
+                Assert.Equal(120.75D, CDec(f.AvailableBalanceLabel.Text))
                 For Each caso In {({"", "5"}, "Debe de ingresar un valor en el campo de referencia para continuar"),
                                  ({"R1", ""}, "Debe ingresar un valor en el campo de importe antes de continuar"),
                                  ({"R1", "5x"}, "Debe ingresar un importe valido antes de continuar"),
                                  ({"R1", "0.00"}, "0"),
                                  ({"R1", "-5"}, "0")}
-                    f.ReferenceTextBox2.Text = caso.Item1(0)
+                    f.ReferenceTextBox.Text = caso.Item1(0)
                     f.AmountTextBox.Text = caso.Item1(1)
                     Assert.Equal({caso.Item2}, Dialogos.Responder(Sub() f.ChargeButton.PerformClick(), alAbrir:=Sub(d) principal.CurrentTransaction.transaccion_cerrada = True))
                 Next
@@ -119,7 +119,7 @@ Public Class ServiciosTests
         f.TBfolio.Text = "41"
         Assert.Empty(Dialogos.Responder(Sub() f.Bimprimir.PerformClick()))
         Assert.Equal({41D, 88.5D}, {principal.CurrentTransaction.id_transaccion, principal.CurrentTransaction.importe})
-        Assert.Equal("  ESPERANDO IMPRIMIR ", GaldeNo.My.MyProject.Forms.Ticket_exitoso.Monto_subgiro.Text)
+        Assert.Equal("  ESPERANDO IMPRIMIR ", GaldeNo.My.MyProject.Forms.Ticket_exitoso.Lestado.Text)
         Assert.Equal(antes + 1, UltimoTrabajo())
         f = New reimprimir_ticket()
         f.Show()
@@ -158,7 +158,7 @@ Public Class ServiciosTests
         f.Show()
         Assert.Equal({True, False}, {Tecla(f.TBfolio, "a"c), Tecla(f.TBfolio, "7"c)})
         Assert.Equal({"El folio de la solicitud es inválido."}, enter(DialogResult.OK))
-        Assert.Equal("Verificar folio.", f.Label2.Text)
+        Assert.Equal("Verificar folio.", f.Laviso.Text)
         f.TBfolio.Text = "41"
         Assert.Equal({"AID" & vbCrLf, "¿Desea reimprimir el ticket?"}, enter(DialogResult.Yes))
         Assert.True(f.IsDisposed)
